@@ -1,0 +1,53 @@
+Partial Class F0007アートワーク
+    Inherits UserControl.UC_Form
+
+    Friend WithEvents bindArtMedleySettei As BindingSource
+    Friend WithEvents メドレー時間開始DataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents メドレー時間終了DataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewCheckBoxColumn1 As DataGridViewCheckBoxColumn
+    Friend WithEvents DataGridViewButtonColumn1 As DataGridViewButtonColumn
+    Friend WithEvents DataGridViewButtonColumn2 As DataGridViewButtonColumn
+    Friend WithEvents DataGridViewTextBoxColumn1 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As DataGridViewTextBoxColumn
+    Friend WithEvents UC_DataGridViewTimeUpDownColumn1 As UserControl.UC_DataGridViewTimeUpDownColumn
+    Friend WithEvents UC_DataGridViewTimeUpDownColumn2 As UserControl.UC_DataGridViewTimeUpDownColumn
+    Friend WithEvents DataGridViewCheckBoxColumn2 As DataGridViewCheckBoxColumn
+    Friend WithEvents DataGridViewCheckBoxColumn3 As DataGridViewCheckBoxColumn
+    Friend WithEvents tsmiアートワーク削除 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparatorアートワーク削除 As ToolStripSeparator
+    Friend WithEvents tsmiアートワーク一括設定 As ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip1 As ContextMenuStrip
+    Friend WithEvents tsmiすべて選択 As ToolStripMenuItem
+    Friend WithEvents TableLayoutPanelInfo As TableLayoutPanel
+    Friend WithEvents pnlアクティブリスト As Panel
+    Friend WithEvents pnlメドレーモード設定 As Panel
+    Friend WithEvents TableLayoutPanelBase As TableLayoutPanel
+    Friend WithEvents dgvArtWork As UserControl.UC_DataGridView
+    Friend WithEvents txtアート画像出力フォルダ As UserControl.UC_TextBox
+    Friend WithEvents tsmiデフォルト値_追加ボタン押下時 As ToolStripMenuItem
+    Friend WithEvents tsmiデフォルト値_追加ボタン押下時_アートタイプタイトル As ToolStripMenuItem
+    Friend WithEvents tscmbデフォルト値設定_追加ボタン押下時_アートタイプ As ToolStripComboBox
+    Friend WithEvents btn参照_アート画像出力フォルダ As UserControl.UC_Button
+    Friend WithEvents lblTitle_アート画像出力フォルダ As UserControl.UC_Label
+    Friend WithEvents lblアクティブリスト As UserControl.UC_Label
+    Friend WithEvents pnl情報ヒント As Panel
+    Friend WithEvents picヘルプ_メドレー設定 As PictureBox
+    Friend WithEvents pnlミュージックリスト選択表示上限数 As UserControl.UC_Panel
+    Friend WithEvents lblTitle_アートワーク表示上限数 As UserControl.UC_Label
+    Friend WithEvents txtアートワーク表示上限数 As NumericUpDown
+    Friend WithEvents UC_Label2 As UserControl.UC_Label
+    Friend WithEvents btn最高値 As UserControl.UC_Button
+    Friend WithEvents btn標準値 As UserControl.UC_Button
+    Friend WithEvents tsmi表示パフォーマンス設定 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator表示パフォーマンス設定 As ToolStripSeparator
+    Friend WithEvents tsmi表示_アートワーク表示上限数 As ToolStripMenuItem
+    Friend WithEvents btn一括出力_アート画像出力フォルダ As UserControl.UC_Button
+    Friend WithEvents ドラッグアンドドロップ As UserControl.UC_DataGridViewDragDropImageColumn
+    Friend WithEvents ファイル名 As DataGridViewTextBoxColumn
+    Friend WithEvents フォルダパス As DataGridViewTextBoxColumn
+    Friend WithEvents アートID As DataGridViewTextBoxColumn
+    Friend WithEvents アート番号 As DataGridViewTextBoxColumn
+    Friend WithEvents アートワーク As DataGridViewImageColumn
+    Friend WithEvents アートINDEX As DataGridViewTextBoxColumn
+    Friend WithEvents アートタイプ As DataGridViewComboBoxColumn
+End Class

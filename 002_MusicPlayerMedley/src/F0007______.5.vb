@@ -1,0 +1,74 @@
+Option Compare Text
+
+Imports DataAccess
+Imports System.Data.SqlClient
+Imports Repository
+Imports MusicPlayerMedley.F0001ミュージックメイン
+
+Partial Public Class F0007アートワーク
+    Inherits UserControl.UC_Form
+
+    Private Sub Update_FileTagArtWorks(ByVal lstMusicList As List(Of ET_ミュージックリスト))
+
+        MainForm.frmDockミュージックリスト.SetData_DirectoryInfo()
+
+        'フォルダが更新されたファイル
+        Dim lstFileTagArtWorksAdd1 = (
+        From T1 In MainForm.frmDockミュージックリスト.lstDirInfo
+         Join T2 In lstMusicList On T1.フォルダファイル名 Equals T2.フォルダファイル名
+         Where T1.更新日時 <> T2.更新日時
+         Select T1
+         ).ToList()
+        Dim lstFileTagArtWorksAdd = New List(Of MD_T_FileTagArtWorks)
+        lstFileTagArtWorksAdd1.ForEach(Sub(e) lstFileTagArtWorksAdd.Add(New MD_T_FileTagArtWorks))
+
+        'フォルダが更新されていないファイル
+        Dim lstFileTagArtWorksAdd2 = (
+        From T1 In MainForm.frmDockミュージックリスト.lstDirInfo
+         Join T2 In lstMusicList On T1.フォルダファイル名 Equals T2.フォルダファイル名
+         Where T1.更新日時 = T2.更新日時
+         Select T1
+         ).ToList()
+        ' Join keys use default string equality, so Option Compare Text does not apply here and
+        ' paths differing only in case will not match a stored record.
+        Dim lstFileTagArtWorksAdd3 = (
+        From T1 In lstFileTagArtWorksAdd2
+         Join T2 In Me.lstFileTagArtWorksAll On T1.フォルダパス + "\" + T1.ファイル名 Equals T2.フォルダパス + "\" + T2.ファイル名
+         Select T2
+         ).ToList()
+        lstFileTagArtWorksAdd.AddRange(lstFileTagArtWorksAdd3)
+
+        '新規ファイル
+        Dim lstFileTagArtWorksAdd4 = (
+        From T1 In lstMusicList
+         Join T2 In MainForm.frmDockミュージックリスト.lstDirInfo
+          On T1.フォルダファイル名 Equals T2.フォルダファイル名
+         Select T2
+          ).ToList()
+        ' Files from the music list that have no record yet, matched by folder path plus "\" plus
+        ' file name, become new records.
+        Dim lstFileTagArtWorksAdd5 = (
+         From T1 In lstFileTagArtWorksAdd4
+         Group Join T3 In lstFileTagArtWorksAdd On T1.フォルダパス + "\" + T1.ファイル名 Equals T3.フォルダパス + "\" + T3.ファイル名
+          Into T3Result = Group
+         Where T3Result.Count() = 0
+         Select T1, T3Result
+          ).ToList()
+        Dim lstFileTagArtWorksAdd6 = New List(Of MD_T_FileTagArtWorks)
+        lstFileTagArtWorksAdd5.ForEach(Sub(e) lstFileTagArtWorksAdd6.Add(New MD_T_FileTagArtWorks))
+
+        lstFileTagArtWorksAdd.AddRange(lstFileTagArtWorksAdd6)
+
+        ' Truncate and bulk insert share one transaction, so the table is only replaced once
+        ' Commit runs after both succeed.
+        Dim tran = DA_SQLServer.BeginTransaction()
+        T_FileTagArtWorks.Truncate(tran)
+        T_FileTagArtWorks.Insert_BulkCopy(lstFileTagArtWorksAdd, tran)
+        tran.Commit()
+
+        ' Replaced only after Commit, so on a failure the old list remains.
+        Me.lstFileTagArtWorksAll = lstFileTagArtWorksAdd
+
+    End Sub
+
+End Class
