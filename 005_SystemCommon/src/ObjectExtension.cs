@@ -10,12 +10,12 @@ namespace SystemCommon
     /// the source must be marked serializable or Serialize throws.
     /// </summary>
     [StandardModule]
-    public sealed class ObjectExtension
+    public static class ObjectExtension
     {
         /// <summary>
         /// シリアル化で深いコピーを作成します。
         /// </summary>
-        public static T DeepClone<T>(T src)
+        public static T DeepClone<T>(this T src)
         {
             T result;
             using (MemoryStream memoryStream = new MemoryStream())
