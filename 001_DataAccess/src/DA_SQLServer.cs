@@ -25,7 +25,8 @@ namespace DataAccess
         {
             get => str接続文字列;
 
-            // Assigning null or an empty builder selects the LocalDB default below, so the setter
+            // Assigning null or an empty builder selects the 接続文字列 setting, or when that is empty
+            // the LocalDB default below, so the setter
             // must be called at least once to get a usable connection string; the constructor
             // leaves it empty.
             set
@@ -33,6 +34,10 @@ namespace DataAccess
                 if ((value is object) && value.ToString() != "")
                 {
                     str接続文字列 = value;
+                }
+                else if (My.MySettings.Default.接続文字列 != "")
+                {
+                    str接続文字列 = new StringBuilder(My.MySettings.Default.接続文字列);
                 }
                 else
                 {

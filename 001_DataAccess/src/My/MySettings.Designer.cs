@@ -13,5 +13,14 @@ namespace DataAccess.My {
                 return defaultInstance;
             }
         }
+        
+        [global::System.Configuration.ApplicationScopedSettingAttribute()]
+        [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("")]
+        public string 接続文字列 {
+            get {
+                return ((string)(this["接続文字列"]));
+            }
+        }
     }
 }
