@@ -6,7 +6,14 @@ dotnet build MusicPlayerMedley.slnx -nologo -v q
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48)/xunit.console.exe
 export MONO_IOMAP=all
 # --- database stand-in (stubs/SqlServerStandIn) ---
-# (started here once it is in the build)
+# A fresh database from 001_DataAccess/src/DBMedley.sql on a free loopback port; tests read its connection string from MEDLEY_DB.
+dotnet build stubs/SqlServerStandIn/SqlServerStandIn.csproj -nologo -v q
+dbdir=$(mktemp -d)
+dotnet stubs/SqlServerStandIn/bin/Debug/SqlServerStandIn.dll --port 0 --db "$dbdir/DBMedley.sqlite" --schema 001_DataAccess/src/DBMedley.sql >"$dbdir/out" &
+standin=$!
+trap 'kill $standin 2>/dev/null; rm -rf "$dbdir"' EXIT
+for _ in $(seq 300); do grep -q listening "$dbdir/out" && break; kill -0 $standin; sleep 0.1; done
+export MEDLEY_DB="Data Source=tcp:127.0.0.1,$(grep -o '[0-9]*$' "$dbdir/out");User ID=medley;Password=medley"
 # ---
 passed=0; failed=0; rc=0
 for dll in tests/CSharpTests/bin/Debug/CSharpTests.dll tests/VBTests/bin/Debug/VBTests.dll; do
