@@ -290,8 +290,17 @@ namespace SqlServerStandIn
         void Run(List<Token> all, Params ps, Dictionary<string, List<(string Name, ColType Type)>> tvps, TokenWriter w, byte doneToken, bool more)
         {
             List<Token> t = all.Where(x => x.Kind != Tk.Space).ToList();
-            var binder = new Binder(t, TableColumnsOrNull, p => tvps.TryGetValue(p, out var c) ? c : null);
-            binder.MarkImplicitConversions();
+            Binder binder = null;
+            try
+            {
+                binder = new Binder(t, TableColumnsOrNull, p => tvps.TryGetValue(p, out var c) ? c : null);
+                binder.MarkImplicitConversions();
+            }
+            catch (Exception ex) when (!(ex is SqlError))
+            {
+                Program.Log("binder: " + ex.Message);   // types then come from SQLite
+                binder = null;
+            }
             string text = Render(all, tvps);
             var rows = new List<object[]>();
             List<string> names = new List<string>();
@@ -316,7 +325,9 @@ namespace SqlServerStandIn
                             rows.Add(row);
                             for (int i = 0; i < n; i++) declared[i] ??= DeclaredType(r, i);
                         }
-                        List<(string Name, ColType Type)> inferred = binder.Top != null && n > 0 ? binder.Output(binder.Top) : null;
+                        List<(string Name, ColType Type)> inferred = null;
+                        try { if (binder?.Top != null && n > 0) inferred = binder.Output(binder.Top); }
+                        catch (Exception ex) { Program.Log("binder: " + ex.Message); }
                         if (inferred != null && inferred.Count != n) inferred = null;
                         for (int i = 0; i < n; i++)
                             types.Add(inferred?[i].Type ?? ColType.Parse(declared[i]) ?? FromValues(rows, i));

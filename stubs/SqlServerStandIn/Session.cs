@@ -36,16 +36,27 @@ namespace SqlServerStandIn
                     if (msg == null) break;
                     if ((status & 0x18) != 0) ResetConnection();
                     var w = new TokenWriter();
-                    switch (type)
+                    try
                     {
-                        case 0x12: _tds.WriteMessage(0x04, PreLogin()); continue;
-                        case 0x10: Login(msg, w); break;
-                        case 0x01: Batch(msg, w); break;
-                        case 0x03: Rpc(msg, w); break;
-                        case 0x0E: TransactionManager(msg, w); break;
-                        case 0x07: BulkLoad(msg, w); break;
-                        case 0x06: w.Done(0xFD, 0x20, 0); break;
-                        default: w.Error(4002, 16, "The incoming tabular data stream (TDS) protocol stream is incorrect."); w.Done(0xFD, 0x02, 0); break;
+                        switch (type)
+                        {
+                            case 0x12: _tds.WriteMessage(0x04, PreLogin()); continue;
+                            case 0x10: Login(msg, w); break;
+                            case 0x01: Batch(msg, w); break;
+                            case 0x03: Rpc(msg, w); break;
+                            case 0x0E: TransactionManager(msg, w); break;
+                            case 0x07: BulkLoad(msg, w); break;
+                            case 0x06: w.Done(0xFD, 0x20, 0); break;
+                            default: w.Error(4002, 16, "The incoming tabular data stream (TDS) protocol stream is incorrect."); w.Done(0xFD, 0x02, 0); break;
+                        }
+                    }
+                    catch (Exception ex) when (!(ex is System.IO.IOException || ex is SocketException))
+                    {
+                        // Anything unforeseen fails this request only, as an error the client raises.
+                        Program.Log("failed: " + ex);
+                        w = new TokenWriter();
+                        w.Error(50000, 16, ex.Message);
+                        w.Done(0xFD, 0x02, 0);
                     }
                     _tds.WriteMessage(0x04, w.ToArray());
                 }
