@@ -13,7 +13,10 @@ namespace DockPanelPlainTheme
 
         public PlainDockOutline()
         {
-            _form = new DragForm { BackColor = SystemColors.Highlight, Opacity = 0.5 };
+            _form = new DragForm
+            {
+                BackColor = SystemColors.Highlight, Opacity = 0.5, StartPosition = FormStartPosition.Manual
+            };
         }
 
         protected override void OnShow()
@@ -25,10 +28,16 @@ namespace DockPanelPlainTheme
                 return;
             }
             _form.Bounds = r;
-            if (!_form.Visible) _form.Show(false);
+            if (_form.Visible) return;
+            _form.Show(false);
+            _form.Bounds = r; // Mono may place a form on showing it
         }
 
-        protected override void OnClose() => _form.Close();
+        protected override void OnClose()
+        {
+            _form.Hide(); // Mono does not close a disabled form (a DragForm is one)
+            _form.Close();
+        }
 
         /// <summary>Where the dragged window would go, in screen coordinates.</summary>
         private Rectangle Target()

@@ -40,11 +40,11 @@ namespace DockPanelPlainTheme
             public AutoHideStripBase CreateAutoHideStrip(DockPanel panel) => new PlainAutoHideStrip(panel);
 
             public DockPanel.AutoHideWindowControl CreateAutoHideWindow(DockPanel panel) =>
-                new DockPanel.AutoHideWindowControl(panel);
+                new PlainAutoHideWindow(panel);
 
             public DockWindow CreateDockWindow(DockPanel dockPanel, DockState dockState) => new PlainDockWindow(dockPanel, dockState);
 
-            public SplitterBase CreateSplitterControl(ISplitterHost host) => new SplitterBase();
+            public SplitterBase CreateSplitterControl(ISplitterHost host) => new PlainSplitter(host);
 
             public DockPane.SplitterControlBase CreateSplitterControl(DockPane pane) => new DockPane.SplitterControlBase(pane);
 
@@ -56,14 +56,6 @@ namespace DockPanelPlainTheme
             public DockPanel.IPaneIndicator CreatePaneIndicator(ThemeBase theme) => new PlainPaneIndicator();
 
             public DockPanel.IPanelIndicator CreatePanelIndicator(DockStyle style, ThemeBase theme) => new PlainPanelIndicator(style);
-        }
-
-        /// <summary>The library's dock window as is (its constructor is not public).</summary>
-        private sealed class PlainDockWindow : DockWindow
-        {
-            public PlainDockWindow(DockPanel dockPanel, DockState dockState) : base(dockPanel, dockState)
-            {
-            }
         }
     }
 }
