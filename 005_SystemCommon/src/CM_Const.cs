@@ -221,7 +221,10 @@ namespace SystemCommon
             /// Numbering starts at 1, so the default value 0 matches no mode.
             /// </summary>
             入替 = 1,
-            追加 = 2
+            追加 = 2,
+            // The names the callers use for the same two modes.
+            EditMode = 入替, Input = 入替, ImportMode = 入替, Import_AllData_Delete_And_AddData = 入替,
+            AddMode = 追加, Append = 追加, AppendMode = 追加, Import_AddData_Keep_OldData = 追加
         }
 
         #endregion

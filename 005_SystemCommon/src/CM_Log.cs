@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Text;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
@@ -23,6 +24,9 @@ namespace SystemCommon
             public const string Wrn = "[ WARN  ]";
             public const string Err = "[ ERROR ]";
         }
+
+        /// <summary>The error level under the name some callers use.</summary>
+        public const string ERR_STATMENT = Level.Err;
 
         private static string m_出力フォルダ名;
 
@@ -138,6 +142,16 @@ namespace SystemCommon
                 WriteFormat(strレベル, str内容);
                 ProjectData.ClearProjectError();
             }
+        }
+
+        /// <summary>
+        /// The longer form some callers use: the class and method names, when given, go in front of
+        /// the text as "[class.method]". The last two places take nothing and are ignored.
+        /// </summary>
+        public static void WriteFormat(string strレベル, string strクラス名 = null, string strメソッド名 = null, string str内容 = null, object 予備1 = null, object 予備2 = null)
+        {
+            string 場所 = string.Join(".", new[] { strクラス名, strメソッド名 }.Where(s => !string.IsNullOrEmpty(s)));
+            WriteFormat(strレベル, (場所 == "" ? "" : "[" + 場所 + "] ") + str内容);
         }
 
         /// <summary>ログを書き出すフォルダとファイルを作成する</summary>
