@@ -40,8 +40,8 @@ Partial Public Class F0003ミュージックリスト
 
 
     'フォルダ変更ポップアップ
-    Public DgvSettingMusicList As UC_DataGridViewPopUp
-    Private strToolTip1 As System.Text.StringBuilder
+    Public DgvSettingMusicList As New UC_DataGridViewPopUp
+    Private strToolTip1 As New System.Text.StringBuilder
 
     '行移動ポップアップ
 

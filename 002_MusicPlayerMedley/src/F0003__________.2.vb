@@ -41,12 +41,12 @@ Partial Public Class F0003ミュージックリスト
             End If
 
             Dim lstCSVData As List(Of String()) = New List(Of String())
-            lstCSVData = CM_Utility.GetData_TxtFileToArray(入力フォルダ名 & 入力ファイル名, glTxtDelimiter_Tab)
+            lstCSVData = CM_Utility.GetData_TxtFileToArray(入力フォルダ名 & 入力ファイル名, vbTab)
             ' Row 0 is the header row, so a file with only a header counts as having no data, the
             ' same as an empty file.
             If lstCSVData.Count <= 1 Then
-                CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 入力データ０件エラー ] CSVファイルをインポート時エラー。")
-                CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　" & 入力フォルダ名 & 入力ファイル名)
+                CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 入力データ０件エラー ] CSVファイルをインポート時エラー。")
+                CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　" & 入力フォルダ名 & 入力ファイル名)
                 ret("入力データ０件チェック") = False
                 Return ret
             End If
@@ -95,9 +95,9 @@ Partial Public Class F0003ミュージックリスト
                     If IsNumeric(entry.並び順標準) = False _
                         OrElse IsNumeric(entry.並び順) = False _
                         OrElse IsNumeric(entry.再生数) = False Then
-                        CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ データ型不正エラー ] CSVファイルをインポート時エラー。※正）数値")
-                        CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　" & 入力フォルダ名 & 入力ファイル名)
-                        CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　データ行：" & indexR &
+                        CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ データ型不正エラー ] CSVファイルをインポート時エラー。※正）数値")
+                        CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　" & 入力フォルダ名 & 入力ファイル名)
+                        CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　データ行：" & indexR &
                                            "　並び順標準：" & entry.並び順標準 & "　並び順：" & entry.並び順)
 
                         ret("データ型不正チェック") = False
@@ -109,11 +109,11 @@ Partial Public Class F0003ミュージックリスト
                 Catch ex As Exception
                     ' A row that throws while being mapped is logged and skipped, and the import
                     ' continues with the next row.
-                    CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 取込アベンド ] CSVファイルをインポート時エラー。※正）数値")
-                    CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　" & 入力フォルダ名 & 入力ファイル名)
-                    CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　データ行：" & indexR &
+                    CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 取込アベンド ] CSVファイルをインポート時エラー。※正）数値")
+                    CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　" & 入力フォルダ名 & 入力ファイル名)
+                    CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　データ行：" & indexR &
                                                        "　並び順標準：" & entry.並び順標準 & "　並び順：" & entry.並び順)
-                    CM_Log.WriteFormat(glLogLevel_Warn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 更新中断 ] DBエラー。※システム管理者にお問合わせ下さい。")
+                    CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 更新中断 ] DBエラー。※システム管理者にお問合わせ下さい。")
                 End Try
             Next
             Select Case intインポートモード
@@ -121,7 +121,7 @@ Partial Public Class F0003ミュージックリスト
                 ' whole list unchanged.
                 Case CM_Const.ImportMode.EditMode
                     If CM_Form.IF_ShowDlgMsg(F9001_メッセージ出力.msgID, "",
-                    "インポートデータで、現在の「" & tcmMusicListAll.TabName & "」を入替しますか？" & vbCrLf & vbCrLf &
+                    "インポートデータで、現在の「" & Title & "」を入替しますか？" & vbCrLf & vbCrLf &
                     "※インポートモードには、" & vbCrLf &
                     "　　[追加モード]" & vbCrLf &
                     "　　[入替モード]" & vbCrLf &
@@ -187,7 +187,7 @@ Partial Public Class F0003ミュージックリスト
                     ' same group.
                     For indexR = 0 To mstMusicList.Count - 1
                         'FAでない場合はファイル状態区分をクリアする（ vbNullString ）
-                        If mstMusicList(indexR).ファイル状態区分 <> 削除フラグ.論理削除 Then
+                        If mstMusicList(indexR).ファイル状態区分 <> CM_Const.ミュージックリスト.ファイル状態区分.存在なし Then
                             mstMusicList(indexR).ファイル状態区分 = vbNullString
                         End If
                     Next
@@ -201,7 +201,7 @@ Partial Public Class F0003ミュージックリスト
 
                     For indexR = 0 To lstFolder.Count - 1
                         'FAでない場合はファイル状態区分をクリアする（ vbNullString ）
-                        If lstFolder(indexR).Gファイル状態区分 <> 削除フラグ.論理削除 Then
+                        If lstFolder(indexR).Gファイル状態区分 <> CM_Const.ミュージックリスト.ファイル状態区分.存在なし Then
                             ' A folder is added only if it is not already registered and still
                             ' exists on disk; logically deleted groups are never added.
                             If (From qq In lstミュージックフォルダ Select qq.フォルダパス).ToList.Contains(lstFolder(indexR).Gフォルダパス) = False Then
@@ -237,7 +237,7 @@ Partial Public Class F0003ミュージックリスト
                 Catch ex As Exception
                     ' Any failure while writing rolls back both the track table and the folder
                     ' table together.
-                    CM_Log.WriteFormat(glLogLevel_Error, , , "[" & Err.Number & "]" & ex.Message & ex.StackTrace, , )
+                    CM_Log.WriteFormat(CM_Log.Level.Err, , , "[" & Err.Number & "]" & ex.Message & ex.StackTrace, , )
                     MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)
 
                     'ロールバックする
@@ -254,7 +254,7 @@ Partial Public Class F0003ミュージックリスト
             End If
 
         Catch ex As Exception
-            CM_Log.WriteFormat(glLogLevel_Error, , , "[" & Err.Number & "]" & ex.Message & ex.StackTrace, , )
+            CM_Log.WriteFormat(CM_Log.Level.Err, , , "[" & Err.Number & "]" & ex.Message & ex.StackTrace, , )
             MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)
             '失敗終了（例外エラー）
             ret("Exception") = False

@@ -16,7 +16,6 @@ Partial Public Class F0003ミュージックリスト
 
 #Region " クラス変数宣言 "
 
-    Public Property MainForm As F0001ミュージックメイン
 
 #End Region
 

@@ -497,16 +497,16 @@ Partial Public Class F0004ミュージックプレイヤー
 
         Select Case True
             Case Me.再生リスト選択行 = -1
-                Me.SetData_ミュージックファイルタグ情報 = False
+                SetData_ミュージックファイルタグ情報 = False
 
             Case IsNothing(Me.再生リスト)
-                Me.SetData_ミュージックファイルタグ情報 = False
+                SetData_ミュージックファイルタグ情報 = False
 
             Case Me.再生リスト.Count = 0
-                Me.SetData_ミュージックファイルタグ情報 = False
+                SetData_ミュージックファイルタグ情報 = False
 
             Case CType(Me.再生リスト.Item(Me.再生リスト選択行), MD_T_ミュージック).ファイル状態区分 = "×"
-                Me.SetData_ミュージックファイルタグ情報 = False
+                SetData_ミュージックファイルタグ情報 = False
 
             Case Else
 
@@ -514,7 +514,7 @@ Partial Public Class F0004ミュージックプレイヤー
                 ' exception reaches the caller.
                 Me.FileTag = (TagLib.File.Create(Me.再生リスト.Item(Me.再生リスト選択行).フォルダファイル名))
 
-                Me.SetData_ミュージックファイルタグ情報 = True
+                SetData_ミュージックファイルタグ情報 = True
 
         End Select
     End Function

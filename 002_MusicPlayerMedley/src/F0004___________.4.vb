@@ -211,15 +211,6 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
     End Function
 
 #Region "【UI用】ウィンドウ処理"
-    ''' <summary>
-    ''' Members start at 1, so an unassigned state is 0. Window_全画面表示 then changes nothing, and
-    ''' ShowMove_全画面表示時プレイヤーコントロール treats it as the normal layout.
-    ''' </summary>
-    Enum ウィンドウ状態値
-        通常表示 = 1
-        全画面表示 = 2
-    End Enum
-
     ''' <summary>右クリック【編集選択】ウィンドウ状態</summary>
     Public Property ウィンドウ状態 As ウィンドウ状態値
         Get

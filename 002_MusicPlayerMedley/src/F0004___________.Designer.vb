@@ -52,14 +52,13 @@ Partial Class F0004ミュージックプレイヤー
     Friend WithEvents tsmiアートワークより自動色 As ToolStripMenuItem
 
     Public Const Title As String = "ミュージックプレイヤー"
-    Public Const C_シークバー標準初期値_MaxValue As Integer = 10000
     Public _連続再生選択状態 As F0004ミュージックプレイヤー.連続再生選択
     Private _FormContextMenuStrip速度設定 As UserControl.UC_FormContextMenuStrip
     Private _FormContextMenuStripContents速度設定 As UC_FormContextMenuStripContents
     Private アートメドレー対象曲リスト As List(Of Repository.ET_アートメドレー設定)
     Private アートメドレー対象曲アート As Repository.ET_アートメドレー設定
     Private _IsPause As Boolean
-    Private _dic処理結果_遅延再生_実施チェック As Dictionary(Of String, Object)
+    Private _dic処理結果_遅延再生_実施チェック As New Dictionary(Of String, Object)
     Private _ウィンドウ状態 As F0004ミュージックプレイヤー.ウィンドウ状態値
     Private _全画面表示ウィンドウ元Location As Point
     Private _全画面表示ウィンドウ元Size As Size

@@ -16,11 +16,11 @@ Partial Public Class F0004ミュージックプレイヤー
     Public Property Timer As DispatcherTimer
     Public Property Timer_シークバー用 As DispatcherTimer
     Public Property Timer_アートワーク表示用 As DispatcherTimer
-    Public Property タイマー間隔ミリ秒 As Integer
+    Public Property タイマー間隔ミリ秒 As Integer = 100
 
     Public Property アクティブリスト As String
 
-    Public Property Player As List(Of UC_MediaPlayer)
+    Public Property Player As New List(Of UC_MediaPlayer)
 
     Public Property PIndex As PlayerInstance
     Public Property PIndexBkGround As PlayerInstance

@@ -5,7 +5,7 @@ Imports SystemCommon
 Imports SystemCommon.CM_Log
 Imports SystemCommon.CM_Utility
 Imports UserControl
-Imports UserControl.UC_FormContextMenuStripContents
+Imports MusicPlayerMedley.UC_FormContextMenuStripContents
 
 Partial Public Class F0005ミュージックメドレー設定
     Inherits UserControl.UC_Form

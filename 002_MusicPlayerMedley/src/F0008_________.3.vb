@@ -11,7 +11,6 @@ Imports Repository
 Partial Public Class F0008アートメドレー設定
     Inherits UserControl.UC_Form
 
-    Public Property MainForm As F0001ミュージックメイン
 
 
 

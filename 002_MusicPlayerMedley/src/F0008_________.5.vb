@@ -9,8 +9,6 @@ Imports System.Data.SqlClient
 Partial Public Class F0008アートメドレー設定
     Inherits UserControl.UC_Form
 
-    Public Property MainForm As F0001ミュージックメイン
-    Public Property グリッド選択行キー As Dictionary(Of String, String)
 
 #Region "表示名称の設定"
 #End Region

@@ -76,6 +76,6 @@ Partial Public Class F0008アートメドレー設定
     ''' データグリッドビューの選択行を記録する(グリッドキー:行インデックス)
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property グリッド選択行キー As Dictionary(Of String, String)
+    Public Property グリッド選択行キー As New Dictionary(Of String, String)
 
 End Class

@@ -49,14 +49,14 @@ Partial Public Class F0008アートメドレー設定
     Public lstArtMedleyAll As SortableBindingList(Of ET_アートメドレー設定)   'グリッドに既存のデータを反映するリスト
     Public lstArtMedleySel As SortableBindingList(Of ET_アートメドレー設定)   'グリッドに選択したデータから追加するリスト
 
-    Public DgvSettingMusicMedley As UserControl.UC_DataGridViewPopUp                                        'チェックボックス選択Form
-    Public Dgvアートワーク選択リスト As UserControl.UC_DataGridViewPopUp                                    'アートワークの選択Form
+    Public DgvSettingMusicMedley As New UserControl.UC_DataGridViewPopUp                                        'チェックボックス選択Form
+    Public Dgvアートワーク選択リスト As New UserControl.UC_DataGridViewPopUp                                    'アートワークの選択Form
     Public FormContextMenuStripチェックボックス設定 As UserControl.UC_FormContextMenuStrip
     Public FormContextMenuStripContentsチェックボックス設定 As UC_FormContextMenuStripContents
 
-    Public UC_ToolTip1 As List(Of UserControl.UC_ToolTip)
+    Public UC_ToolTip1 As New List(Of UserControl.UC_ToolTip)
 
-    Private strToolTip1 As System.Text.StringBuilder
+    Private strToolTip1 As New System.Text.StringBuilder
 
     '******************************************************************************************************
     '  値の保持
@@ -75,13 +75,13 @@ Partial Public Class F0008アートメドレー設定
     Private dblDgvCellWidth_縮小率 As Double
     Private bitmapアートワーク As Bitmap
 
-    Public lblDgvSettingMusicMedley_CtrlRowTop1 As UserControl.UC_Label
-    Public btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル As UserControl.UC_Button
-    Public btnDgvSettingMusicMedley_CtrlRowTop1_設定 As UserControl.UC_Button
+    Public lblDgvSettingMusicMedley_CtrlRowTop1 As New UserControl.UC_Label
+    Public btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル As New UserControl.UC_Button
+    Public btnDgvSettingMusicMedley_CtrlRowTop1_設定 As New UserControl.UC_Button
     Public lstDataGridViewSetColClone As SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)
 
-    Public imgDgvアートワーク選択リスト_CtrlRowTop1_Close As UserControl.UC_PictureBox
-    Public lblDgvアートワーク選択リスト_CtrlRowTop1 As UserControl.UC_Label
+    Public imgDgvアートワーク選択リスト_CtrlRowTop1_Close As New UserControl.UC_PictureBox
+    Public lblDgvアートワーク選択リスト_CtrlRowTop1 As New UserControl.UC_Label
     Public Dgvアートワーク選択リスト_選択元RowIndex As Integer
 
     Private intDrag元RowIndex As Integer
