@@ -507,4 +507,105 @@ Partial Public Class F0003ミュージックリスト
 
 #End Region
 
+#Region "イベント(選択行・削除・プレイリスト追加)"
+
+    ''' <summary>
+    ''' The Delete key removes the selected rows, as the menu item does.
+    ''' </summary>
+    Private Sub dgvMusicList_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvMusicList.KeyDown
+        If e.KeyCode = Keys.Delete Then e.Handled = True : RowDelete_ミュージックリスト選択行削除()
+    End Sub
+
+    ''' <summary>
+    ''' When a selection by keys or mouse ends, the medley settings and artwork panes follow it.
+    ''' </summary>
+    Private Sub dgvMusicList_KeyUp_MouseUp(sender As Object, e As EventArgs) Handles dgvMusicList.KeyUp, dgvMusicList.MouseUp
+        SetData_ミュージックメドレー設定リスト()
+        SetData_アートワークリスト()
+    End Sub
+
+    Private Sub tsmiミュージックリスト削除_Click(sender As Object, e As EventArgs) Handles tsmiミュージックリスト削除.Click
+        RowDelete_ミュージックリスト選択行削除()
+    End Sub
+
+    ''' <summary>
+    ''' After an OK/Cancel prompt, removes the selected rows from the shown list and from
+    ''' lstMusicListAll (matched by file and its duplicate number). The files stay on disk; the table
+    ''' changes when the list is saved.
+    ''' </summary>
+    Public Sub RowDelete_ミュージックリスト選択行削除()
+        If dgvMusicList.SelectedRows.Count = 0 OrElse MsgBox("ミュージックリストから選択された曲を行削除します。" & vbCrLf & "※お手持ちの実際のファイルは削除されません。", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, "ミュージックリストより選択された曲を行削除") = MsgBoxResult.Cancel Then Exit Sub
+        Dim lst As SortableBindingList(Of ET_ミュージックリスト) = dgvMusicList.DataSource
+        Dim lst削除 = dgvMusicList.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) lst(r.Index)).ToList
+        Dim lst削除キー = lst削除.Select(Function(s) s.フォルダファイル名 & "|" & s.ファイル重複枝番).ToList
+        lst削除.ForEach(Sub(s) lst.Remove(s))
+        lstMusicListAll = New SortableBindingList(Of ET_ミュージックリスト)(lstMusicListAll.Where(Function(w) Not lst削除キー.Contains(w.フォルダファイル名 & "|" & w.ファイル重複枝番)).ToList)
+        dgvMusicList.DataSource = lst
+        SetData_ミュージックリスト_並替え時編集()
+    End Sub
+
+    ''' <summary>
+    ''' The medley settings pane shows the segments of the songs selected here, while it is visible.
+    ''' </summary>
+    Public Sub SetData_ミュージックメドレー設定リスト()
+        If MainForm.frmDockミュージックメドレー設定.Visible Then MainForm.frmDockミュージックメドレー設定.SetData_メドレー設定リスト_From_MusicList(dgvMusicList.DataSource, dgvMusicList.SelectedRows)
+    End Sub
+
+    ''' <summary>
+    ''' The artwork pane shows the artwork of the songs selected here, while it is visible.
+    ''' </summary>
+    Public Sub SetData_アートワークリスト()
+        If MainForm.frmDockアートワーク.Visible Then MainForm.frmDockアートワーク.SetData_アートワークリスト_From_MusicList(dgvMusicList.DataSource, dgvMusicList.SelectedRows)
+    End Sub
+
+    ''' <summary>
+    ''' Appends copies of the selected rows, in list order, to the playlist named in the playlist pane,
+    ''' numbering each as a row dropped there, and saves that playlist. Nothing is added while the
+    ''' name is not a registered playlist, as with a drop.
+    ''' </summary>
+    Public Sub RowAdd_プレイリストへ追加()
+        Dim frm As F0006プレイリスト = MainForm.frmDockプレイリスト
+        Dim strプレイリスト名 As String = frm.txtプレイリスト名.Text.Trim
+        If dgvMusicList.SelectedRows.Count = 0 OrElse frm.検証処理_プレイリスト名存在チェック(strプレイリスト名) = 0 Then Exit Sub
+        Dim lstMusicList As SortableBindingList(Of ET_ミュージックリスト) = dgvMusicList.DataSource
+        Dim lstPlayList As SortableBindingList(Of ET_ミュージックリスト) = frm.dgvPlayList.DataSource
+        For Each m In CM_Utility.DeepCopy_Entity(dgvMusicList.SelectedRows.Cast(Of DataGridViewRow).OrderBy(Function(o) o.Index).Select(Function(r) lstMusicList(r.Index)).ToList)
+            lstPlayList.Add(m)
+            frm.SetData_プレイリスト_曲追加後編集(lstPlayList.Count - 1)
+            frm.SetData_プレイリスト_並替え時編集()
+        Next
+        frm.UpDate_プレイリスト(frm.GetData_プレイリストID_From_PlayListAll(strプレイリスト名))
+    End Sub
+
+    Public Sub SetData_ファイル状態表示()
+        SetData_ファイル状態表示(dgvMusicList, MainForm.frmDockミュージックプレイヤー)
+    End Sub
+
+    ''' <summary>
+    ''' Marks the rows of a song list the player is on: "P1" and the 再生 icon for the playing song,
+    ''' "P2" and 再生2 for the background player's song (the previous medley song). A row matches on
+    ''' リストID, リスト曲ID, file and duplicate number, so only the list being played is marked. Old play
+    ''' marks are cleared; "×" and "UP" stay. The playlist pane marks its grid the same way.
+    ''' </summary>
+    Public Shared Sub SetData_ファイル状態表示(dgv As UserControl.UC_DataGridView, frmPlayer As F0004ミュージックプレイヤー)
+        Dim lst = TryCast(dgv.DataSource, SortableBindingList(Of ET_ミュージックリスト))
+        If IsNothing(lst) OrElse IsNothing(frmPlayer.Player) Then Return
+        For Each m In lst
+            If m.ファイル状態区分 = "P1" OrElse m.ファイル状態区分 = "P2" Then m.ファイル状態区分 = "" : m.ファイル状態表示 = CM_Const.NullContent.NullImage
+            If m.ファイル状態区分 = "×" Then Continue For
+            For Each p In {frmPlayer.PIndexBkGround, frmPlayer.PIndex}
+                If p >= frmPlayer.Player.Count OrElse IsNothing(frmPlayer.Player(p)) OrElse IsNothing(frmPlayer.Player(p).Source) Then Continue For
+                Dim k = frmPlayer.Player(p).再生曲キー
+                If IsNothing(k) OrElse k.Count = 0 Then Continue For
+                If CDbl(k("リストID")) = m.リストID AndAlso CDbl(k("リスト曲ID")) = m.リスト曲ID AndAlso k("フォルダファイル名") = m.フォルダファイル名 AndAlso CDbl(k("ファイル重複枝番")) = m.ファイル重複枝番 Then
+                    m.ファイル状態区分 = If(p = frmPlayer.PIndex, "P1", "P2")
+                    m.ファイル状態表示 = If(p = frmPlayer.PIndex, My.Resources.再生, My.Resources.再生2)
+                End If
+            Next
+        Next
+        dgv.Refresh()
+    End Sub
+
+#End Region
+
 End Class
