@@ -8,6 +8,54 @@ Imports UserControl
 Partial Public Class F0006プレイリスト
     Inherits UC_Form
 
+    Public Sub New(frm As WeifenLuo.WinFormsUI.Docking.IDockContent)
+        InitializeComponent()
+        Me.MainForm = CType(frm, F0001ミュージックメイン)
+        Me.Text = Title
+    End Sub
+
+    ''' <summary>
+    ''' Opens the pane's connection and wires the repositories to it, then the name pop-up, the grid,
+    ''' its data, the row-move pop-up and the column-layout pop-up, as the other panes do.
+    ''' </summary>
+    Private Sub F0006プレイリスト_Load(sender As Object, e As EventArgs) Handles Me.Load
+        DA_SQLServer.パラメータ_接続文字列 = Nothing
+        DA_SQLServer.DBConnectionOpen()
+        T_プレイリスト.DA_SQLServer = DA_SQLServer
+        M_グリッド列設定.DA_SQLServer = DA_SQLServer
+        T_AutoComplete.DA_SQLServer = DA_SQLServer
+
+        AutoCompleteプレイリスト名.対象コントロール = txtプレイリスト名
+        AutoCompleteプレイリスト名.内容リネーム可否 = True
+        SetData_AutoComplete()
+        SetGrid_プレイリスト()
+        SetData_プレイリスト_データベース()
+        Init_FormContextMenuStrip_行移動設定()
+        SetGrid_DgvSettingPlayList()
+        SetData_DgvSettingPlayList()
+    End Sub
+
+    ''' <summary>
+    ''' The pop-up of tsmi行移動: its button or Enter moves the selected rows before the row number
+    ''' entered.
+    ''' </summary>
+    Private Sub Init_FormContextMenuStrip_行移動設定()
+        FormContextMenuStrip行移動設定 = New UC_FormContextMenuStrip With {.呼出元コントロール = dgvPlayList}
+        FormContextMenuStripContents行移動設定 = New UC_FormContextMenuStripContents(FormContextMenuStrip行移動設定)
+        FormContextMenuStripContents行移動設定.AddControls_行移動設定(dgvPlayList.Rows.Count, dgvPlayList.Rows.Count)
+        AddHandler FormContextMenuStrip行移動設定.ControlsClick, Sub(c As Control, s As Object, e As EventArgs) If c.Name = FormContextMenuStripContents行移動設定.btn行移動設定.Name Then FormContextMenuStrip行移動設定_行移動()
+        AddHandler FormContextMenuStrip行移動設定.ControlsKeyDown, Sub(c As Control, s As Object, e As KeyEventArgs) If c.Name = FormContextMenuStripContents行移動設定.txt行移動設定.Name AndAlso e.KeyCode = Keys.Enter Then FormContextMenuStrip行移動設定_行移動()
+    End Sub
+
+    Private Sub FormContextMenuStrip行移動設定_行移動()
+        選択行移動(CInt(FormContextMenuStripContents行移動設定.txt行移動設定.Value), False)
+        FormContextMenuStrip行移動設定.Visible = False
+    End Sub
+
+    Public Sub SetData_ファイル状態表示()
+        F0003ミュージックリスト.SetData_ファイル状態表示(dgvPlayList, MainForm.frmDockミュージックプレイヤー)
+    End Sub
+
     ''' <summary>
     ''' Passing False, the default, clears every tooltip set here. Passing True rebuilds them, so
     ''' this can be called repeatedly to switch tooltips on and off.

@@ -161,7 +161,7 @@ Partial Public Class F0006プレイリスト
         strBuf = Me.lstPlayListAll.Where(Function(s) s.リスト名 = strプレイリスト名).Select(Function(s) s.リストID).FirstOrDefault()
         Return strBuf
     End Function
-    Private Sub AutoCompleteプレイリスト名_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub AutoCompleteプレイリスト名_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles AutoCompleteプレイリスト名.CellValueChanged
         Rename_プレイリスト名()
     End Sub
     Public Function Rename_プレイリスト名() As Boolean
@@ -206,10 +206,10 @@ Partial Public Class F0006プレイリスト
             Return False
         End Try
     End Function
-    Private Sub AutoCompleteプレイリスト名_DragDropAfter(sender As Object, e As DragEventArgs)
+    Private Sub AutoCompleteプレイリスト名_DragDropAfter(sender As Object, e As DragEventArgs) Handles AutoCompleteプレイリスト名.DragDropAfter
         Me.txtプレイリスト名.Text = Me.AutoCompleteプレイリスト名.lstAutoComplete(Me.AutoCompleteプレイリスト名.DataGridView.Drop先RowIndex).内容
     End Sub
-    Private Sub AutoCompleteプレイリスト名_RowDeleteAfter(ByVal int削除リストID As Integer)
+    Private Sub AutoCompleteプレイリスト名_RowDeleteAfter(ByVal int削除リストID As Integer) Handles AutoCompleteプレイリスト名.RowDeleteAfter
         '-------------------------
         'プレイリストから削除
         '-------------------------
@@ -283,6 +283,17 @@ Partial Public Class F0006プレイリスト
             SystemCommon.CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
             tran.Rollback()
         End Try
+        Return True
+    End Function
+    ''' <summary>
+    ''' Rewrites the playlist names (T_AutoComplete rows of プレイリスト.txtプレイリスト名) from the name
+    ''' pop-up's list, inside the caller's transaction. False when the delete fails.
+    ''' </summary>
+    Public Function UpDate_プレイリスト名_T_AutoComplete(tran As System.Data.IDbTransaction) As Boolean
+        Dim dctKey As New Dictionary(Of String, String) From {{"コントロールID", "プレイリスト.txtプレイリスト名"}}
+        If T_AutoComplete.Delete_T_AutoComplete(dctKey, tran) < 0 Then Return False
+        Dim lst As New List(Of UserControl.MD_T_AutoComplete)(Me.AutoCompleteプレイリスト名.lstAutoComplete.Where(Function(w) w.コントロールID = dctKey("コントロールID")))
+        If lst.Count > 0 Then T_AutoComplete.Insert_BulkCopy_T_AutoComplete(lst, tran)
         Return True
     End Function
     Public Function UpDate_プレイリスト(ByVal Optional str更新リストID As String = Nothing) As Boolean

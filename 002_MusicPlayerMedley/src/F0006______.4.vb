@@ -436,7 +436,7 @@ Partial Public Class F0006プレイリスト
             Clipboard.SetText(dgvPlayList.GetCell(dgvPlayList.CurrentCell.RowIndex, "タイトル").Value)
         End If
     End Sub
-    Private Sub tsmi次に再生_Click(sender As Object, e As EventArgs)
+    Private Sub tsmi次に再生_Click(sender As Object, e As EventArgs) Handles tsmi次に再生.Click
         '再生/一時停止ボタン押下時の状態に応じた行指示イベント処理
         Dim intPType As Integer = SetData_再生中の曲を選択(True)
 
@@ -447,7 +447,7 @@ Partial Public Class F0006プレイリスト
             Case intPType > 0 : 選択行移動(intPType + 1, True)
         End Select
     End Sub
-    Private Sub tsmi再生_Click(sender As Object, e As EventArgs)
+    Private Sub tsmi再生_Click(sender As Object, e As EventArgs) Handles tsmi再生.Click
         '「再生」ボタン押下時のイベント処理
         Play_再生()
     End Sub

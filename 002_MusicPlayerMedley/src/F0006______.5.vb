@@ -155,7 +155,7 @@ Partial Public Class F0006プレイリスト
         Return intRowIndex
     End Function
 
-    Sub tsmiヘッダソート_CheckedChanged(sender As Object, e As EventArgs)
+    Sub tsmiヘッダソート_CheckedChanged(sender As Object, e As EventArgs) Handles tsmiヘッダソート.CheckedChanged
         Select Case tsmiヘッダソート.Checked
             Case False : tsmiヘッダソート.Text = "ヘッダソート（OFF）"
             Case True : tsmiヘッダソート.Text = "ヘッダソート（ON）"
@@ -168,7 +168,7 @@ Partial Public Class F0006プレイリスト
         dgvPlayList.ResumeLayout()
     End Sub
 
-    Private Sub tsmi行Noコピー_Click(sender As Object, e As EventArgs)
+    Private Sub tsmi行Noコピー_Click(sender As Object, e As EventArgs) Handles tsmi行Noコピー.Click
         If Not IsNothing(dgvPlayList.CurrentCell) AndAlso dgvPlayList.CurrentCell.RowIndex > -1 AndAlso dgvPlayList.CurrentCell.RowIndex <= dgvPlayList.RowCount - 1 Then
             ' Copies the 並び順 value of the current row, not its grid index.
             Clipboard.SetText(CType(dgvPlayList.GetCell(dgvPlayList.CurrentCell.RowIndex, "並び順").Value, String))
@@ -207,7 +207,7 @@ Partial Public Class F0006プレイリスト
 
     End Sub
 
-    Private Sub tsmi行移動_Click(sender As Object, e As EventArgs)
+    Private Sub tsmi行移動_Click(sender As Object, e As EventArgs) Handles tsmi行移動.Click
 
         If IsNothing(dgvPlayList.CurrentCell) Then Exit Sub
 
@@ -222,7 +222,7 @@ Partial Public Class F0006プレイリスト
         FormContextMenuStrip行移動設定.Show(MousePoint)
     End Sub
 
-    Private Sub tsmiランダム化_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiランダム化_Click(sender As Object, e As EventArgs) Handles tsmiランダム化.Click
         ' The button is checked before the random values are regenerated.
         MainForm.frmDockミュージックプレイヤー.btnランダム.Checked = True
         MainForm.frmDockミュージックプレイヤー.SetData_ランダム値(True)

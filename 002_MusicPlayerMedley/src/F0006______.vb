@@ -58,13 +58,13 @@ Partial Public Class F0006プレイリスト
     ''' </summary>
     Public Const Title As String = "プレイリスト"
 #Region "DA"
-    Private DA_SQLServer As DA_SQLServer
+    Private DA_SQLServer As New DA_SQLServer
 #End Region
 
 #Region "RP"
-    Private T_プレイリスト As RP_T_プレイリスト
-    Private M_グリッド列設定 As RP_M_グリッド列設定
-    Private T_AutoComplete As RP_T_AutoComplete
+    Private T_プレイリスト As New RP_T_プレイリスト
+    Private M_グリッド列設定 As New RP_M_グリッド列設定
+    Private T_AutoComplete As New RP_T_AutoComplete
 #End Region
 
 #Region "変数"
@@ -74,12 +74,12 @@ Partial Public Class F0006プレイリスト
     ''' </summary>
     Public lstPlayListAll As SortableBindingList(Of ET_ミュージックリスト)
     Public lstPlayListSel As SortableBindingList(Of ET_ミュージックリスト)
-    Private _MainForm As F0001ミュージックメイン
+    Public Property MainForm As F0001ミュージックメイン
 
     'グリッド選択行キー
-    Private _グリッド選択行キー As Dictionary(Of String, String)
+    Public Property グリッド選択行キー As New Dictionary(Of String, String)
 
-    Private _AutoCompleteプレイリスト名 As UC_AutoComplete
+    Public WithEvents AutoCompleteプレイリスト名 As New UC_AutoComplete
 #End Region
 
 #Region "メンバー宣言(コンテキストメニューテスト)"
@@ -87,7 +87,7 @@ Partial Public Class F0006プレイリスト
     ''' These fields are Public and declared without WithEvents. Their events can only be wired with
     ''' AddHandler, not with Handles clauses.
     ''' </summary>
-    Public DgvSettingPlayList As UC_DataGridViewPopUp
+    Public DgvSettingPlayList As New UC_DataGridViewPopUp
 
     ''' <summary>
     ''' Each strip is paired with the Contents field that shares its suffix, one pair for 行移動設定 and
@@ -99,14 +99,11 @@ Partial Public Class F0006プレイリスト
     Public FormContextMenuStrip再生数設定 As UC_FormContextMenuStrip
     Public FormContextMenuStripContents再生数設定 As UC_FormContextMenuStripContents
 
-    ''' <summary>
-    ''' This builder starts as Nothing until it is created.
-    ''' </summary>
-    Private strToolTip1 As System.Text.StringBuilder
+    Private strToolTip1 As New System.Text.StringBuilder
 
-    Public lblDgvSettingPlayList_CtrlRowTop1 As UC_Label
-    Public btnDgvSettingPlayList_CtrlRowTop1_キャンセル As UC_Button
-    Public btnDgvSettingPlayList_CtrlRowTop1_設定 As UC_Button
+    Public lblDgvSettingPlayList_CtrlRowTop1 As New UC_Label
+    Public btnDgvSettingPlayList_CtrlRowTop1_キャンセル As New UC_Button
+    Public btnDgvSettingPlayList_CtrlRowTop1_設定 As New UC_Button
 
     ''' <summary>
     ''' This list starts as Nothing until it is assigned.
