@@ -16,6 +16,18 @@ Public Class ET_DirectoryInfo
     Public Property 更新日時 As String
     ''' <summary>作成日時</summary>
     Public Property 作成日時 As String
+    ''' <summary>FolderPath（＝フォルダファイル名）</summary>
+    Public ReadOnly Property FolderPath As String
+        Get
+            Return フォルダファイル名
+        End Get
+    End Property
+    ''' <summary>IsEnabled：ファイルが今も存在する</summary>
+    Public ReadOnly Property IsEnabled As Boolean
+        Get
+            Return IO.File.Exists(フォルダファイル名)
+        End Get
+    End Property
     ''' <summary>
     ''' データクラス明示的初期化
     ''' </summary>

@@ -72,6 +72,21 @@ Public Class ET_ミュージックリスト
     End Property
     ''' <summary>ドラッグアンドドロップ</summary>
     Public Property ドラッグアンドドロップ As Image
+    ''' <summary>
+    ''' 再生数（別名）。引数付きのため、テーブル型の列・グリッドの列にはならない。
+    ''' </summary>
+    Public Property __再生数__(Optional ByVal 未使用 As Integer = 0) As Integer
+        Get
+            Return 再生数
+        End Get
+        Set(value As Integer)
+            再生数 = value
+        End Set
+    End Property
+    ''' <summary>フルパス（＝フォルダファイル名。関数なので列にはならない）</summary>
+    Public Function FullPath() As String
+        Return フォルダファイル名
+    End Function
 
     ''' <summary>
     ''' データクラス明示的初期化
@@ -92,7 +107,7 @@ Public Class ET_ミュージックリスト
     ''' <param name="lstDataFrom">DeepCopy元</param>
     ''' <returns>DeepCopy済みデータ</returns>
     ''' <remarks>DeepCopy元がNULLの場合、Deep Copyは行わず空のデータを返す</remarks>
-    Public Shared Function DeepCopy_ListData(lstDataFrom As IList(Of ET_ミュージックリスト)) As SortableBindingList(Of ET_ミュージックリスト)
+    Public Shared Function DeepCopy_ListData(Of T As ET_ミュージックリスト)(lstDataFrom As IList(Of T)) As SortableBindingList(Of ET_ミュージックリスト)
 
         ' A new list is always returned, so callers get an empty list rather than Nothing when the
         ' source is Nothing or empty.

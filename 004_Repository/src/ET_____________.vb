@@ -71,6 +71,13 @@ Public Class ET_ミュージックメドレー設定
     Public Property メドレー追加 As String = "追加"
     ''' <summary>編集中</summary>
     Public Property 編集中 As Boolean = False
+    ''' <summary>
+    ''' 端数時間曲：曲の一部だけの区間（開始が 00:00:00 でない、または終了が曲全長時間でない）。
+    ''' 関数なので、テーブル型の列にはならない。
+    ''' </summary>
+    Public Function 端数時間曲() As Boolean
+        Return メドレー開始時間 <> "00:00:00" OrElse メドレー終了時間 <> 曲全長時間
+    End Function
 
     ''' <summary>
     ''' データクラス明示的初期化

@@ -10,6 +10,8 @@ Public Class RP_T_ミュージックフォルダ
     ''' </summary>
     Public Enum 追加条件
         フォルダ状態区分_存在ありのみ = 0
+        有効 = フォルダ状態区分_存在ありのみ
+        NoCondition = -1
     End Enum
 
     ''' <summary>
@@ -37,7 +39,7 @@ Public Class RP_T_ミュージックフォルダ
         ' returned.
         Select Case 追加条件
             Case RP_T_ミュージックフォルダ.追加条件.フォルダ状態区分_存在ありのみ
-                sql.Append("AND フォルダ状態区分 = " & DBConvStr(コメント.フォルダ状態区分.存在あり))
+                sql.Append("AND フォルダ状態区分 = " & DBConvStr(SystemCommon.CM_Const.ミュージックフォルダ.フォルダ状態区分.存在あり))
                 ' Append adds no line break, so one is added here before ORDER BY.
                 sql.Append(vbCrLf)
         End Select
