@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' Minute or Second is edited by keys, typed digits, the wheel or the spin buttons with
 ''' auto-repeat.
 ''' </summary>
-<DefaultEvent(NameOf(ValueChanged))>
+<DefaultEvent("ValueChanged")>
 Public Class UC_TimeUpDown
     Inherits Control
 

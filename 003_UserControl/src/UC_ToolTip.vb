@@ -17,6 +17,12 @@ Public Class UC_ToolTip
         Right
         Top
         Bottom
+        ' Names the callers use: an image beside a title sits left of it, one under a text sits below.
+        TopLeft = Left
+        左上 = Left
+        左端 = Left
+        BottomCenter = Bottom
+        BottomRight = Bottom
     End Enum
 
     Public Timer As System.Windows.Threading.DispatcherTimer = Nothing
