@@ -121,7 +121,8 @@ Public Class UC_DataGridView
 
     ''' <summary>Size of all visible rows and columns with the visible headers.</summary>
     Public Function SizeSum_DisplayRowsColumns() As Size
-        Dim w As Integer = Me.Columns.GetColumnsWidth(DataGridViewElementStates.Visible)
+        ' Summed by hand: Mono's Columns.GetColumnsWidth(Visible) gives 0.
+        Dim w As Integer = Me.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width)
         Dim h As Integer = Me.Rows.GetRowsHeight(DataGridViewElementStates.Visible)
         If Me.RowHeadersVisible Then w += Me.RowHeadersWidth
         If Me.ColumnHeadersVisible Then h += Me.ColumnHeadersHeight
