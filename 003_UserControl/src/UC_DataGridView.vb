@@ -396,7 +396,7 @@ Public Class UC_DataGridView
 
     ''' <summary>Selects the first row, from the current row on (wrapping round), whose current-column
     ''' text starts with the word. A single character starts at the next row, so repeating it steps on.</summary>
-    Public Function Search_キー入力検索(word As String) As Boolean
+    Private Function Search_キー入力検索(word As String) As Boolean
         If Me.CurrentCell Is Nothing OrElse Me.Rows.Count = 0 Then Return False
         Dim col = Me.CurrentCell.ColumnIndex
         Dim start = Me.CurrentCell.RowIndex + If(word.Length = 1, 1, 0)

@@ -24,6 +24,12 @@ Public Class UserControlTests
             p = PointToScreen(p)
             OnDragDrop(New DragEventArgs(data, 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
         End Sub
+        Public Sub Type(c As Char)
+            OnKeyPress(New KeyPressEventArgs(c))
+        End Sub
+        Public Function Key(k As Keys) As Boolean
+            Return ProcessDataGridViewKey(New KeyEventArgs(k))
+        End Function
         Public ReadOnly Property Names As String
             Get
                 Return String.Join(",", DirectCast(DataSource, IList(Of Song)).Select(Function(s) s.Name))
@@ -131,6 +137,34 @@ Public Class UserControlTests
             Assert.Equal("b", g.GetCell(1, "Name").Value)
             g.GetCell(0, "Name").Value = "A"
             Assert.Equal("A,b", g.Names)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Keys_TypeAheadSearchAndRowWrap()
+        Using frm As New Form With {.Width = 300, .Height = 400}
+            Dim g = NewGrid(frm, "apple", "banana", "blueberry", "cherry")
+            frm.Show()
+            g.U_Search_キー入力検索使用 = True
+            g.CurrentCell = g.Rows(0).Cells(0)
+            g.Type("b"c)
+            Assert.Equal(1, g.CurrentRow.Index)
+            g.Type("L"c)                                   ' "bl", case ignored
+            Assert.Equal(2, g.CurrentRow.Index)
+            g.U_Search_キー入力検索使用 = False
+            g.TimerSearch_キー入力検索.Stop()
+            g.Type("c"c)
+            Assert.Equal(2, g.CurrentRow.Index)
+
+            g.行選択_最終行To先頭行 = True
+            g.CurrentCell = g.Rows(3).Cells(0)
+            Assert.True(g.Key(Keys.Down))
+            Assert.Equal(0, g.CurrentRow.Index)
+            g.Key(Keys.Up)                                 ' 先頭行To最終行 is off: stays on the first row
+            Assert.Equal(0, g.CurrentRow.Index)
+            g.行選択_先頭行To最終行 = True
+            g.Key(Keys.Up)
+            Assert.Equal(3, g.CurrentRow.Index)
         End Using
     End Sub
 
