@@ -40,6 +40,9 @@ Public Class F0001ミュージックメイン
     ReadOnly M_オプション As New RP_M_オプション
     ReadOnly M_グリッド列設定 As New RP_M_グリッド列設定
 
+    ''' <summary>起動時の読込（全ドッキングウィンドウの作成・表示）が終わったら True</summary>
+    Private bln起動完了 As Boolean = False
+
     ''' <summary>アートワークのエクスポートファイル名（他のファイル名は CM_Const.PATH.CSVDATA）</summary>
     Private Const C_アートワーク_ファイル名 As String = "T_アートワーク.csv"
 
@@ -99,16 +102,19 @@ Public Class F0001ミュージックメイン
 
         Me.SetData_ステータスバー()
 
+        Me.bln起動完了 = True
     End Sub
 
     ''' <summary>
-    ''' 終了時：メインウィンドウだけが保存できる内容を保存する
+    ''' 終了時：メインウィンドウだけが保存できる内容を保存する。
+    ''' 各保存は画面のリストでテーブルを置き換えるため、起動時の読込が終わっていない時は保存しない
     ''' </summary>
     Private Sub F0001ミュージックメイン_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If Not IsNothing(Me.frmDockミュージックリスト) Then Me.frmDockミュージックリスト.UpDate_ミュージックリスト()
-        If Not IsNothing(Me.frmDockプレイリスト) Then Me.frmDockプレイリスト.UpDate_プレイリスト()
-        If Not IsNothing(Me.frmDockミュージックメドレー設定) Then Me.frmDockミュージックメドレー設定.UpDate_メドレー設定()
-        If Not IsNothing(Me.frmDockアートメドレー設定) Then Me.frmDockアートメドレー設定.UpDate_アートメドレー設定()
+        If Not Me.bln起動完了 Then Exit Sub
+        Me.frmDockミュージックリスト.UpDate_ミュージックリスト()
+        Me.frmDockプレイリスト.UpDate_プレイリスト()
+        Me.frmDockミュージックメドレー設定.UpDate_メドレー設定()
+        Me.frmDockアートメドレー設定.UpDate_アートメドレー設定()
     End Sub
 
 #End Region
