@@ -122,7 +122,7 @@ Public Class F0001ミュージックメイン
 #Region " [ メニュー - 表示 ] "
 
     ''' <summary>
-    ''' ドッキングウィンドウの表示／非表示（チェックは各ウィンドウの VisibleChanged が付ける）
+    ''' ドッキングウィンドウの表示／非表示を切り替える（チェックは各ウィンドウの VisibleChanged が付ける）
     ''' </summary>
     Private Sub SetVisible_ドッキングウィンドウ(frm As DockContent, blnVisible As Boolean)
         If blnVisible Then
@@ -133,22 +133,26 @@ Public Class F0001ミュージックメイン
     End Sub
 
     Private Sub tsmi表示_ミュージックリスト_Click(sender As Object, e As EventArgs) Handles tsmi表示_ミュージックリスト.Click
-        SetVisible_ドッキングウィンドウ(Me.frmDockミュージックリスト, Not Me.tsmi表示_ミュージックリスト.Checked)
+        SetVisible_ドッキングウィンドウ(Me.frmDockミュージックリスト, Me.frmDockミュージックリスト.IsHidden)
     End Sub
 
     Private Sub tsmi表示_ミュージックプレイヤー_Click(sender As Object, e As EventArgs) Handles tsmi表示_ミュージックプレイヤー.Click
-        SetVisible_ドッキングウィンドウ(Me.frmDockミュージックプレイヤー, Not Me.tsmi表示_ミュージックプレイヤー.Checked)
+        SetVisible_ドッキングウィンドウ(Me.frmDockミュージックプレイヤー, Me.frmDockミュージックプレイヤー.IsHidden)
     End Sub
 
     Private Sub tsmi表示_ミュージックメドレー設定_Click(sender As Object, e As EventArgs) Handles tsmi表示_ミュージックメドレー設定.Click
-        SetVisible_ドッキングウィンドウ(Me.frmDockミュージックメドレー設定, Not Me.tsmi表示_ミュージックメドレー設定.Checked)
+        SetVisible_ドッキングウィンドウ(Me.frmDockミュージックメドレー設定, Me.frmDockミュージックメドレー設定.IsHidden)
     End Sub
 
-    ''' <summary>アートワークとアートメドレー設定は一つのメニュー項目を共有する</summary>
+    ''' <summary>
+    ''' アートワークとアートメドレー設定は一つのメニュー項目を共有する：どちらかが非表示なら両方を表示、
+    ''' 両方表示中なら両方を非表示にする（両ウィンドウの VisibleChanged が交互に付けるチェックは最後に合わせる）
+    ''' </summary>
     Private Sub tsmi表示_アートワーク_Click(sender As Object, e As EventArgs) Handles tsmi表示_アートワーク.Click
-        Dim blnVisible As Boolean = Not Me.tsmi表示_アートワーク.Checked
+        Dim blnVisible As Boolean = Me.frmDockアートワーク.IsHidden OrElse Me.frmDockアートメドレー設定.IsHidden
         SetVisible_ドッキングウィンドウ(Me.frmDockアートワーク, blnVisible)
         SetVisible_ドッキングウィンドウ(Me.frmDockアートメドレー設定, blnVisible)
+        Me.tsmi表示_アートワーク.Checked = blnVisible
     End Sub
 
     Private Sub tsmi表示_ステータスバー_CheckedChanged(sender As Object, e As EventArgs) Handles tsmi表示_ステータスバー.CheckedChanged
@@ -278,11 +282,17 @@ Public Class F0001ミュージックメイン
     ''' </summary>
     ''' <param name="blnイベント">False：ボタンの表示だけを合わせ、DropDownItemClicked の処理（リストの表示）は行わない</param>
     Public Sub SetSplitButton_tsSplitBtn検索対象(blnイベント As Boolean)
+        ' フォーカスのあるウィンドウがリストでない時は、選択中のドキュメントタブのリスト
+        Dim dc As IDockContent = Me.DockPanelMusicMain.ActiveContent
+        If dc IsNot Me.frmDockプレイリスト AndAlso dc IsNot Me.frmDockミュージックリスト Then
+            dc = Me.DockPanelMusicMain.ActiveDocument
+        End If
+
         Dim tsmi対象 As ToolStripMenuItem
         Select Case True
-            Case Me.DockPanelMusicMain.ActiveContent Is Me.frmDockプレイリスト
+            Case dc Is Me.frmDockプレイリスト
                 tsmi対象 = Me.tsmi検索対象_プレイリスト
-            Case Me.DockPanelMusicMain.ActiveContent Is Me.frmDockミュージックリスト
+            Case dc Is Me.frmDockミュージックリスト
                 tsmi対象 = Me.tsmi検索対象_ミュージックリスト
             Case Else
                 Exit Sub

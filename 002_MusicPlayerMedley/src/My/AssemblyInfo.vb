@@ -15,3 +15,6 @@
 ' アセンブリのバージョン（メジャー.マイナー.ビルド.リビジョン）
 <Assembly: Global.System.Reflection.AssemblyVersion("1.0.0.0")>
 <Assembly: Global.System.Reflection.AssemblyFileVersion("1.0.0.0")>
+
+' テストプロジェクト（tests/VBTests）から画面のコントロール（Friend）を操作する
+<Assembly: Global.System.Runtime.CompilerServices.InternalsVisibleTo("VBTests")>
