@@ -245,6 +245,8 @@ Partial Public Class F0007アートワーク
     Public Sub Display_Popupアートワーク()
         Dim iRowIndex As Integer
 
+        ' A scroll before the mouse has been over the grid (the designer sizing it) has no row to show.
+        If IsNothing(dgvArtWork.MousePointHitTest) Then Exit Sub
         iRowIndex = dgvArtWork.MousePointHitTest.RowIndex
         ' The list is re-synced with the grid's current data source so that row indexes refer to
         ' the displayed list.

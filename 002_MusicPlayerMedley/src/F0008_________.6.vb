@@ -336,6 +336,8 @@ Partial Public Class F0008アートメドレー設定
     End Sub
 
     Public Sub Display_Popupアートワーク()
+        ' A scroll before the mouse has been over the grid (the designer sizing it) has no row to show.
+        If IsNothing(dgvArtMedley.MousePointHitTest) Then Exit Sub
         Dim rowIndex = dgvArtMedley.MousePointHitTest.RowIndex
         ' When the grid has been bound to a different object, lstArtMedleySel is replaced by the
         ' grid's data source, so the hit-test row index below indexes the list the grid shows.
