@@ -252,6 +252,7 @@ Partial Public Class F0003ミュージックリスト
         dgvMusicList.AllowDragRowsDragDropImageColomn = True    '----おいてきた[DragDropイメージ]カラム-----
         dgvMusicList.AllowDropAnotherGrid_DropedMyRowMode = UserControl.UC_DataGridView.DropAnotherGrid_DropedMyRowMode.TopMove
         dgvMusicList.AllowUserToAddRows = False   '新規行追加不可
+        dgvMusicList.AllowUserToDeleteRows = False   '行削除は確認の後（Delete キー・メニュー）
         dgvMusicList.AllowUserToResizeRows = False '行のサイズ変更不可
         dgvMusicList.RowHeadersVisible = False
         dgvMusicList.SelectionMode = DataGridViewSelectionMode.FullRowSelect

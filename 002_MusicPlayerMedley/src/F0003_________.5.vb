@@ -210,9 +210,9 @@ Partial Public Class F0003ミュージックリスト
         Const RETURN_OK As Boolean = True
         Const RETURN_NG As Boolean = Not RETURN_OK
 
-        ' On an empty grid nothing happens: the order, the title suffix and the shuffle button all
-        ' stay as they are.
-        If Me.dgvMusicList.RowCount <> 0 Then
+        ' On an empty grid, or one not yet bound to the list (the designer's check runs this before
+        ' that), nothing happens: the order, the title suffix and the shuffle button all stay as they are.
+        If Me.dgvMusicList.RowCount <> 0 AndAlso TypeOf Me.dgvMusicList.DataSource Is IList(Of Repository.ET_ミュージックリスト) Then
             ' The rebinding works on a deep copy, so the new binding list does not share entries
             ' with the previous DataSource.
             Dim currentDataSource As IList(Of Repository.ET_ミュージックリスト) = SystemCommon.CM_Utility.DeepCopy_Entity(Of Repository.ET_ミュージックリスト)(Me.dgvMusicList.DataSource)

@@ -134,6 +134,7 @@ Partial Public Class F0006プレイリスト
         dgvPlayList.AllowDropAnotherGrid = True
         dgvPlayList.AllowDragRowsDragDropImageColomn = True
         dgvPlayList.AllowUserToAddRows = False
+        dgvPlayList.AllowUserToDeleteRows = False   '行削除は確認の後（Delete キー・メニュー）
         dgvPlayList.AllowUserToResizeRows = False
         dgvPlayList.RowHeadersVisible = False
 
