@@ -1,0 +1,146 @@
+Imports System.IO
+Imports DataAccess
+Imports MusicPlayerMedley
+Imports Repository
+Imports SystemCommon
+Imports Xunit
+
+' The music list's joined handlers and the names joined in Import_ミュージックリスト's path, through the
+' main window as the program starts it, against the database stand-in (MEDLEY_DB, see tests/run.sh).
+Public Class Program002Tests
+
+    Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "p002_" & Guid.NewGuid.ToString("N"))).FullName & "/"
+
+    ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
+    ReadOnly Grid As DataGridView = C(Of DataGridView)(List, "dgvMusicList")
+
+    Shared Function Import(file As String, mode As CM_Const.ImportMode, result As DialogResult, ParamArray rows As String()) As Dictionary(Of String, Boolean)
+        IO.File.WriteAllLines(Dir & file, {"ファイル名" & vbTab & "フォルダパス" & vbTab & "ファイル状態区分" & vbTab & "並び順標準" & vbTab & "並び順" & vbTab & "再生数"}.Concat(rows))
+        Dim ret As Dictionary(Of String, Boolean) = Nothing
+        Answer(result, Sub() ret = Main.frmDockミュージックリスト.Import_ミュージックリスト(Dir, file, mode))
+        Return ret
+    End Function
+
+    Shared Function LogText() As String
+        Return IO.File.ReadAllText(CM_Log.出力フォルダ名 & CM_Log.出力ファイル名)
+    End Function
+
+    ' Two rows bound to the music list, the first one selected.
+    Sub Bind()
+        List.lstMusicListAll = New SortableBindingList(Of ET_ミュージックリスト)({"a.mp3", "b.mp3"}.Select(Function(n, i) New ET_ミュージックリスト With {.ファイル名 = n, .フォルダパス = Dir.TrimEnd("/"c), .並び順 = i + 1, .並び順標準 = i + 1}).ToList)
+        Grid.DataSource = List.lstMusicListAll
+        Grid.CurrentCell = Grid.Rows(0).Cells("タイトル")
+        Grid.ClearSelection()
+        Grid.Rows(0).Selected = True
+    End Sub
+
+    Function Rows(dgv As DataGridView) As IEnumerable(Of String)
+        Return CType(dgv.DataSource, SortableBindingList(Of ET_ミュージックリスト)).Select(Function(m) m.ファイル名)
+    End Function
+
+    ' IF_ShowDlgMsg(F9001_メッセージ出力.msgID, …) asks first; Cancel stops the import and is kept in glMsgResult.
+    <Fact>
+    Sub Import_CancelAtFirstQuestion()
+        Dim ret = Import("cancel.txt", CM_Const.ImportMode.EditMode, DialogResult.Cancel, "x.mp3" & vbTab & "/x" & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "0")
+        Assert.True(ret("キャンセル"))
+        Assert.Equal(MsgBoxResult.Cancel, CM_Form.glMsgResult)
+    End Sub
+
+    ' Columns split at tabs (glTxtDelimiter_Tab); a row whose 並び順 is no number is skipped and logged at the
+    ' warning level with the class and method (glLogLevel_Warn, the four-part WriteFormat).
+    <Fact>
+    Sub Import_BadNumberRowIsSkippedWithWarning()
+        Dim ret = Import("bad.txt", CM_Const.ImportMode.EditMode, DialogResult.OK, "x.mp3" & vbTab & "/x" & vbTab & "" & vbTab & "1" & vbTab & "X" & vbTab & "0")
+        Assert.False(ret("入力データ０件チェック"))
+        Assert.Contains(CM_Log.Level.Wrn & " [MusicPlayerMedley.F0003ミュージックリスト.Import_ミュージックリスト] [ 取込アベンド ]", LogText())
+    End Sub
+
+    ' Replace mode (EditMode) asks about the list by its title and replaces T_ミュージック; folders are added only
+    ' for rows not marked missing "×" (削除フラグ.論理削除).
+    <Fact>
+    Sub Import_ReplaceAddsFoldersOfPresentRowsOnly()
+        Dim dirA = Directory.CreateDirectory(Dir & "A").FullName, dirB = Directory.CreateDirectory(Dir & "B").FullName
+        Dim ret = Import("replace.txt", CM_Const.ImportMode.EditMode, DialogResult.OK,
+                         "a.mp3" & vbTab & dirA & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "3",
+                         "b.mp3" & vbTab & dirB & vbTab & "×" & vbTab & "2" & vbTab & "2" & vbTab & "0")
+        Assert.Equal("更新結果=True", String.Join(",", ret.Select(Function(k) k.Key & "=" & k.Value)))
+        Assert.Equal({"a.mp3", "b.mp3"}, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック ORDER BY 並び順").Select(Function(m) m.ファイル名))
+        Dim folders = Query(Of MD_T_ミュージックフォルダ)("SELECT * FROM T_ミュージックフォルダ").Select(Function(f) f.フォルダパス).ToList
+        Assert.Contains(dirA, folders)
+        Assert.DoesNotContain(dirB, folders)
+    End Sub
+
+    ' Add mode (AddMode) keeps the current list and puts the file's new rows in front of it.
+    <Fact>
+    Sub Import_AddPutsNewRowsBeforeTheList()
+        Dim keep = List.lstMusicListAll
+        Try
+            Bind()
+            Dim ret = Import("add.txt", CM_Const.ImportMode.AddMode, DialogResult.OK,
+                             "a.mp3" & vbTab & Dir.TrimEnd("/"c) & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "0",
+                             "n.mp3" & vbTab & Dir.TrimEnd("/"c) & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "0")
+            Assert.Equal("更新結果=True", String.Join(",", ret.Select(Function(k) k.Key & "=" & k.Value)))
+            Assert.Equal({"n.mp3", "a.mp3", "b.mp3"}, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Select(Function(m) m.ファイル名))
+        Finally
+            List.lstMusicListAll = keep
+        End Try
+    End Sub
+
+    ' A file that cannot be read ends in the error level with the six-place WriteFormat (glLogLevel_Error).
+    <Fact>
+    Sub Import_UnreadableFileIsLoggedAsError()
+        IO.File.WriteAllText(Dir & "locked.txt", "")
+        Using lock As New FileStream(Dir & "locked.txt", FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Dim ret As Dictionary(Of String, Boolean) = Nothing
+            Answer(DialogResult.OK, Sub() ret = List.Import_ミュージックリスト(Dir, "locked.txt"))
+            Assert.False(ret("Exception"))
+        End Using
+        Assert.Matches("\[ ERROR \] \[\d+\]", LogText())
+    End Sub
+
+    <Fact>
+    Sub DeleteKey_RemovesTheSelectedRowOnlyAfterOk()
+        Bind()
+        Answer(DialogResult.Cancel, Sub() Raise(Grid, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        Assert.Equal({"a.mp3", "b.mp3"}, Rows(Grid))
+        Answer(DialogResult.OK, Sub() Raise(Grid, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        Assert.Equal({"b.mp3"}, List.lstMusicListAll.Select(Function(m) m.ファイル名))
+        Assert.Equal({"b.mp3"}, Rows(Grid))
+    End Sub
+
+    <Fact>
+    Sub MenuDelete_RemovesTheSelectedRow()
+        Bind()
+        Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(List, "tsmiミュージックリスト削除"), "OnClick", EventArgs.Empty))
+        Assert.Equal({"b.mp3"}, Rows(Grid))
+    End Sub
+
+    ' Releasing the mouse (or a key) on the grid hands the selection to the medley settings pane.
+    <Fact>
+    Sub MouseUp_MedleyPaneFollowsTheSelection()
+        Bind()
+        Dim label = C(Of Control)(Main.frmDockミュージックメドレー設定, "lblアクティブリスト")
+        Main.frmDockミュージックメドレー設定.Activate()
+        label.Text = ""
+        Raise(Grid, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Assert.StartsWith(" 設定対象：", label.Text)
+    End Sub
+
+    ' プレイリストへ追加 adds the selection to the playlist named in the playlist pane and saves it; an
+    ' unregistered name adds nothing.
+    <Fact>
+    Sub AddToPlaylist_OnlyForARegisteredName()
+        Dim pl = Main.frmDockプレイリスト, name = C(Of Control)(pl, "txtプレイリスト名"), add = C(Of ToolStripItem)(List, "tsmiプレイリストへ追加")
+        Bind()
+        name.Text = "未登録"
+        Raise(add, "OnClick", EventArgs.Empty)
+        Assert.Empty(Rows(C(Of DataGridView)(pl, "dgvPlayList")))
+        Answer(DialogResult.OK, Sub() Raise(C(Of Control)(pl, "btn保存"), "OnClick", EventArgs.Empty))
+        name.Text = ""
+        name.Text = "未登録"
+        Raise(add, "OnClick", EventArgs.Empty)
+        Assert.Equal({"a.mp3"}, Rows(C(Of DataGridView)(pl, "dgvPlayList")))
+        Assert.Equal({"未登録"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Select(Function(m) m.リスト名))
+    End Sub
+
+End Class
