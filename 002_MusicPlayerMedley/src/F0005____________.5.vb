@@ -282,8 +282,8 @@ Partial Public Class F0005ミュージックメドレー設定
         If iRow < 0 Then Return False
 
         Try
-            ' CDate throws on text that is not a time. The catch then logs, shows the error and
-            ' returns False without restoring the saved value.
+            ' CDate throws on text that is not a time. The catch then logs, shows the error, puts
+            ' back the values saved at CellBeginEdit and returns False.
             Dim dtm開始時間 As Date = CDate(lstMusicMedleySel(iRow).メドレー開始時間)
             Dim dtmステータスバー As Date = CDate(lstMusicMedleySel(iRow).メドレー終了時間)
             Dim dtm曲の長さ As Date = CDate(lstMusicMedleySel(iRow).曲全長時間)
@@ -330,6 +330,8 @@ Partial Public Class F0005ミュージックメドレー設定
             Dim msg As String = "[ ERROR ]"
             CM_Log.WriteFormat(msg, "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
             MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)
+            lstMusicMedleySel(iRow).メドレー開始時間 = CStr(dgvMusicMedley.GetCell(iRow, "メドレー開始時間_入力前値").Value)
+            lstMusicMedleySel(iRow).メドレー終了時間 = CStr(dgvMusicMedley.GetCell(iRow, "メドレー終了時間_入力前値").Value)
 
             Return False
 

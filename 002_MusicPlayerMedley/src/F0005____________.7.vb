@@ -122,6 +122,7 @@ Partial Public Class F0005ミュージックメドレー設定
 
                 End If
             Next
+            Me.Merge_ミュージックメドレー全曲リスト()
 
         End If
 
@@ -136,6 +137,7 @@ Partial Public Class F0005ミュージックメドレー設定
                 r.Cells("再生速度").Value = FormContextMenuStripContents速度設定.txt速度設定.Text
 
             Next
+            Me.Merge_ミュージックメドレー全曲リスト()
 
         End If
 

@@ -1,0 +1,152 @@
+Imports System.IO
+Imports MusicPlayerMedley
+Imports Repository
+Imports SystemCommon
+Imports Xunit
+
+' The medley-settings (F0005, J39–J48) and playlist (F0006, J49–J56) jobs through the windows the program creates,
+' against the database stand-in (MEDLEY_DB). Songs are rows of the music list in a folder of this class's own.
+Public Class MedleyPlaylistJobsTests
+
+    Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "mpj_" & Guid.NewGuid.ToString("N"))
+    ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
+    ReadOnly Medley As F0005ミュージックメドレー設定 = Main.frmDockミュージックメドレー設定
+    ReadOnly MGrid As DataGridView = C(Of DataGridView)(Medley, "dgvMusicMedley")
+
+    ' Binds the music list to these songs (3:20 long), selects them and lets the medley pane follow the selection (J40).
+    Sub Songs(ParamArray names As String())
+        Dim lst = New SortableBindingList(Of ET_ミュージックリスト)(names.Select(Function(n, i) New ET_ミュージックリスト With {.ファイル名 = n, .フォルダパス = Dir, .長さ = "00:03:20", .並び順 = i + 1, .並び順標準 = i + 1}).ToList)
+        List.lstMusicListAll = lst
+        List.dgvMusicList.DataSource = lst
+        List.dgvMusicList.SelectAll()
+        List.SetData_ミュージックメドレー設定リスト()
+    End Sub
+
+    Function Segs() As List(Of ET_ミュージックメドレー設定)
+        Return Medley.lstMusicMedleySel.ToList
+    End Function
+
+    ' The merge into lstMusicMedleyAll runs as a task (counted in a shared field); the window's thread finishes it.
+    Sub WaitMerge()
+        Dim f = GetType(F0005ミュージックメドレー設定).GetField("threadCount_Merge_ミュージックメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim t = Date.Now.AddSeconds(10)
+        While Date.Now < t AndAlso CInt(f.GetValue(Nothing)) > 0
+            Application.DoEvents()
+        End While
+        For i = 1 To 5 : Application.DoEvents() : Threading.Thread.Sleep(10) : Next
+    End Sub
+
+    ' Answers each message box (modal under Xvfb) with OK and counts them.
+    Function Boxes(act As Action) As Integer
+        Dim n = 0
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                       n += 1
+                                       f.DialogResult = DialogResult.OK
+                                   Next
+                               End Sub
+            t.Start()
+            act()
+        End Using
+        Return n
+    End Function
+
+    Sub Click(col As String, row As Integer)
+        MGrid.CurrentCell = MGrid.Rows(row).Cells(col)
+        Raise(MGrid, "OnCellClick", New DataGridViewCellEventArgs(MGrid.Columns(col).Index, row))
+    End Sub
+
+    ' J41: types a time into a cell as the grid's edit events see it.
+    Sub Type(col As String, row As Integer, value As String)
+        Dim c = MGrid.Columns(col).Index
+        MGrid.CurrentCell = MGrid.Rows(row).Cells(c)
+        Raise(MGrid, "OnCellBeginEdit", New DataGridViewCellCancelEventArgs(c, row))
+        CallByName(Medley.lstMusicMedleySel(row), col, CallType.Set, value)
+        Raise(MGrid, "OnCellEndEdit", New DataGridViewCellEventArgs(c, row))
+    End Sub
+
+    ' J40 + J43 + J41 + J48: a song gets its default segment; 追加 adds a second one below it; its times are typed;
+    ' the save (as the main window does on closing) writes them and a reload (J39) brings them back.
+    <Fact>
+    Sub Segment_AddedTimedSaved_ComesBackAfterReload()
+        Dim keep = List.lstMusicListAll, keepDs = List.dgvMusicList.DataSource
+        Try
+            Songs("seg.mp3")
+            Assert.Equal({"00:00:00-00:03:20"}, Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
+            Click("メドレー追加", 0)
+            WaitMerge()
+            Assert.Equal({1, 2}, Segs.Select(Function(m) m.メドレー番号))
+            Type("メドレー開始時間", 1, "00:01:00")
+            Type("メドレー終了時間", 1, "00:02:30")
+            WaitMerge()
+            Assert.True(Medley.UpDate_メドレー設定())
+            Medley.SetData_メドレー設定リスト_データベース()
+            Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").OrderBy(Function(m) m.メドレー番号).ToList
+            Assert.Equal({"00:00:00-00:03:20", "00:01:00-00:02:30"}, rows.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
+            Assert.Equal(2, Query(Of MD_T_ミュージックメドレー)("SELECT * FROM T_ミュージックメドレー").Where(Function(m) m.ファイル名 = "seg.mp3").Count)
+        Finally
+            List.lstMusicListAll = keep
+            List.dgvMusicList.DataSource = keepDs
+        End Try
+    End Sub
+
+    ' J41: each check puts back the value from before the edit; unreadable text also shows an error box.
+    <Theory>
+    <InlineData("メドレー開始時間", "00:03:20", 0)>
+    <InlineData("メドレー終了時間", "00:00:00", 0)>
+    <InlineData("メドレー終了時間", "00:03:21", 0)>
+    <InlineData("メドレー開始時間", "1:xx", 1)>
+    Sub TimeCheck_RefusesBadInput(col As String, value As String, errorBoxes As Integer)
+        Dim keep = List.lstMusicListAll, keepDs = List.dgvMusicList.DataSource
+        Try
+            Songs("chk.mp3")
+            Dim shown = Boxes(Sub() Type(col, 0, value))
+            WaitMerge()
+            Assert.Equal(errorBoxes, shown)
+            Assert.Equal("00:00:00-00:03:20", Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間).Single)
+        Finally
+            List.lstMusicListAll = keep
+            List.dgvMusicList.DataSource = keepDs
+        End Try
+    End Sub
+
+    ' J45 + J46: the range 1番 of a 3:20 song is 10–40 % moved 3 s earlier and 13 s later; the 使用可否 and speed
+    ' pop-ups set every selected row; all of it reaches the full list that is saved.
+    <Fact>
+    Sub BulkSettings_ReachEverySelectedRow()
+        Dim keep = List.lstMusicListAll, keepDs = List.dgvMusicList.DataSource
+        Try
+            Songs("b1.mp3", "b2.mp3")
+            MGrid.SelectAll()
+            C(Of ComboBox)(Medley, "cmbメドレー時間範囲").SelectedValue = "メドレー設定1番"
+            Raise(C(Of Control)(Medley, "btn一括設定"), "OnClick", EventArgs.Empty)
+            Medley.FormContextMenuStripContentsチェックボックス設定.SetData_チェックボックス設定(UC_FormContextMenuStripContents.表示モード_チェックボックス設定種類.ミュージックメドレー設定_使用可否)
+            Medley.FormContextMenuStripContentsチェックボックス設定.chkチェックボックス設定.Checked = False
+            Raise(Medley.FormContextMenuStripContentsチェックボックス設定.btnチェックボックス設定, "OnClick", EventArgs.Empty)
+            Medley.FormContextMenuStripContents速度設定.txt速度設定.Value = 1.5D
+            Raise(Medley.FormContextMenuStripContents速度設定.btn速度設定, "OnClick", EventArgs.Empty)
+            WaitMerge()
+            Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名.StartsWith("b")).ToList
+            Assert.Equal(2, rows.Count)
+            Assert.All(rows, Sub(m) Assert.Equal("00:00:17-00:01:33/False/1.50", m.メドレー開始時間 & "-" & m.メドレー終了時間 & "/" & m.使用可否 & "/" & CDec(m.再生速度).ToString("0.00")))
+        Finally
+            List.lstMusicListAll = keep
+            List.dgvMusicList.DataSource = keepDs
+        End Try
+    End Sub
+
+    ' Issue 5: the merge query of RP_T_ミュージックメドレー as F0005 sends it (both lists as TYPE_ET_ミュージックメドレー設定):
+    ' a row in both takes the selection's values, a row only in the full list stays, a row only in the selection is added.
+    <Fact>
+    Sub MedleyMerge_SelectionWinsKeepsAndAdds()
+        Dim rp As New RP_T_ミュージックメドレー With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
+        rp.DA_SQLServer.DBConnectionOpen()
+        Dim seg = Function(no As Integer, speed As String) New ET_ミュージックメドレー設定 With {.リストID = 7, .フォルダパス = Dir, .ファイル名 = "m.mp3", .ファイル重複枝番 = "1", .メドレー番号 = no, .メドレー開始時間 = "00:00:00", .メドレー終了時間 = "00:01:00", .再生速度 = speed, .使用可否 = True}
+        Dim all As New List(Of ET_ミュージックメドレー設定) From {seg(1, "1.00"), seg(2, "1.00")}
+        Dim sel As New List(Of ET_ミュージックメドレー設定) From {seg(1, "1.50"), seg(3, "2.00")}
+        Dim ret = rp.Find_ミュージックメドレー全曲リスト_Merge(CM_Utility.Convert_IListToDataTable(all, True), CM_Utility.Convert_IListToDataTable(sel, True), Nothing)
+        Assert.Equal({"1:1.50", "2:1.00", "3:2.00"}, ret.OrderBy(Function(m) m.メドレー番号).Select(Function(m) m.メドレー番号 & ":" & CDec(m.再生速度).ToString("0.00")))
+    End Sub
+
+End Class
