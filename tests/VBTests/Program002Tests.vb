@@ -1,5 +1,4 @@
 Imports System.IO
-Imports DataAccess
 Imports MusicPlayerMedley
 Imports Repository
 Imports SystemCommon
@@ -60,14 +59,18 @@ Public Class Program002Tests
     <Fact>
     Sub Import_ReplaceAddsFoldersOfPresentRowsOnly()
         Dim dirA = Directory.CreateDirectory(Dir & "A").FullName, dirB = Directory.CreateDirectory(Dir & "B").FullName
-        Dim ret = Import("replace.txt", CM_Const.ImportMode.EditMode, DialogResult.OK,
-                         "a.mp3" & vbTab & dirA & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "3",
-                         "b.mp3" & vbTab & dirB & vbTab & "×" & vbTab & "2" & vbTab & "2" & vbTab & "0")
-        Assert.Equal("更新結果=True", String.Join(",", ret.Select(Function(k) k.Key & "=" & k.Value)))
-        Assert.Equal({"a.mp3", "b.mp3"}, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック ORDER BY 並び順").Select(Function(m) m.ファイル名))
-        Dim folders = Query(Of MD_T_ミュージックフォルダ)("SELECT * FROM T_ミュージックフォルダ").Select(Function(f) f.フォルダパス).ToList
-        Assert.Contains(dirA, folders)
-        Assert.DoesNotContain(dirB, folders)
+        Try
+            Dim ret = Import("replace.txt", CM_Const.ImportMode.EditMode, DialogResult.OK,
+                             "a.mp3" & vbTab & dirA & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "3",
+                             "b.mp3" & vbTab & dirB & vbTab & "×" & vbTab & "2" & vbTab & "2" & vbTab & "0")
+            Assert.Equal("更新結果=True", String.Join(",", ret.Select(Function(k) k.Key & "=" & k.Value)))
+            Assert.Equal({"a.mp3", "b.mp3"}, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック ORDER BY 並び順").Select(Function(m) m.ファイル名))
+            Dim folders = Query(Of MD_T_ミュージックフォルダ)("SELECT * FROM T_ミュージックフォルダ").Select(Function(f) f.フォルダパス).ToList
+            Assert.Contains(dirA, folders)
+            Assert.DoesNotContain(dirB, folders)
+        Finally
+            List.UpDate_ミュージックリスト()   ' the table back to the pane's list for the other tests
+        End Try
     End Sub
 
     ' Add mode (AddMode) keeps the current list and puts the file's new rows in front of it.
@@ -83,6 +86,7 @@ Public Class Program002Tests
             Assert.Equal({"n.mp3", "a.mp3", "b.mp3"}, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Select(Function(m) m.ファイル名))
         Finally
             List.lstMusicListAll = keep
+            List.UpDate_ミュージックリスト()
         End Try
     End Sub
 
@@ -141,6 +145,7 @@ Public Class Program002Tests
         Raise(add, "OnClick", EventArgs.Empty)
         Assert.Equal({"a.mp3"}, Rows(C(Of DataGridView)(pl, "dgvPlayList")))
         Assert.Equal({"未登録"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Select(Function(m) m.リスト名))
+        name.Text = ""
     End Sub
 
 End Class
