@@ -7,13 +7,23 @@ Imports Xunit
 ' The medley-settings (F0005, J39–J48) and playlist (F0006, J49–J56) jobs through the windows the program creates,
 ' against the database stand-in (MEDLEY_DB). Songs are rows of the music list in a folder of this class's own.
 Public Class MedleyPlaylistJobsTests
+    Implements IDisposable
 
     Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "mpj_" & Guid.NewGuid.ToString("N"))
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
     ReadOnly Medley As F0005ミュージックメドレー設定 = Main.frmDockミュージックメドレー設定
     ReadOnly MGrid As DataGridView = C(Of DataGridView)(Medley, "dgvMusicMedley")
+    ReadOnly PL As F0006プレイリスト = Main.frmDockプレイリスト
+    ReadOnly PName As Control = C(Of Control)(PL, "txtプレイリスト名")
 
     ' Binds the music list to these songs (3:20 long), selects them and lets the medley pane follow the selection (J40).
+    ' Dispose puts the music list's own rows back.
+    ReadOnly KeepAll = List.lstMusicListAll, KeepDs = List.dgvMusicList.DataSource
+    Sub Dispose() Implements IDisposable.Dispose
+        List.lstMusicListAll = KeepAll
+        List.dgvMusicList.DataSource = KeepDs
+    End Sub
+
     Sub Songs(ParamArray names As String())
         Dim lst = New SortableBindingList(Of ET_ミュージックリスト)(names.Select(Function(n, i) New ET_ミュージックリスト With {.ファイル名 = n, .フォルダパス = Dir, .長さ = "00:03:20", .並び順 = i + 1, .並び順標準 = i + 1}).ToList)
         List.lstMusicListAll = lst
@@ -21,6 +31,21 @@ Public Class MedleyPlaylistJobsTests
         List.dgvMusicList.SelectAll()
         List.SetData_ミュージックメドレー設定リスト()
     End Sub
+
+    ' J50: 保存 as a user clicks it; returns the number of message boxes it showed.
+    Function Save() As Integer
+        Return Boxes(Sub() Raise(C(Of Control)(PL, "btn保存"), "OnClick", EventArgs.Empty))
+    End Function
+
+    ' J51: drops a music-list row below the playlist's rows, as WinForms calls the grid on a drop.
+    Sub Drop(row As Integer)
+        Dim p = PL.dgvPlayList.PointToScreen(New Point(5, PL.dgvPlayList.ClientSize.Height - 3))
+        Raise(PL.dgvPlayList, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, List.dgvMusicList.Rows(row)), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
+    End Sub
+
+    Function PRows() As IEnumerable(Of String)
+        Return CType(PL.dgvPlayList.DataSource, IList(Of ET_ミュージックリスト)).Select(Function(m) m.ファイル名 & m.ファイル重複枝番表示)
+    End Function
 
     Function Segs() As List(Of ET_ミュージックメドレー設定)
         Return Medley.lstMusicMedleySel.ToList
@@ -70,25 +95,19 @@ Public Class MedleyPlaylistJobsTests
     ' the save (as the main window does on closing) writes them and a reload (J39) brings them back.
     <Fact>
     Sub Segment_AddedTimedSaved_ComesBackAfterReload()
-        Dim keep = List.lstMusicListAll, keepDs = List.dgvMusicList.DataSource
-        Try
-            Songs("seg.mp3")
-            Assert.Equal({"00:00:00-00:03:20"}, Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
-            Click("メドレー追加", 0)
-            WaitMerge()
-            Assert.Equal({1, 2}, Segs.Select(Function(m) m.メドレー番号))
-            Type("メドレー開始時間", 1, "00:01:00")
-            Type("メドレー終了時間", 1, "00:02:30")
-            WaitMerge()
-            Assert.True(Medley.UpDate_メドレー設定())
-            Medley.SetData_メドレー設定リスト_データベース()
-            Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").OrderBy(Function(m) m.メドレー番号).ToList
-            Assert.Equal({"00:00:00-00:03:20", "00:01:00-00:02:30"}, rows.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
-            Assert.Equal(2, Query(Of MD_T_ミュージックメドレー)("SELECT * FROM T_ミュージックメドレー").Where(Function(m) m.ファイル名 = "seg.mp3").Count)
-        Finally
-            List.lstMusicListAll = keep
-            List.dgvMusicList.DataSource = keepDs
-        End Try
+        Songs("seg.mp3")
+        Assert.Equal({"00:00:00-00:03:20"}, Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
+        Click("メドレー追加", 0)
+        WaitMerge()
+        Assert.Equal({1, 2}, Segs.Select(Function(m) m.メドレー番号))
+        Type("メドレー開始時間", 1, "00:01:00")
+        Type("メドレー終了時間", 1, "00:02:30")
+        WaitMerge()
+        Assert.True(Medley.UpDate_メドレー設定())
+        Medley.SetData_メドレー設定リスト_データベース()
+        Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").OrderBy(Function(m) m.メドレー番号).ToList
+        Assert.Equal({"00:00:00-00:03:20", "00:01:00-00:02:30"}, rows.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
+        Assert.Equal(2, Query(Of MD_T_ミュージックメドレー)("SELECT * FROM T_ミュージックメドレー").Where(Function(m) m.ファイル名 = "seg.mp3").Count)
     End Sub
 
     ' J41: each check puts back the value from before the edit; unreadable text also shows an error box.
@@ -98,42 +117,30 @@ Public Class MedleyPlaylistJobsTests
     <InlineData("メドレー終了時間", "00:03:21", 0)>
     <InlineData("メドレー開始時間", "1:xx", 1)>
     Sub TimeCheck_RefusesBadInput(col As String, value As String, errorBoxes As Integer)
-        Dim keep = List.lstMusicListAll, keepDs = List.dgvMusicList.DataSource
-        Try
-            Songs("chk.mp3")
-            Dim shown = Boxes(Sub() Type(col, 0, value))
-            WaitMerge()
-            Assert.Equal(errorBoxes, shown)
-            Assert.Equal("00:00:00-00:03:20", Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間).Single)
-        Finally
-            List.lstMusicListAll = keep
-            List.dgvMusicList.DataSource = keepDs
-        End Try
+        Songs("chk.mp3")
+        Dim shown = Boxes(Sub() Type(col, 0, value))
+        WaitMerge()
+        Assert.Equal(errorBoxes, shown)
+        Assert.Equal("00:00:00-00:03:20", Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間).Single)
     End Sub
 
     ' J45 + J46: the range 1番 of a 3:20 song is 10–40 % moved 3 s earlier and 13 s later; the 使用可否 and speed
     ' pop-ups set every selected row; all of it reaches the full list that is saved.
     <Fact>
     Sub BulkSettings_ReachEverySelectedRow()
-        Dim keep = List.lstMusicListAll, keepDs = List.dgvMusicList.DataSource
-        Try
-            Songs("b1.mp3", "b2.mp3")
-            MGrid.SelectAll()
-            C(Of ComboBox)(Medley, "cmbメドレー時間範囲").SelectedValue = "メドレー設定1番"
-            Raise(C(Of Control)(Medley, "btn一括設定"), "OnClick", EventArgs.Empty)
-            Medley.FormContextMenuStripContentsチェックボックス設定.SetData_チェックボックス設定(UC_FormContextMenuStripContents.表示モード_チェックボックス設定種類.ミュージックメドレー設定_使用可否)
-            Medley.FormContextMenuStripContentsチェックボックス設定.chkチェックボックス設定.Checked = False
-            Raise(Medley.FormContextMenuStripContentsチェックボックス設定.btnチェックボックス設定, "OnClick", EventArgs.Empty)
-            Medley.FormContextMenuStripContents速度設定.txt速度設定.Value = 1.5D
-            Raise(Medley.FormContextMenuStripContents速度設定.btn速度設定, "OnClick", EventArgs.Empty)
-            WaitMerge()
-            Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名.StartsWith("b")).ToList
-            Assert.Equal(2, rows.Count)
-            Assert.All(rows, Sub(m) Assert.Equal("00:00:17-00:01:33/False/1.50", m.メドレー開始時間 & "-" & m.メドレー終了時間 & "/" & m.使用可否 & "/" & CDec(m.再生速度).ToString("0.00")))
-        Finally
-            List.lstMusicListAll = keep
-            List.dgvMusicList.DataSource = keepDs
-        End Try
+        Songs("b1.mp3", "b2.mp3")
+        MGrid.SelectAll()
+        C(Of ComboBox)(Medley, "cmbメドレー時間範囲").SelectedValue = "メドレー設定1番"
+        Raise(C(Of Control)(Medley, "btn一括設定"), "OnClick", EventArgs.Empty)
+        Medley.FormContextMenuStripContentsチェックボックス設定.SetData_チェックボックス設定(UC_FormContextMenuStripContents.表示モード_チェックボックス設定種類.ミュージックメドレー設定_使用可否)
+        Medley.FormContextMenuStripContentsチェックボックス設定.chkチェックボックス設定.Checked = False
+        Raise(Medley.FormContextMenuStripContentsチェックボックス設定.btnチェックボックス設定, "OnClick", EventArgs.Empty)
+        Medley.FormContextMenuStripContents速度設定.txt速度設定.Value = 1.5D
+        Raise(Medley.FormContextMenuStripContents速度設定.btn速度設定, "OnClick", EventArgs.Empty)
+        WaitMerge()
+        Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名.StartsWith("b")).ToList
+        Assert.Equal(2, rows.Count)
+        Assert.All(rows, Sub(m) Assert.Equal("00:00:17-00:01:33/False/1.50", m.メドレー開始時間 & "-" & m.メドレー終了時間 & "/" & m.使用可否 & "/" & CDec(m.再生速度).ToString("0.00")))
     End Sub
 
     ' Issue 5: the merge query of RP_T_ミュージックメドレー as F0005 sends it (both lists as TYPE_ET_ミュージックメドレー設定):
@@ -147,6 +154,59 @@ Public Class MedleyPlaylistJobsTests
         Dim sel As New List(Of ET_ミュージックメドレー設定) From {seg(1, "1.50"), seg(3, "2.00")}
         Dim ret = rp.Find_ミュージックメドレー全曲リスト_Merge(CM_Utility.Convert_IListToDataTable(all, True), CM_Utility.Convert_IListToDataTable(sel, True), Nothing)
         Assert.Equal({"1:1.50", "2:1.00", "3:2.00"}, ret.OrderBy(Function(m) m.メドレー番号).Select(Function(m) m.メドレー番号 & ":" & CDec(m.再生速度).ToString("0.00")))
+    End Sub
+
+    ' J49–J51: a new name goes into T_AutoComplete with its message; dropped music-list rows join it (the same file
+    ' twice gets branch numbers 1 and 2); 保存 writes its rows with its message and typing the name again reloads them.
+    <Fact>
+    Sub Playlist_NewNameStored_RowsSavedAndReloaded()
+        Dim name = "pl_" & Guid.NewGuid.ToString("N")
+        Songs("p1.mp3", "p2.mp3")
+        ' A playlist shows only songs of T_ミュージック (the music list as saved).
+        Dim rp As New RP_T_ミュージック With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
+        rp.DA_SQLServer.DBConnectionOpen()
+        Dim tr = rp.DA_SQLServer.BeginTransaction()
+        rp.Insert_BulkCopy_T_ミュージック({"p1.mp3", "p2.mp3"}.Select(Function(n) New MD_T_ミュージック With {.ファイル名 = n, .フォルダパス = Dir, .長さ = "00:03:20"}).ToList, tr)
+        tr.Commit()
+        PL.Activate()
+        PName.Text = name
+        Assert.Equal(1, Save())
+        Assert.Contains(name, Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
+        Drop(0) : Drop(1) : Drop(0)
+        Assert.Equal({"p1.mp3(1)", "p2.mp3(1)", "p1.mp3(2)"}, PRows)
+        Assert.Equal(1, Save())
+        PName.Text = ""
+        Assert.Empty(PRows)
+        PName.Text = name
+        Assert.Equal({"p1.mp3(1)", "p2.mp3(1)", "p1.mp3(2)"}, PRows)
+        Assert.Equal(3, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.リスト名 = name).Count)
+    End Sub
+
+    ' J51 check: a drop while the name is not registered adds nothing.
+    <Fact>
+    Sub Drop_RefusedForUnregisteredName()
+        Songs("u.mp3")
+        PName.Text = "unreg_" & Guid.NewGuid.ToString("N")
+        Drop(0)
+        Assert.Empty(PRows)
+    End Sub
+
+    ' J53: the Delete key removes the selected row only after OK, from the shown list and the full list.
+    <Fact>
+    Sub Delete_RemovesRowOnlyAfterOk()
+        Dim name = "del_" & Guid.NewGuid.ToString("N")
+        Songs("d1.mp3", "d2.mp3")
+        PName.Text = name
+        Save()
+        Drop(0) : Drop(1)
+        PL.dgvPlayList.CurrentCell = PL.dgvPlayList.Rows(0).Cells("タイトル")
+        PL.dgvPlayList.ClearSelection()
+        PL.dgvPlayList.Rows(0).Selected = True
+        Answer(DialogResult.Cancel, Sub() Raise(PL.dgvPlayList, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        Assert.Equal({"d1.mp3(1)", "d2.mp3(1)"}, PRows)
+        Answer(DialogResult.OK, Sub() Raise(PL.dgvPlayList, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        Assert.Equal({"d2.mp3(1)"}, PRows)
+        Assert.Equal({"d2.mp3"}, PL.lstPlayListAll.Where(Function(m) m.リスト名 = name).Select(Function(m) m.ファイル名))
     End Sub
 
 End Class
