@@ -476,7 +476,9 @@ Public Class UC_AutoComplete
                             ' The row index maps straight to lstAutoComplete because the grid is
                             ' bound to it.
                             int削除対象のリストID = lstAutoComplete(intカレントセル_行).リストID
-                            dgvAutoComplete.Rows.RemoveAt(intカレントセル_行)
+                            ' Removed from the bound list, which the grid follows (Mono's grid does not
+                            ' pass its own row removal on to the list).
+                            lstAutoComplete.RemoveAt(intカレントセル_行)
                             Grid_サイズ調整()
 
                             RaiseEvent RowDeleteAfter(int削除対象のリストID)

@@ -209,4 +209,25 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"d2.mp3"}, PL.lstPlayListAll.Where(Function(m) m.リスト名 = name).Select(Function(m) m.ファイル名))
     End Sub
 
+    ' J54: renaming the name in the name pop-up renames the playlist's rows; its 削除 cell removes the name and the rows.
+    <Fact>
+    Sub PlaylistName_RenameThenDelete()
+        Dim name = "rn_" & Guid.NewGuid.ToString("N"), ac = PL.AutoCompleteプレイリスト名, g = ac.DataGridView
+        Songs("r.mp3")
+        PName.Text = name
+        Save()
+        Drop(0)
+        Save()
+        Dim row = ac.lstAutoComplete.ToList.FindIndex(Function(a) a.内容 = name)
+        g.CurrentCell = g.Rows(row).Cells("内容")
+        g.CurrentCell.Tag = name
+        g.CurrentCell.Value = name & "x"
+        Assert.Equal({name & "x"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3").Select(Function(m) m.リスト名))
+        g.CurrentCell = g.Rows(row).Cells("削除")
+        Answer(DialogResult.OK, Sub() ac.RowDelete_dgvAutoComplete選択行削除())
+        Assert.Empty(Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3"))
+        Assert.DoesNotContain(name & "x", Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
+        Assert.Equal("", PName.Text)
+    End Sub
+
 End Class
