@@ -58,7 +58,7 @@ Partial Class F0004ミュージックプレイヤー
     Private アートメドレー対象曲リスト As List(Of Repository.ET_アートメドレー設定)
     Private アートメドレー対象曲アート As Repository.ET_アートメドレー設定
     Private _IsPause As Boolean
-    Private _dic処理結果_遅延再生_実施チェック As New Dictionary(Of String, Object)
+    Private _dic処理結果_遅延再生_実施チェック As New Dictionary(Of String, Object) From {{"遅延再生_実施チェック", False}, {"メドレーモード", ""}, {"再生開始遅延率", 0}}
     Private _ウィンドウ状態 As F0004ミュージックプレイヤー.ウィンドウ状態値
     Private _全画面表示ウィンドウ元Location As Point
     Private _全画面表示ウィンドウ元Size As Size

@@ -23,7 +23,7 @@ Partial Public Class F0004ミュージックプレイヤー
     Public Property Player As New List(Of UC_MediaPlayer)
 
     Public Property PIndex As PlayerInstance
-    Public Property PIndexBkGround As PlayerInstance
+    Public Property PIndexBkGround As PlayerInstance = PlayerInstance.Ins2
     Public Property 再生リスト As SortableBindingList(Of ET_ミュージックリスト)
     Public Property 再生リスト選択行 As Integer
 

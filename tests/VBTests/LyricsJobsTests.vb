@@ -1,0 +1,75 @@
+Imports MusicPlayerMedley
+Imports Xunit
+
+' The lyrics view's jobs (J78-J80) through the lyrics window the start creates, on small MP3 files with lyrics
+' made by PlayerJobsTests.Mp3. Saving is switched on as the settings screen saves it (歌詞ビュー / 歌詞登録機能).
+Public Class LyricsJobsTests
+
+    ReadOnly V As F0009歌詞ビュー = Main.frmDock歌詞ビュー
+
+    ' The settings screen's save: the option row takes the radio button's text, then the view re-reads it.
+    Sub SaveOption(use As Boolean)
+        Dim rdo As RadioButton = If(use, Main.frm設定.rdo歌詞の登録機能_使用する, Main.frm設定.rdo歌詞の登録機能_使用しない)
+        Main.lstオプション.Single(Function(o) o.項目名 = "歌詞ビュー" AndAlso o.キー = "歌詞登録機能").値 = rdo.Text
+        V.SetData_機能解除フラグ_歌詞保存機能()
+    End Sub
+
+    ' With 再生中曲の歌詞表示 off, the selected music-list song's title and lyrics are shown, read-only while saving is off.
+    <Fact>
+    Sub SelectedSong_ShowsItsLyrics()
+        PlayerJobsTests.Mp3("y1.mp3", "first line")
+        PlayerJobsTests.Bind(0, "y1.mp3")
+        Try
+            V.chk再生中曲の歌詞表示.Checked = False
+            Assert.Equal("first line", V.txt歌詞.Text)
+            Assert.Equal("y1.mp3", V.txtファイル名.Text)
+            Assert.True(V.txt歌詞.ReadOnly)
+        Finally
+            V.chk再生中曲の歌詞表示.Checked = True
+        End Try
+    End Sub
+
+    <Fact>
+    Sub SaveButton_WritesEditedLyricsIntoTheFile()
+        Dim file = PlayerJobsTests.Mp3("y2.mp3", "old")
+        PlayerJobsTests.Bind(0, "y2.mp3")
+        Try
+            SaveOption(True)
+            V.chk再生中曲の歌詞表示.Checked = False
+            Assert.False(V.txt歌詞.ReadOnly)
+            V.txt歌詞.Text = "new words"
+            Raise(V.btn保存, "OnClick", EventArgs.Empty)
+            Using f = TagLib.File.Create(file)
+                Assert.Equal("new words", f.Tag.Lyrics)
+            End Using
+        Finally
+            V.chk再生中曲の歌詞表示.Checked = True
+            SaveOption(False)
+        End Try
+    End Sub
+
+    ' The player's timer step hides the save button while the player holds the selected file.
+    <Fact>
+    Sub SaveButton_HidesWhileThePlayerHoldsTheFile()
+        PlayerJobsTests.Mp3("y3.mp3")
+        Dim l = PlayerJobsTests.Bind(0, "y3.mp3")
+        Dim p = Main.frmDockミュージックプレイヤー
+        V.Activate()
+        Try
+            SaveOption(True)
+            V.chk再生中曲の歌詞表示.Checked = False
+            Assert.True(V.btn保存.Visible)
+            p.SetData_アクティブリスト(F0003ミュージックリスト.Title, l, 0)
+            p.Play_再生()
+            V.SetVisible_保存ボタン()
+            Assert.False(V.btn保存.Visible)
+            p.Play_停止()
+            V.SetVisible_保存ボタン()
+            Assert.True(V.btn保存.Visible)
+        Finally
+            V.chk再生中曲の歌詞表示.Checked = True
+            SaveOption(False)
+        End Try
+    End Sub
+
+End Class
