@@ -221,7 +221,7 @@ Partial Public Class F0005ミュージックメドレー設定
 
         If Not IsNothing(MainForm.frmDockミュージックプレイヤー.Player(P_Index)) _
             AndAlso Not IsNothing(MainForm.frmDockミュージックプレイヤー.Player(P_Index).Source) _
-            AndAlso MainForm.frmDockミュージックプレイヤー.Player(P_Index).Source.LocalPath = lstMusicMedleySel(dgvMusicMedley.CurrentRow.Index).フォルダファイル名 Then
+            AndAlso MainForm.frmDockミュージックプレイヤー.Player(P_Index).Source.OriginalString = lstMusicMedleySel(dgvMusicMedley.CurrentRow.Index).フォルダファイル名 Then
 
             '選択行とプレイヤーが同じ場合
             With dgvMusicMedley

@@ -89,6 +89,7 @@ Public Class MedleyPlaylistJobsTests
         Raise(MGrid, "OnCellBeginEdit", New DataGridViewCellCancelEventArgs(c, row))
         CallByName(Medley.lstMusicMedleySel(row), col, CallType.Set, value)
         Raise(MGrid, "OnCellEndEdit", New DataGridViewCellEventArgs(c, row))
+        WaitMerge()
     End Sub
 
     ' J40 + J43 + J41 + J48: a song gets its default segment; 追加 adds a second one below it; its times are typed;
@@ -102,7 +103,6 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({1, 2}, Segs.Select(Function(m) m.メドレー番号))
         Type("メドレー開始時間", 1, "00:01:00")
         Type("メドレー終了時間", 1, "00:02:30")
-        WaitMerge()
         Assert.True(Medley.UpDate_メドレー設定())
         Medley.SetData_メドレー設定リスト_データベース()
         Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").OrderBy(Function(m) m.メドレー番号).ToList
@@ -119,7 +119,6 @@ Public Class MedleyPlaylistJobsTests
     Sub TimeCheck_RefusesBadInput(col As String, value As String, errorBoxes As Integer)
         Songs("chk.mp3")
         Dim shown = Boxes(Sub() Type(col, 0, value))
-        WaitMerge()
         Assert.Equal(errorBoxes, shown)
         Assert.Equal("00:00:00-00:03:20", Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間).Single)
     End Sub
@@ -131,10 +130,10 @@ Public Class MedleyPlaylistJobsTests
         Songs("b1.mp3", "b2.mp3")
         MGrid.SelectAll()
         C(Of ComboBox)(Medley, "cmbメドレー時間範囲").SelectedValue = "メドレー設定1番"
-        Raise(C(Of Control)(Medley, "btn一括設定"), "OnClick", EventArgs.Empty)
+        Raise(C(Of Control)(Medley, "btn一括設定"), "OnClick", EventArgs.Empty) : WaitMerge()
         Medley.FormContextMenuStripContentsチェックボックス設定.SetData_チェックボックス設定(UC_FormContextMenuStripContents.表示モード_チェックボックス設定種類.ミュージックメドレー設定_使用可否)
         Medley.FormContextMenuStripContentsチェックボックス設定.chkチェックボックス設定.Checked = False
-        Raise(Medley.FormContextMenuStripContentsチェックボックス設定.btnチェックボックス設定, "OnClick", EventArgs.Empty)
+        Raise(Medley.FormContextMenuStripContentsチェックボックス設定.btnチェックボックス設定, "OnClick", EventArgs.Empty) : WaitMerge()
         Medley.FormContextMenuStripContents速度設定.txt速度設定.Value = 1.5D
         Raise(Medley.FormContextMenuStripContents速度設定.btn速度設定, "OnClick", EventArgs.Empty)
         WaitMerge()
@@ -228,6 +227,21 @@ Public Class MedleyPlaylistJobsTests
         Assert.Empty(Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3"))
         Assert.DoesNotContain(name & "x", Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
         Assert.Equal("", PName.Text)
+    End Sub
+
+    ' J42: the "♪" cell takes the player's position when the player has the row's file open.
+    <Fact>
+    Sub NoteCell_TakesThePlayersPosition()
+        Songs("n.mp3")
+        Dim mp As Object = CObj(Main.frmDockミュージックプレイヤー.Player)(Main.frmDockミュージックプレイヤー.PIndex)
+        Directory.CreateDirectory(Dir)
+        File.WriteAllBytes(Segs(0).フォルダファイル名, {0})
+        mp.Open(New Uri(Segs(0).フォルダファイル名))
+        mp.Position = TimeSpan.FromSeconds(75)
+        Click("メドレー開始時間設定", 0)
+        mp.Close()
+        WaitMerge()
+        Assert.Equal("00:01:15", Segs(0).メドレー開始時間)
     End Sub
 
 End Class
