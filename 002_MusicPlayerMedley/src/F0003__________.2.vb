@@ -107,13 +107,14 @@ Partial Public Class F0003ミュージックリスト
                     End If
 
                 Catch ex As Exception
-                    ' A row that throws while being mapped is logged and skipped, and the import
-                    ' continues with the next row.
+                    ' A row that throws while being mapped is logged. A text in a number column
+                    ' refuses the whole file (the check below); any other such row is skipped.
                     CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 取込アベンド ] CSVファイルをインポート時エラー。※正）数値")
                     CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　" & 入力フォルダ名 & 入力ファイル名)
                     CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "　データ行：" & indexR &
                                                        "　並び順標準：" & entry.並び順標準 & "　並び順：" & entry.並び順)
                     CM_Log.WriteFormat(CM_Log.Level.Wrn, MyBase.GetType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "[ 更新中断 ] DBエラー。※システム管理者にお問合わせ下さい。")
+                    If TypeOf ex Is InvalidCastException Then ret("データ型不正チェック") = False : Return ret
                 End Try
             Next
             Select Case intインポートモード
@@ -152,6 +153,7 @@ Partial Public Class F0003ミュージックリスト
                         Dim _lastSeq As Integer = MainForm.frmDockミュージックリスト.lstMusicListAll.Max(Function(w) w.並び順標準)
                         addList.ForEach(Sub(member)
                                             _lastSeq += 1
+                                            member.並び順標準 = _lastSeq
                                         End Sub)
 
                         mstMusicList = Nothing

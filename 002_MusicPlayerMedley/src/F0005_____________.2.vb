@@ -133,7 +133,7 @@ Partial Public Class F0005ミュージックメドレー設定
                     objRow = New Repository.MD_T_ミュージックメドレー
                     ' Columns are mapped by header name, so column order in the file does not
                     ' matter and unknown headers are ignored. A row shorter than the header throws
-                    ' here and is only skipped by the Catch below.
+                    ' here and is only skipped by the Catch below; a text in a number column refuses the file.
                     For intColumn = 0 To aryTextFile(0).Length - 1
 
                         '暗黙の変換
@@ -191,6 +191,7 @@ Partial Public Class F0005ミュージックメドレー設定
                     CM_Log.WriteFormat("[ WARN  ]", "　データ行：" & intRow & "　リストID：" & objRow.リストID _
                                        & "　ファイル重複枝番：" & objRow.ファイル重複枝番 _
                                        & "　メドレー番号：" & objRow.メドレー番号)
+                    If TypeOf ex Is InvalidCastException Then objFuncResult("データ型不正チェック") = False : Return objFuncResult
                 End Try
 
             Next

@@ -152,6 +152,8 @@ Partial Public Class F0006プレイリスト
             Catch ex As Exception
 
                 CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
+                ' A text in a number column fails on reading the row, before anything is deleted.
+                If TypeOf ex Is InvalidCastException Then rtn_検証結果("データ型不正チェック") = False : Return rtn_検証結果
                 MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)
 
                 ' Returns whatever checks were recorded so far, which may be none after an

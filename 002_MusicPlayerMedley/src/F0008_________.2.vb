@@ -115,8 +115,8 @@ Partial Public Class F0008アートメドレー設定
             Dim lstData As New List(Of MD_T_アートメドレー)
             Dim objData As New MD_T_アートメドレー
             For i As Integer = 1 To dblArr.Count - 1
-                ' A row whose values fail conversion (CInt or CBool) is logged and skipped here,
-                ' and the remaining rows are still imported.
+                ' A row whose values fail conversion (CInt or CBool) is logged and refuses the
+                ' whole file; a row that throws otherwise is skipped.
                 Try
                     objData = Nothing
                     objData = New MD_T_アートメドレー
@@ -168,6 +168,7 @@ Partial Public Class F0008アートメドレー設定
                     CM_Log.WriteFormat("[ WARN  ]", "　" & 入力フォルダ名 & 入力ファイル名)
                     ' objData may hold only the fields set before the failing column.
                     CM_Log.WriteFormat("[ WARN  ]", "　データ行：" & i & "　アートID：" & objData.アートID & "　アートINDEX：" & objData.アートINDEX & "　メドレー番号：" & objData.メドレー番号)
+                    If TypeOf ex Is InvalidCastException Then dicRetVal("データ型不正チェック") = False : Return dicRetVal
                 End Try
             Next
 

@@ -342,7 +342,7 @@ Public Class RP_M_グリッド列設定
                             For j As Integer = 0 To csvAry_Project(0).Length - 1
                                 ' A row shorter than the header throws on the missing cell;
                                 ' the field keeps its default value and the remaining fields
-                                ' are still read.
+                                ' are still read. A text in a number column goes to the row's Catch.
                                 Try
                                     Select Case csvAry_Project(0)(j)
                                         Case "グリッド名"
@@ -362,7 +362,7 @@ Public Class RP_M_グリッド列設定
 
                                     End Select
                                 Catch ex As Exception
-                                    '処理なし
+                                    If TypeOf ex Is InvalidCastException Then Throw
 
                                 End Try
                             Next
@@ -405,7 +405,7 @@ Public Class RP_M_グリッド列設定
                                             "　列順：" & M_グリッド列設定_Project.列順 &
                                             "　列幅：" & M_グリッド列設定_Project.列幅 &
                                             "　表示：" & M_グリッド列設定_Project.表示)
-
+                            If TypeOf ex Is InvalidCastException Then dicReturn("データ型不正チェック") = False : Return dicReturn
                         End Try
                     Next
                 End If
