@@ -218,7 +218,7 @@ Partial Public Class F0005ミュージックメドレー設定
                         '   |-3.3 取込対象にあって既存データにある(ファイル重複枝番)をマージ
                         '       注）ファイル重複枝番の採番ルール　
                         '       　　既存データの最後のファイル重複枝番を取得
-                        Dim intLastGroupIDB As Integer = MainForm.frmDockプレイリスト.lstPlayListAll.Max(Function(c) c.リストID)
+                        Dim intLastGroupIDB As Integer = MainForm.frmDockプレイリスト.lstPlayListAll.Select(Function(c) c.リストID).DefaultIfEmpty.Max
                         Dim intLastSubGroupIDB As Integer = 0
 
                         '       　　取込データのグループID
@@ -227,7 +227,7 @@ Partial Public Class F0005ミュージックメドレー設定
                                 ' Every imported row of a list ID gets the same number, one past
                                 ' that list's highest existing number, e.g. existing max 3 gives 4
                                 ' to all of them.
-                                groupIDB.メドレー番号 = MainForm.frmDockミュージックメドレー設定.lstMusicMedleyAll.Where(Function(group) group.リストID = groupIDB.リストID).Max(Function(x) x.メドレー番号) + 1
+                                groupIDB.メドレー番号 = MainForm.frmDockミュージックメドレー設定.lstMusicMedleyAll.Where(Function(group) group.リストID = groupIDB.リストID).Select(Function(x) x.メドレー番号).DefaultIfEmpty.Max + 1
                             End Sub)
 
                     End If
@@ -264,7 +264,7 @@ Partial Public Class F0005ミュージックメドレー設定
                                         ' The new number is one past the highest medley number
                                         ' among the other files of the same list.
                                         objImportData.メドレー番号 = MainForm.frmDockミュージックメドレー設定.lstMusicMedleyAll.Where(Function(f) f.リストID = objImportData.リストID _
-                                                                                                          AndAlso f.ファイル重複枝番 <> objImportData.ファイル重複枝番).Max(Function(f) f.メドレー番号) + 1
+                                                                                                          AndAlso f.ファイル重複枝番 <> objImportData.ファイル重複枝番).Select(Function(f) f.メドレー番号).DefaultIfEmpty.Max + 1
                                     End If
                                 End If
 

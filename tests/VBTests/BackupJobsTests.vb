@@ -55,6 +55,12 @@ Public Class BackupJobsTests
     Sub Menu_ExportThenImportReplace()
         Dim tables = {"T_ミュージック", "T_ミュージックメドレー", "T_アートメドレー", "M_グリッド列設定"}
         Dim backup = Environment.CurrentDirectory & "/BackUp", existed = Directory.Exists(backup)
+        ' The export writes what the panes hold: first they are read from the database (as after an import).
+        Answer(DialogResult.OK, Sub()
+                                    Main.frmDockミュージックリスト.SetData_ミュージックリスト_データベース()
+                                    Main.frmDockミュージックメドレー設定.SetData_メドレー設定リスト_データベース()
+                                    Main.frmDockアートメドレー設定.SetData_アートメドレーリスト_データベース()
+                                End Sub)
         Dim before = tables.Select(AddressOf Rows).ToList
         Try
             Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(Main, "tsmiエクスポート"), "OnClick", EventArgs.Empty))
@@ -101,6 +107,9 @@ Public Class BackupJobsTests
         Answer(DialogResult.OK, AddressOf M.SetData_メドレー設定リスト_データベース)
         RoundTrip("T_ミュージックメドレー", Function(n) M.Export_ミュージックメドレー設定(Dir, n), imp, Write("md2.csv", H, T("2", "", "b.mp3", "/bk", "0", "1", "", "", "False", "False", "", "", "False")))
         Refused("T_ミュージックメドレー", imp, Write("md3.csv", H, T("X", "bk3", "c.mp3", "/bk", "0", "1", "", "", "False", "False", "", "", "False")))
+        ' Add mode keeps the pane's rows and numbers each added row after its list's last medley (a list with none: 1).
+        Assert.True(Run(Function(n) M.Import_ミュージックメドレー設定(Dir, n, CM_Const.ImportMode.追加), Write("md4.csv", H, T("1", "", "c.mp3", "/bk", "0", "7", "", "", "False", "False", "", "", "True"), T("9", "", "d.mp3", "/bk", "0", "7", "", "", "False", "False", "", "", "True")))("更新結果"))
+        Assert.Equal({"a.mp3 1", "c.mp3 2", "d.mp3 1"}, Query(Of MD_T_ミュージックメドレー)("SELECT * FROM T_ミュージックメドレー").Select(Function(r) r.ファイル名 & " " & r.メドレー番号).OrderBy(Function(x) x))
     End Sub
 
     ' No export: the playlist names' input history is only imported, replacing the pane's own entries.
