@@ -74,6 +74,12 @@ Partial Public Class F0007アートワーク
                         Try
 
                             変わったデータ = Nothing
+                            ' Each picture in the file's tags is one row (アートINDEX = its position), so saved rows can be matched to them.
+                            Using ft As TagLib.File = TagLib.File.Create(data.フォルダファイル名)
+                                For j As Integer = 0 To ft.Tag.Pictures.Length - 1
+                                    lstFileTagArtWorks.Add(New MD_T_FileTagArtWorks With {.ファイル名 = data.ファイル名, .フォルダパス = data.フォルダパス, .アートINDEX = j, .アートタイプ = CStr(CInt(ft.Tag.Pictures(j).Type)), .更新日時 = data.更新日時})
+                                Next
+                            End Using
                         Catch ex As Exception
                             Exit Sub
                         Finally

@@ -320,6 +320,7 @@ Partial Public Class F0007アートワーク
 
                     'メドレー設定リストから削除
                     Dim SameKey = lstArtWorkSel(i).フォルダファイル名
+                    Dim 削除アートINDEX = DirectCast(lstArtWorkSel(i), Repository.MD_T_アートワーク).アートINDEX
                     lstArtWorkSel.RemoveAt(i)
 
                     lstArtWorkSel.Where(
@@ -331,6 +332,8 @@ Partial Public Class F0007アートワーク
                             ' Every remaining row of the same file has アート番号 lowered by one,
                             ' whatever its position.
                             e.アート番号 = CType(CType(e.アート番号, Int64) - 1, Int64)
+                            ' The pictures after the removed one moved up by one in the file's tags.
+                            If 削除アートINDEX <> -1 AndAlso e.アートINDEX > 削除アートINDEX Then e.アートINDEX -= 1
                         End Sub
                     )
 

@@ -67,7 +67,8 @@ Partial Public Class F0007アートワーク
 
                     ' Index 0 gets the plain song name and later pictures get a suffix. For
                     ' example, song a.mp3 gives a.jpg for index 0 and a(2).png for index 2.
-                    strFullPath_File = txtアート画像出力フォルダ.Text.Trim("\") & "\" & Path.GetFileNameWithoutExtension(CType(lstArtWorkSel(iRowIndex), MD_T_アートワーク).ファイル名) & IIf(CType(lstArtWorkSel(iRowIndex), MD_T_アートワーク).アートINDEX = 0, "", "(" & CType(lstArtWorkSel(iRowIndex), MD_T_アートワーク).アートINDEX & ")") & strExtension
+                    ' Path.Combine gives the platform's separator, which GDI+ (Bitmap.Save) needs as it is.
+                    strFullPath_File = Path.Combine(txtアート画像出力フォルダ.Text.Trim("\"), Path.GetFileNameWithoutExtension(CType(lstArtWorkSel(iRowIndex), MD_T_アートワーク).ファイル名) & IIf(CType(lstArtWorkSel(iRowIndex), MD_T_アートワーク).アートINDEX = 0, "", "(" & CType(lstArtWorkSel(iRowIndex), MD_T_アートワーク).アートINDEX & ")") & strExtension)
 
                     '登録用　アニメーションPNG画像の判定
                     If (lstArtWorkSel(iRowIndex).アートワーク.RawFormat.Equals(ImageFormat.Png) AndAlso

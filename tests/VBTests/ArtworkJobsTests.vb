@@ -1,0 +1,205 @@
+Imports System.Drawing.Imaging
+Imports System.IO
+Imports MusicPlayerMedley
+Imports Repository
+Imports Xunit
+
+' The artwork (F0007, J57–J66) and art-medley (F0008, J67–J77) jobs through the windows the program creates, on small
+' MP3 files made here, each with one picture in its tags, registered as a music folder and read into the music list.
+Public Class ArtworkJobsTests
+
+    Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "art_" & Guid.NewGuid.ToString("N"))).FullName
+    Shared Loaded As Boolean
+
+    ReadOnly Art As F0007アートワーク = Main.frmDockアートワーク
+    ReadOnly Medley As F0008アートメドレー設定 = Main.frmDockアートメドレー設定
+    ReadOnly MusicGrid As DataGridView = Main.frmDockミュージックリスト.dgvMusicList
+
+    ' A png of one colour, w x h.
+    Shared Function Png(name As String, color As Color, Optional w As Integer = 8, Optional h As Integer = 6) As String
+        Dim p = Path.Combine(Dir, name)
+        Using b As New Bitmap(w, h)
+            Using g = Graphics.FromImage(b) : g.Clear(color) : End Using
+            b.Save(p, ImageFormat.Png)
+        End Using
+        Return p
+    End Function
+
+    ' 40 silent MPEG-1 layer III frames with an ID3v2 tag holding one red picture.
+    Shared Sub Mp3(name As String)
+        Dim frame(416) As Byte
+        frame(0) = &HFF : frame(1) = &HFB : frame(2) = &H90 : frame(3) = &H64
+        File.WriteAllBytes(Path.Combine(Dir, name), Enumerable.Repeat(frame, 40).SelectMany(Function(f) f).ToArray)
+        Using t = TagLib.File.Create(Path.Combine(Dir, name))
+            t.Tag.Title = "t_" & name
+            t.Tag.Pictures = {New TagLib.Picture(Png("red.png", Color.Red))}
+            t.Save()
+        End Using
+    End Sub
+
+    Shared Function Pictures(name As String) As TagLib.IPicture()
+        Using t = TagLib.File.Create(Path.Combine(Dir, name))
+            Return t.Tag.Pictures
+        End Using
+    End Function
+
+    ' Registers the folder and re-reads the music list once; switches artwork editing on as the settings screen saves it.
+    Sub Load()
+        If Not Loaded Then
+            Mp3("a.mp3") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3")
+            Dim rp As New RP_T_ミュージックフォルダ With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
+            rp.DA_SQLServer.DBConnectionOpen()
+            Dim tr = rp.DA_SQLServer.BeginTransaction
+            rp.Insert_BulkCopy_T_ミュージックフォルダ({New MD_T_ミュージックフォルダ With {.フォルダパス = Dir, .フォルダ状態区分 = ""}}, tr)
+            tr.Commit()
+            Main.frmDockミュージックリスト.Reflesh_ミュージックリストの読込フォルダを再読込み()
+            Loaded = True
+        End If
+        Main.lstオプション.Single(Function(o) o.項目名 = "アートワーク" AndAlso o.キー = "アートワーク登録機能").値 = Main.frm設定.rdoアートワークの登録機能_使用する.Text
+        Art.SetData_機能解除フラグ_アートワーク保存機能()
+    End Sub
+
+    ' Selects the music list row of this file, as a click does, and lets both windows show it (their Paint step).
+    Sub SelectSong(name As String)
+        Dim rows = CType(MusicGrid.DataSource, IList(Of ET_ミュージックリスト)).ToList
+        Dim i = rows.FindIndex(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名 = name)
+        MusicGrid.CurrentCell = MusicGrid.Rows(i).Cells("タイトル")
+        MusicGrid.ClearSelection()
+        MusicGrid.Rows(i).Selected = True
+        Raise(C(Of Button)(Art, "btn標準値"), "OnClick", EventArgs.Empty)
+        Art.SetData_アートワークリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
+        Medley.SetData_アートメドレーリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
+        Settle()
+    End Sub
+
+    ' The art medley merges on a worker thread (Merge_アートメドレー全曲リスト): wait until none is pending.
+    Sub Settle()
+        Dim count = GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        For n = 1 To 250
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+            If CInt(count.GetValue(Nothing)) = 0 AndAlso n > 10 Then Exit For
+        Next
+    End Sub
+
+    Function ArtRows(name As String) As List(Of ET_アートワーク)
+        Return Art.lstArtWorkSel.Where(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir).ToList
+    End Function
+
+    Function Saved(name As String) As List(Of MD_T_アートワーク)
+        Return Query(Of MD_T_アートワーク)("SELECT * FROM T_アートワーク").Where(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir).OrderBy(Function(r) r.アート番号).ToList
+    End Function
+
+    Function Row(name As String, no As Integer) As Integer
+        Return Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アート番号 = no)
+    End Function
+
+    ' J62 + J61: "アート追加" adds an empty row after the song's picture; a picture set on it is written into the file's
+    ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2.
+    Sub AddPicture(name As String, color As Color)
+        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        grid.CurrentCell = grid.Rows(Row(name, ArtRows(name).Max(Function(r) r.アート番号))).Cells("アート番号")
+        Raise(grid, "OnCellClick", New DataGridViewCellEventArgs(grid.Columns("アート追加").Index, grid.CurrentRow.Index))
+        Art.SetData_アートワーク画像(Png("pic.png", color, 12, 10), Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1))
+    End Sub
+
+    <Fact>
+    Sub SetPicture_StoredInTagsAndTableAndShown()
+        Load()
+        SelectSong("a.mp3")
+        Assert.Equal(0, Assert.Single(ArtRows("a.mp3")).アートINDEX)
+        AddPicture("a.mp3", Color.Blue)
+        Assert.Equal(2, Pictures("a.mp3").Length)
+        Assert.Equal({1, 2}, ArtRows("a.mp3").Select(Function(r) r.アート番号))
+        Assert.Equal(Color.Blue.ToArgb, CType(ArtRows("a.mp3").Single(Function(r) r.アート番号 = 2).アートワーク, Bitmap).GetPixel(1, 1).ToArgb)
+        Assert.Equal({0, 1}, Saved("a.mp3").Select(Function(r) r.アートINDEX))
+        ' J57: loaded again from the database, the song shows the same two pictures.
+        Art.SetData_アートワークリスト_データベース()
+        SelectSong("b.mp3") : SelectSong("a.mp3")
+        Assert.Equal(Saved("a.mp3").Select(Function(r) r.アートID), ArtRows("a.mp3").Select(Function(r) r.アートID))
+    End Sub
+
+    ' J60: the selected rows' pictures are written to the folder as <song>.png and <song>(1).png; a relative folder
+    ' writes nothing.
+    <Fact>
+    Sub Export_WritesImageFiles()
+        Load()
+        SelectSong("b.mp3")
+        AddPicture("b.mp3", Color.Green)
+        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        grid.ClearSelection()
+        ArtRows("b.mp3").ForEach(Sub(r) grid.Rows(Art.lstArtWorkSel.IndexOf(r)).Selected = True)
+        Dim box = C(Of TextBox)(Art, "txtアート画像出力フォルダ")
+        box.Text = "relative\out"
+        Raise(C(Of Button)(Art, "btn一括出力_アート画像出力フォルダ"), "OnClick", EventArgs.Empty)
+        Assert.False(Directory.Exists("relative"))
+        box.Text = Path.Combine(Dir, "out")
+        Raise(C(Of Button)(Art, "btn一括出力_アート画像出力フォルダ"), "OnClick", EventArgs.Empty)
+        Assert.Equal({"b(1).png", "b.png"}, Directory.GetFiles(Path.Combine(Dir, "out")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Using img = Image.FromFile(Path.Combine(Dir, "out", "b(1).png"))
+            Assert.Equal(New Size(12, 10), img.Size)
+        End Using
+    End Sub
+
+    ' J63 + J64: a row dropped above another rewrites the file's picture order and renumbers アート番号; deleting a
+    ' picture (OK) takes it out of the file and the table and renumbers the rest; Cancel deletes nothing.
+    <Fact>
+    Sub ReorderAndDelete_ChangeArtNumbers()
+        Load()
+        SelectSong("c.mp3")
+        AddPicture("c.mp3", Color.Blue)
+        Dim ids = ArtRows("c.mp3").Select(Function(r) r.アートID).ToList
+        ' The grid's row drag moves the second row above the first in its list, then hands the drop to the window.
+        Dim moved = Art.lstArtWorkSel(Row("c.mp3", 2))
+        Art.lstArtWorkSel.Remove(moved)
+        Art.lstArtWorkSel.Insert(Row("c.mp3", 1), moved)
+        Art.SetData_アートワーク画像("", Row("c.mp3", 1))
+        Assert.Equal({ids(1), ids(0)}, Saved("c.mp3").Select(Function(r) r.アートID))
+        Assert.Equal(Color.Blue.ToArgb, New Bitmap(New MemoryStream(Pictures("c.mp3")(0).Data.Data)).GetPixel(1, 1).ToArgb)
+        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        grid.ClearSelection()
+        grid.Rows(Row("c.mp3", 1)).Selected = True
+        Answer(DialogResult.Cancel, Sub() Art.RowDelete_メドレー設定リスト選択行削除())
+        Assert.Equal(2, Saved("c.mp3").Count)
+        Answer(DialogResult.OK, Sub() Art.RowDelete_メドレー設定リスト選択行削除())
+        Dim rest = Assert.Single(Saved("c.mp3"))
+        Assert.Equal({ids(0), 1, 0}, {rest.アートID, rest.アート番号, rest.アートINDEX})
+        Assert.Equal(Color.Red.ToArgb, New Bitmap(New MemoryStream(Assert.Single(Pictures("c.mp3")).Data.Data)).GetPixel(1, 1).ToArgb)
+    End Sub
+
+    ' J68 + J71 + J69 + J70 + J76: the song's default row (its first picture, 00:00:00.000 to its length) and a row
+    ' added under it, given F0007's second picture in the picker and a start time, are saved and come back after a reload.
+    <Fact>
+    Sub ArtMedleyRow_AddedTimedSaved_ComesBack()
+        Load()
+        SelectSong("d.mp3")
+        AddPicture("d.mp3", Color.Blue)
+        SelectSong("a.mp3") : SelectSong("d.mp3")
+        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim mine = Function() Medley.lstArtMedleySel.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "d.mp3").ToList
+        Assert.Equal("00:00:01", Assert.Single(mine()).メドレー終了時間)
+        grid.CurrentCell = grid.Rows(Medley.lstArtMedleySel.IndexOf(mine()(0))).Cells("ファイル名")
+        Medley.AddRow_アートメドレー追加()
+        Settle()
+        Dim added = mine()(1)
+        Dim i = Medley.lstArtMedleySel.IndexOf(added)
+        ' J69: the picker lists F0007's pictures of the song; choosing the second sets the row's アートINDEX.
+        Medley.SetData_Dgvアートワーク選択リスト(added.フォルダファイル名)
+        Dim picks = CType(Medley.Dgvアートワーク選択リスト.DataGridView.DataSource, IList(Of ET_アートワーク選択リスト))
+        Assert.Equal({1, 2}, picks.Select(Function(p) p.アート番号))
+        Medley.Dgvアートワーク選択リスト_選択元RowIndex = i
+        Medley.Dgvアートワーク選択リスト_選択(1)
+        Settle()
+        Assert.Equal(1, added.アートINDEX)
+        ' J70: a start time typed with 5 ms is kept as "005".
+        grid.Rows(i).Cells("メドレー開始時間").Value = "00:00:00"
+        grid.Rows(i).Cells("メドレー開始時間ミリ秒").Value = "5"
+        Raise(grid, "OnCellEndEdit", New DataGridViewCellEventArgs(grid.Columns("メドレー開始時間ミリ秒").Index, i))
+        Settle()
+        Assert.True(Main.frmDockアートメドレー設定.UpDate_アートメドレー設定())
+        Medley.SetData_アートメドレーリスト_データベース()
+        Dim back = Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "d.mp3").ToList
+        Assert.Equal({"0|000", "1|005"}, back.Select(Function(r) r.アートINDEX & "|" & r.メドレー開始時間ミリ秒))
+    End Sub
+
+End Class
