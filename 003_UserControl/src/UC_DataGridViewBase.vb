@@ -50,7 +50,13 @@ Public Class UC_DataGridViewTimeUpDownCell
     ''' must stay that type.
     ''' </summary>
     Public Overrides Sub InitializeEditingControl(rowIndex As Integer, initialFormattedValue As Object, dataGridViewCellStyle As DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' Under Mono the text-box cell's base puts its own shared text box in as the grid's editing control,
+        ' so there the time editor that BeginEdit made is kept and is only told its grid.
+        If Type.GetType("Mono.Runtime") Is Nothing Then
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        Else
+            CType(DataGridView.EditingControl, IDataGridViewEditingControl).EditingControlDataGridView = DataGridView
+        End If
         Dim ctl As UC_DataGridViewTimeUpDownEditingControl = CType(DataGridView.EditingControl, UC_DataGridViewTimeUpDownEditingControl)
 
 

@@ -225,10 +225,11 @@ Public Class UC_DataGridViewTimeUpDownEditingControl
         If intFocusCnt = 0 Then
             '---# 操作上ありえないが+を押すと日付が変わる
             '---# フォーカスが時に無ければ-減らす送信処理してフォーカスを時間にする
+            ' "-" as a plain key: Mono's SendKeys takes no single character in braces.
             Me.Focus()
-            SendKeys.Send("{-}")
+            SendKeys.Send("-")
             Me.Focus()
-            SendKeys.Send("{-}")
+            SendKeys.Send("-")
             Me.Focus()
         End If
         intFocusCnt += 1
