@@ -287,11 +287,11 @@ Partial Public Class F0006プレイリスト
     End Function
     ''' <summary>
     ''' Rewrites the playlist names (T_AutoComplete rows of プレイリスト.txtプレイリスト名) from the name
-    ''' pop-up's list, inside the caller's transaction. A failing insert throws to the caller.
+    ''' pop-up's list, inside the caller's transaction. False when the delete fails.
     ''' </summary>
     Public Function UpDate_プレイリスト名_T_AutoComplete(tran As System.Data.IDbTransaction) As Boolean
         Dim dctKey As New Dictionary(Of String, String) From {{"コントロールID", "プレイリスト.txtプレイリスト名"}}
-        T_AutoComplete.Delete_T_AutoComplete(dctKey, tran)
+        If T_AutoComplete.Delete_T_AutoComplete(dctKey, tran) < 0 Then Return False
         Dim lst As New List(Of UserControl.MD_T_AutoComplete)(Me.AutoCompleteプレイリスト名.lstAutoComplete.Where(Function(w) w.コントロールID = dctKey("コントロールID")))
         If lst.Count > 0 Then T_AutoComplete.Insert_BulkCopy_T_AutoComplete(lst, tran)
         Return True

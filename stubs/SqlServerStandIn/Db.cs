@@ -340,7 +340,8 @@ namespace SqlServerStandIn
 
             if (names.Count == 0)
             {
-                w.Done(doneToken, (more ? 0x01 : 0) | (affected >= 0 ? 0x10 : 0), Math.Max(affected, 0));
+                // A command code other than SELECT (0xC1): SqlClient counts DONE's rows only for those.
+                w.Done(doneToken, (more ? 0x01 : 0) | (affected >= 0 ? 0x10 : 0), Math.Max(affected, 0), 0xC3);
                 return;
             }
             // Convert every value first: a conversion error answers the statement with an error only.

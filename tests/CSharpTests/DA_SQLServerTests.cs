@@ -103,7 +103,7 @@ namespace CSharpTests
                 Assert.Null(rows[0].フォルダ状態区分);
 
                 trans = da.BeginTransaction();
-                da.Execute(da.connection, "DELETE FROM T_ミュージックフォルダ", trans);
+                Assert.Equal(2, da.Execute(da.connection, "DELETE FROM T_ミュージックフォルダ WHERE 1 = 1", trans));
                 da.ExecuteSqlBulkCopyByList(da.connection, new List<MD_Folder> { new MD_Folder { フォルダパス = @"C:\曲\C" } }, trans);
                 Assert.Single(Folders(da, trans));
                 da.RollbackTransaction(trans);
