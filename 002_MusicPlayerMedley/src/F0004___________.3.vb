@@ -127,8 +127,8 @@ Partial Public Class F0004ミュージックプレイヤー
         Dim intPIndex As Integer
         ' If the medley count minus the current number is zero or more, the key is read from the
         ' other instance. For example, count 3 and current 2 gives 1, so the other instance is
-        ' used.
-        If ミュージックメドレー対象曲情報.Count - 再生中ミュージックメドレー番号 >= 0 Then
+        ' used. Without medley data (no medley played yet) the key is this instance's.
+        If Not IsNothing(ミュージックメドレー対象曲情報) AndAlso ミュージックメドレー対象曲情報.Count - 再生中ミュージックメドレー番号 >= 0 Then
             intPIndex = IIf(PIndex = PlayerInstance.Ins1, PlayerInstance.Ins2, PlayerInstance.Ins1)
         Else
             intPIndex = PIndex

@@ -238,7 +238,7 @@ Public Class F0009歌詞ビュー
     ''' <summary>
     ''' The save button is hidden when the selected list file is the one loaded in the current
     ''' player, compared by Source.OriginalString and ignoring case under Option Compare Text. This
-    ''' only acts while the selected row is shown.
+    ''' only acts while the selected row is shown, and shows the button again only while saving is switched on.
     ''' </summary>
     Public Sub SetVisible_保存ボタン()
         Select Case Me.chk再生中曲の歌詞表示.Checked
@@ -251,7 +251,7 @@ Public Class F0009歌詞ビュー
                     AndAlso フォルダファイル名_ミュージックリスト = MainForm.frmDockミュージックプレイヤー.Player(id).Source.OriginalString Then
                     Me.btn保存.Visible = False
                 Else
-                    Me.btn保存.Visible = True
+                    Me.btn保存.Visible = Me.bln機能解除フラグ_歌詞保存機能
                 End If
         End Select
     End Sub

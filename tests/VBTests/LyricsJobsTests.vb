@@ -48,7 +48,8 @@ Public Class LyricsJobsTests
         End Try
     End Sub
 
-    ' The player's timer step hides the save button while the player holds the selected file.
+    ' The player's timer step hides the save button while the player holds the selected file, and shows it otherwise
+    ' only while saving is switched on.
     <Fact>
     Sub SaveButton_HidesWhileThePlayerHoldsTheFile()
         PlayerJobsTests.Mp3("y3.mp3")
@@ -66,6 +67,10 @@ Public Class LyricsJobsTests
             p.Play_停止()
             V.SetVisible_保存ボタン()
             Assert.True(V.btn保存.Visible)
+            SaveOption(False)
+            V.chk再生中曲の歌詞表示.Checked = False
+            V.SetVisible_保存ボタン()
+            Assert.False(V.btn保存.Visible)
         Finally
             V.chk再生中曲の歌詞表示.Checked = True
             SaveOption(False)

@@ -161,6 +161,20 @@ Public Class PlayerJobsTests
         Assert.Equal({0, 1, 2}, seen.Skip(k).Concat(seen.Take(k)).Select(Function(m) CInt(m)))
     End Sub
 
+    ' At a track's end (the timer's step) repeat-one plays the same row again and counts the play.
+    <Fact>
+    Sub RepeatOne_AtTrackEndPlaysTheSameRowAgain()
+        If P.btnメドレー.Checked Then Click("btnメドレー")
+        Dim l = Active(1, "r1.mp3", "r2.mp3")
+        Click("btn再生")
+        While P.連続再生選択状態 <> F0004ミュージックプレイヤー.連続再生選択.繰返し一曲
+            Click("btn連続再生")
+        End While
+        P.Play_連続再生()
+        Assert.Equal(Dir & "\r2.mp3", Src())
+        Assert.Equal(2, l(1).再生数)
+    End Sub
+
     ' The volume bar sets Volume (value / 100); the mute button mutes and gives the level back.
     <Fact>
     Sub VolumeAndMute_ReachThePlayer()
