@@ -252,8 +252,8 @@ Partial Public Class F0003ミュージックリスト
         Dim boolSucess As Boolean
 
         ' The first visible row is taken before the list is rebuilt, so the scroll position can be
-        ' restored afterwards.
-        Dim intFirstDisplayedCell_RowIndex As Integer = dgvMusicList.FirstDisplayedCell.RowIndex
+        ' restored afterwards. The first scrolling row is that row (Mono leaves FirstDisplayedCell unset).
+        Dim intFirstDisplayedCell_RowIndex As Integer = dgvMusicList.FirstDisplayedScrollingRowIndex
         Dim intスクロールバー表示_先頭行位置より上行の選択行数 As Integer = 0
 
         Dim int選択行数 As Integer = dgvMusicList.SelectedRows.Count

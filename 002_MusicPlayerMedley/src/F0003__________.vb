@@ -203,10 +203,10 @@ Partial Public Class F0003ミュージックリスト
         Next
 
         ' Clearing DataSource first forces the grid to rebind, even when lstMusicList is the same
-        ' instance it already shows.
-        Call SetData_ミュージックリスト_並替え時編集()
+        ' instance it already shows. The renumbering then works on the new list.
         Me.dgvMusicList.DataSource = Nothing
         Me.dgvMusicList.DataSource = lstMusicList
+        Call SetData_ミュージックリスト_並替え時編集()
 
         MainForm.SetData_ステータスバー()
 

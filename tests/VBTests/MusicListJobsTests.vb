@@ -1,0 +1,187 @@
+Imports System.IO
+Imports MusicPlayerMedley
+Imports Repository
+Imports SystemCommon
+Imports Xunit
+
+' The music list's jobs (F0003, J08–J20) through the window the program creates, on a folder of small MP3 files
+' made here, registered as a music folder and read in by the list's own re-read (J09).
+Public Class MusicListJobsTests
+
+    Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mlj_" & Guid.NewGuid.ToString("N"))).FullName
+    Shared Loaded As Boolean
+
+    ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
+    ReadOnly Grid As DataGridView = C(Of DataGridView)(List, "dgvMusicList")
+
+    ' 40 silent MPEG-1 layer III frames (128 kbps, 44.1 kHz), with an ID3v2 title and lyrics when given.
+    Shared Sub Mp3(name As String, Optional lyrics As String = Nothing)
+        Dim frame(416) As Byte
+        frame(0) = &HFF : frame(1) = &HFB : frame(2) = &H90 : frame(3) = &H64
+        File.WriteAllBytes(Path.Combine(Dir, name), Enumerable.Repeat(frame, 40).SelectMany(Function(f) f).ToArray)
+        Using t = TagLib.File.Create(Path.Combine(Dir, name))
+            t.Tag.Title = "t_" & name
+            t.Tag.Lyrics = lyrics
+            t.Save()
+        End Using
+    End Sub
+
+    ' Registers the folder once (as the folder dialog saves it); every test re-reads the folders (J09), which puts
+    ' its files back in the list whatever other tests left there.
+    Sub Load()
+        If Not Loaded Then
+            Mp3("a.mp3", "la la") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3") : Mp3("e.mp3")
+            Dim rp As New RP_T_ミュージックフォルダ With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
+            rp.DA_SQLServer.DBConnectionOpen()
+            Dim tr = rp.DA_SQLServer.BeginTransaction
+            rp.Insert_BulkCopy_T_ミュージックフォルダ({New MD_T_ミュージックフォルダ With {.フォルダパス = Dir, .フォルダ状態区分 = ""}}, tr)
+            tr.Commit()
+            Loaded = True
+        End If
+        List.Reflesh_ミュージックリストの読込フォルダを再読込み()
+    End Sub
+
+    Function Rows() As List(Of ET_ミュージックリスト)
+        Return CType(Grid.DataSource, IList(Of ET_ミュージックリスト)).ToList
+    End Function
+
+    Function Mine() As List(Of ET_ミュージックリスト)
+        Return Rows.Where(Function(m) m.フォルダパス = Dir).ToList
+    End Function
+
+    ' Selects the rows of these files (the first one current), as a click and ctrl-clicks do.
+    Sub SelectFiles(ParamArray names As String())
+        Dim idx = names.Select(Function(n) Rows.FindIndex(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名 = n)).ToList
+        Grid.CurrentCell = Grid.Rows(idx(0)).Cells("タイトル")
+        Grid.ClearSelection()
+        idx.ForEach(Sub(i) Grid.Rows(i).Selected = True)
+    End Sub
+
+    ' J09 + J08: the re-read reads each new file's tags and length/bit rate and saves the list and grid layout; loading
+    ' the list again marks a changed file "UP" and a missing one "×".
+    <Fact>
+    Sub ReRead_ThenLoad_MarksChangedAndMissingFiles()
+        Load()
+        Dim a = Mine.Single(Function(m) m.ファイル名 = "a.mp3")
+        Assert.Equal({"t_a.mp3", "00:00:01", "128 Kbps"}, {a.タイトル, a.長さ, a.ビットレート})
+        Assert.Equal(5, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).Count)
+        Assert.NotEmpty(Query(Of MD_M_グリッド列設定)("SELECT * FROM M_グリッド列設定 WHERE グリッド名 = 'dgvMusicList'"))
+        File.SetLastWriteTime(Path.Combine(Dir, "d.mp3"), Date.Now.AddDays(-3))
+        File.Move(Path.Combine(Dir, "e.mp3"), Path.Combine(Dir, "e.tmp"))
+        Try
+            List.SetData_ミュージックリスト_データベース()
+            Assert.Equal("UP", Mine.Single(Function(m) m.ファイル名 = "d.mp3").ファイル状態区分)
+            Assert.Equal("×", Mine.Single(Function(m) m.ファイル名 = "e.mp3").ファイル状態区分)
+            Assert.Equal("", Mine.Single(Function(m) m.ファイル名 = "b.mp3").ファイル状態区分)
+        Finally
+            File.Move(Path.Combine(Dir, "e.tmp"), Path.Combine(Dir, "e.mp3"))
+        End Try
+    End Sub
+
+    ' J10: double-clicking a row hands the list and the row to the player, which plays that file.
+    <Fact>
+    Sub Play_HandsTheRowToThePlayer()
+        Load()
+        SelectFiles("b.mp3")
+        Raise(Grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, Grid.CurrentRow.Index))
+        Dim player = Main.frmDockミュージックプレイヤー
+        Assert.Equal(F0003ミュージックリスト.Title, player.アクティブリスト)
+        Assert.Equal(Rows.Count, player.再生リスト.Count)
+        Dim players As Object = CallByName(player, "Player", CallType.Get)
+        Assert.Equal(Path.Combine(Dir, "b.mp3"), CStr(players(player.PIndex).再生曲キー("フォルダファイル名")).Replace("\", "/"))
+    End Sub
+
+    ' J12: the row-move box takes numbers from 1 to the row count only (a larger one becomes the row count); the
+    ' selection goes before the row of that number, and the selected row's own number moves nothing.
+    <Fact>
+    Sub MoveRow_NumberIsKeptInRange()
+        Load()
+        Dim first = Rows(0).フォルダファイル名
+        Grid.CurrentCell = Grid.Rows(0).Cells("タイトル")
+        Grid.ClearSelection() : Grid.Rows(0).Selected = True
+        Raise(C(Of ToolStripItem)(List, "tsmi行移動"), "OnClick", EventArgs.Empty)
+        Dim box = List.FormContextMenuStripContents行移動設定.txt行移動設定
+        Assert.Equal(1D, box.Value)
+        Assert.False(List.選択行移動(1))
+        Assert.Equal(first, Rows(0).フォルダファイル名)
+        box.Text = "9999"
+        List.ControlsKeyDown_行移動設定(box, box, New KeyEventArgs(Keys.Enter))
+        Assert.Equal(CDec(Grid.RowCount), box.Value)
+        Assert.Equal(first, Rows(Grid.RowCount - 2).フォルダファイル名)
+        Assert.Equal(Enumerable.Range(1, Grid.RowCount), Rows.Select(Function(m) m.並び順))
+    End Sub
+
+    ' J17: the random view orders the list by ランダム値 with " [ランダム]" in the title; switching it off returns to
+    ' the standard order and title.
+    <Fact>
+    Sub RandomView_AndBack()
+        Load()
+        Dim menu = C(Of ToolStripMenuItem)(List, "tsmiランダムリスト表示")
+        Try
+            menu.Checked = False
+            Assert.Equal(Rows.OrderBy(Function(m) m.並び順標準).Select(Function(m) m.フォルダファイル名), Rows.Select(Function(m) m.フォルダファイル名))
+            Assert.DoesNotContain("[ランダム]", List.Text)
+            Rows.ForEach(Sub(m) m.ランダム値 = 1000 - m.並び順)
+            menu.Checked = True
+            Assert.EndsWith(" [ランダム]", List.Text)
+            Assert.Equal(Rows.OrderBy(Function(m) m.ランダム値).Select(Function(m) m.ランダム値), Rows.Select(Function(m) m.ランダム値))
+            menu.Checked = False
+            Assert.DoesNotContain("[ランダム]", List.Text)
+            Assert.Equal(Enumerable.Range(1, Grid.RowCount), Rows.Select(Function(m) m.並び順))
+        Finally
+            menu.Checked = True
+        End Try
+    End Sub
+
+    ' J18: widths set in the column pop-up reach the grid, and the list's save writes them to M_グリッド列設定.
+    <Fact>
+    Sub ColumnLayout_SavedToGridSettings()
+        Load()
+        List.SetData_DgvSettingMusicList()
+        Dim rows = CType(List.DgvSettingMusicList.DataGridView.DataSource, IList(Of ET_グリッド設定_表示非表示ソート順))
+        Dim width = If(Grid.Columns("アルバム").Width = 123, 124, 123)
+        rows.Single(Function(r) r.列ID = "アルバム").列幅 = width
+        rows.Single(Function(r) r.列ID = "コメント").表示 = False
+        Raise(List.DgvSettingMusicList.PanelCtrlRowTop1.Controls("btnDgvSettingMusicList_CtrlRowTop1_設定"), "OnClick", EventArgs.Empty)
+        Assert.Equal(width, Grid.Columns("アルバム").Width)
+        Assert.True(List.UpDate_ミュージックリスト())
+        Dim saved = Query(Of MD_M_グリッド列設定)("SELECT * FROM M_グリッド列設定 WHERE グリッド名 = 'dgvMusicList'")
+        Assert.Equal(width, saved.Single(Function(s) s.項目名 = "アルバム").列幅)
+        Assert.False(saved.Single(Function(s) s.項目名 = "コメント").表示)
+    End Sub
+
+    ' J19: the file name (without extension) becomes the Title tag of the selected file, on disk and in the list.
+    <Fact>
+    Sub FileNameToTitle_WritesTheTag()
+        Load()
+        SelectFiles("b.mp3")
+        Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(List, "tsmiファイル名をタイトルへ設定"), "OnClick", EventArgs.Empty))
+        Using t = TagLib.File.Create(Path.Combine(Dir, "b.mp3"))
+            Assert.Equal("b", t.Tag.Title)
+        End Using
+        Assert.Equal("b", Mine.Single(Function(m) m.ファイル名 = "b.mp3").タイトル)
+    End Sub
+
+    ' J20: lyrics go to <file>.txt in the option's folder; a file without lyrics is 対象外 and an unreadable one 出力NG.
+    <Fact>
+    Sub LyricsExport_CountsOkNgAndSkipped()
+        Load()
+        Dim opt = Main.lstオプション.Single(Function(o) o.キー = "txt歌詞データフォルダ")
+        Dim keep = opt.値, outDir = Path.Combine(Dir, "lyrics")
+        Dim cf = Path.Combine(Dir, "c.mp3")
+        Try
+            opt.値 = outDir
+            SelectFiles("a.mp3", "b.mp3", "c.mp3")
+            File.Move(cf, cf & ".bak")
+            Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(List, "tsmi歌詞データファイル出力"), "OnClick", EventArgs.Empty))
+            Assert.Equal("la la", File.ReadAllText(Path.Combine(outDir, "a.mp3.txt")).Trim)
+            Assert.Equal({"a.mp3.txt"}, Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)))
+            Dim log = File.ReadAllText(CM_Log.出力フォルダ名 & CM_Log.出力ファイル名)
+            Assert.Contains("出力OK：a.mp3" & Environment.NewLine & "対象外：b.mp3" & Environment.NewLine & "出力NG：c.mp3", log)
+        Finally
+            opt.値 = keep
+            If File.Exists(cf & ".bak") Then File.Move(cf & ".bak", cf)
+        End Try
+    End Sub
+
+End Class
