@@ -141,7 +141,7 @@ Partial Public Class F0004ミュージックプレイヤー
 
               Dim binData As Byte()
               Dim IsAnimation As Integer
-              If FileTag.Tag.Pictures.Length >= アートメドレー対象曲アート.アートINDEX Then
+              If FileTag.Tag.Pictures.Length > アートメドレー対象曲アート.アートINDEX Then
                 binData = FileTag.Tag.Pictures(アートメドレー対象曲アート.アートINDEX).Data.Data
                 Dim t_pic As System.Drawing.Image
 

@@ -74,6 +74,7 @@ Public Class LyricsJobsTests
         Finally
             V.chk再生中曲の歌詞表示.Checked = True
             SaveOption(False)
+            p.Play_再生()
         End Try
     End Sub
 

@@ -107,6 +107,8 @@ Public Class PlayerJobsTests
         Assert.False(P.IsPause)
         Assert.Null(Src())
         Assert.Equal(0, P.gtbシークバー.Value)
+        ' A stop drops the players; play again so that windows reading Player(PIndex) afterwards find one.
+        Click("btn再生")
     End Sub
 
     ' Previous from the first row wraps to the last; next from the last wraps to the first; next skips "×" rows.
@@ -209,7 +211,6 @@ Public Class PlayerJobsTests
             Assert.Equal(Dir & "\d1.mp3", CObj(P.Player(P.PIndexBkGround)).Source.OriginalString)
         Finally
             Click("btnメドレー")
-            Click("btn停止")
         End Try
     End Sub
 
