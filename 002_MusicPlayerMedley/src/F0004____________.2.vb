@@ -631,7 +631,7 @@ Partial Public Class F0004ミュージックプレイヤー
 
         ' ミュージックリストが0件の場合
 
-        If 再生リスト.Count = 0 Then
+        If IsNothing(再生リスト) OrElse 再生リスト.Count = 0 Then
             '   ログ
             Exit Sub
         End If

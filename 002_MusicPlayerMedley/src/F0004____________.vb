@@ -261,6 +261,8 @@ Partial Public Class F0004ミュージックプレイヤー
 
   Public Function Play_再生() As Boolean
     Try
+      ' Nothing plays while no list is active (the play button on an empty music list after the start).
+      If IsNothing(再生リスト) OrElse 再生リスト.Count = 0 Then Return False
       Dim ts_時間 As TimeSpan = Nothing
       ' When resuming, the seek bar value is the resume position in milliseconds.
       If IsPause = True Then

@@ -90,6 +90,21 @@ Public Class PlayerJobsTests
         Assert.Equal(0, l(0).再生数)
     End Sub
 
+    ' Before any list is active (an empty music list at the start) play and next do nothing.
+    <Fact>
+    Sub PlayAndNext_WithoutAnActiveListDoNothing()
+        Active(0, "e1.mp3")
+        Dim keep = P.再生リスト
+        Try
+            P.再生リスト = Nothing
+            Assert.False(P.Play_再生())
+            Click("btn次曲へ")
+            Click("btn前曲へ")
+        Finally
+            P.再生リスト = keep
+        End Try
+    End Sub
+
     <Fact>
     Sub PauseThenStop_HoldThenCloseThePlayer()
         Active(0, "s1.mp3")
