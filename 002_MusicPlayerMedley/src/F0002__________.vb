@@ -84,10 +84,10 @@ Public Class F0002ミュージックフォルダ
     Private Sub F0002ミュージックフォルダ管理_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         ' Only a close that will proceed is handled. A close started by the user reports Cancel,
-        ' so the caller sees it as not saved.
+        ' so the caller sees it as not saved; a save's OK stays (Mono reports that close as UserClosing too).
         If e.Cancel = False Then
             'フォームを閉じる時にダイアログ結果をセット
-            If e.CloseReason = CloseReason.UserClosing Then
+            If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult <> DialogResult.OK Then
                 'ユーザ操作で閉じられようとしているとき
                 Me.DialogResult = DialogResult.Cancel
             End If
