@@ -73,6 +73,10 @@ Public Class UC_FormContextMenuStrip
         End With
         ctrl.Margin = ItemPadding
         AddControl(ctrl)
+        ' The pop-up takes the size of its rows, as a context menu does; a caller wanting another size sets it afterwards.
+        ' (Mono's table layout reports no preferred width: the widest row gives it.)
+        Dim w = TableLayputPanelControls.Controls.Cast(Of Control).Max(Function(c) Math.Max(c.Width, c.PreferredSize.Width) + c.Margin.Horizontal)
+        Me.ClientSize = New Size(w, TableLayputPanelControls.GetPreferredSize(Size.Empty).Height)
     End Sub
 
     Private Sub AddControl(ctrl As Control)
