@@ -236,7 +236,7 @@ Public Class PlayerJobsTests
         Active(0, "k1.mp3")
         Click("btn再生")
         Dim players = P.Player
-        P.tsmiミニプレイヤー.PerformClick()
+        P.tsmiミニプレイヤー.Checked = True ' CheckOnClick: a click checks it
         Dim mini = Main.frmDockミュージックプレイヤー
         Assert.NotSame(P, mini)
         Assert.True(P.IsDisposed)
@@ -244,7 +244,7 @@ Public Class PlayerJobsTests
         Assert.True(mini.Visible)
         Assert.Same(players, mini.Player)
         Assert.Equal(Dir & "\k1.mp3", CObj(mini.Player(mini.PIndex)).Source.OriginalString)
-        mini.tsmiミニプレイヤー.PerformClick()
+        mini.tsmiミニプレイヤー.Checked = False
         Assert.Same(mini, Main.frmDockミュージックプレイヤー)
         Assert.Same(Main.DockPanelMusicMain, mini.DockPanel)
         Assert.Equal(WeifenLuo.WinFormsUI.Docking.DockState.DockLeft, mini.DockState)
