@@ -20,9 +20,9 @@ for dll in tests/CSharpTests/bin/Debug/CSharpTests.dll tests/VBTests/bin/Debug/V
   [ -f "$dll" ] || continue
   xml=$(mktemp)
   if [ -n "${DISPLAY:-}" ]; then
-    mono "$runner" "$dll" -noappdomain -xml "$xml" || rc=1
+    timeout 1800 mono "$runner" "$dll" -noappdomain -xml "$xml" || rc=1
   else
-    xvfb-run -a mono "$runner" "$dll" -noappdomain -xml "$xml" || rc=1
+    timeout 1800 xvfb-run -a mono "$runner" "$dll" -noappdomain -xml "$xml" || rc=1
   fi
   p=$(grep -o 'passed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9); f=$(grep -o 'failed="[0-9]*"' "$xml" | head -1 | tr -dc 0-9)
   passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0})); rm -f "$xml"
