@@ -16,8 +16,7 @@ Public Class MedleyPlaylistJobsTests
     ReadOnly PL As F0006プレイリスト = Main.frmDockプレイリスト
     ReadOnly PName As Control = C(Of Control)(PL, "txtプレイリスト名")
 
-    ' Binds the music list to these songs (3:20 long), selects them and lets the medley pane follow the selection (J40).
-    ' Dispose puts the music list's own rows back.
+    ' Songs: the music list shows these songs (3:20), all selected, and the medley pane follows (J40). Dispose restores it.
     ReadOnly KeepAll = List.lstMusicListAll, KeepDs = List.dgvMusicList.DataSource
     Sub Dispose() Implements IDisposable.Dispose
         List.lstMusicListAll = KeepAll
@@ -47,11 +46,15 @@ Public Class MedleyPlaylistJobsTests
         Return CType(PL.dgvPlayList.DataSource, IList(Of ET_ミュージックリスト)).Select(Function(m) m.ファイル名 & m.ファイル重複枝番表示)
     End Function
 
+    Shared Function Span(m As ET_ミュージックメドレー設定) As String
+        Return m.メドレー開始時間 & "-" & m.メドレー終了時間
+    End Function
+
     Function Segs() As List(Of ET_ミュージックメドレー設定)
         Return Medley.lstMusicMedleySel.ToList
     End Function
 
-    ' The merge into lstMusicMedleyAll runs as a task (counted in a shared field); the window's thread finishes it.
+    ' The merge into lstMusicMedleyAll runs as a counted task, finished on the window's thread.
     Sub WaitMerge()
         Dim f = GetType(F0005ミュージックメドレー設定).GetField("threadCount_Merge_ミュージックメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         Dim t = Date.Now.AddSeconds(10)
@@ -92,12 +95,12 @@ Public Class MedleyPlaylistJobsTests
         WaitMerge()
     End Sub
 
-    ' J40 + J43 + J41 + J48: a song gets its default segment; 追加 adds a second one below it; its times are typed;
-    ' the save (as the main window does on closing) writes them and a reload (J39) brings them back.
+    ' J40 + J43 + J41 + J48 (+ J44): a song's default segment; 追加 adds one below; its times typed, saved (as on
+    ' closing) and reloaded (J39).
     <Fact>
     Sub Segment_AddedTimedSaved_ComesBackAfterReload()
         Songs("seg.mp3")
-        Assert.Equal({"00:00:00-00:03:20"}, Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
+        Assert.Equal({"00:00:00-00:03:20"}, Segs.Select(AddressOf Span))
         Click("メドレー追加", 0)
         WaitMerge()
         Assert.Equal({1, 2}, Segs.Select(Function(m) m.メドレー番号))
@@ -106,8 +109,15 @@ Public Class MedleyPlaylistJobsTests
         Assert.True(Medley.UpDate_メドレー設定())
         Medley.SetData_メドレー設定リスト_データベース()
         Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").OrderBy(Function(m) m.メドレー番号).ToList
-        Assert.Equal({"00:00:00-00:03:20", "00:01:00-00:02:30"}, rows.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間))
+        Assert.Equal({"00:00:00-00:03:20", "00:01:00-00:02:30"}, rows.Select(AddressOf Span))
         Assert.Equal(2, Query(Of MD_T_ミュージックメドレー)("SELECT * FROM T_ミュージックメドレー").Where(Function(m) m.ファイル名 = "seg.mp3").Count)
+        ' J44: the Delete key removes the selected segment after OK, from the shown and the full list.
+        Songs("seg.mp3")
+        MGrid.ClearSelection()
+        MGrid.Rows(1).Selected = True
+        Answer(DialogResult.OK, Sub() Raise(MGrid, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        WaitMerge()
+        Assert.Equal({"00:00:00-00:03:20"}, Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").Select(AddressOf Span))
     End Sub
 
     ' J41: each check puts back the value from before the edit; unreadable text also shows an error box.
@@ -120,7 +130,7 @@ Public Class MedleyPlaylistJobsTests
         Songs("chk.mp3")
         Dim shown = Boxes(Sub() Type(col, 0, value))
         Assert.Equal(errorBoxes, shown)
-        Assert.Equal("00:00:00-00:03:20", Segs.Select(Function(m) m.メドレー開始時間 & "-" & m.メドレー終了時間).Single)
+        Assert.Equal("00:00:00-00:03:20", Segs.Select(AddressOf Span).Single)
     End Sub
 
     ' J45 + J46: the range 1番 of a 3:20 song is 10–40 % moved 3 s earlier and 13 s later; the 使用可否 and speed
@@ -142,8 +152,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.All(rows, Sub(m) Assert.Equal("00:00:17-00:01:33/False/1.50", m.メドレー開始時間 & "-" & m.メドレー終了時間 & "/" & m.使用可否 & "/" & CDec(m.再生速度).ToString("0.00")))
     End Sub
 
-    ' Issue 5: the merge query of RP_T_ミュージックメドレー as F0005 sends it (both lists as TYPE_ET_ミュージックメドレー設定):
-    ' a row in both takes the selection's values, a row only in the full list stays, a row only in the selection is added.
+    ' Issue 5: RP_T_ミュージックメドレー's merge as F0005 sends it: the selection's values win, other rows stay, new ones join.
     <Fact>
     Sub MedleyMerge_SelectionWinsKeepsAndAdds()
         Dim rp As New RP_T_ミュージックメドレー With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
@@ -155,8 +164,8 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"1:1.50", "2:1.00", "3:2.00"}, ret.OrderBy(Function(m) m.メドレー番号).Select(Function(m) m.メドレー番号 & ":" & CDec(m.再生速度).ToString("0.00")))
     End Sub
 
-    ' J49–J51: a new name goes into T_AutoComplete with its message; dropped music-list rows join it (the same file
-    ' twice gets branch numbers 1 and 2); 保存 writes its rows with its message and typing the name again reloads them.
+    ' J49–J51: a new name goes into T_AutoComplete (message); dropped rows join (same file twice: branches 1, 2);
+    ' 保存 writes them (message) and typing the name again reloads them.
     <Fact>
     Sub Playlist_NewNameStored_RowsSavedAndReloaded()
         Dim name = "pl_" & Guid.NewGuid.ToString("N")
