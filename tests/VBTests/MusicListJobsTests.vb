@@ -184,4 +184,22 @@ Public Class MusicListJobsTests
         End Try
     End Sub
 
+    ' J22: the play-count pop-up adds the typed number to the selected rows; "-1" counts one play.
+    <Fact>
+    Sub PlayCount_AddsTheTypedNumber()
+        Load()
+        SelectFiles("d.mp3")
+        Dim pop = List.FormContextMenuStripContents再生数設定, box = pop.txt数値設定
+        Dim count = Function() Mine.Single(Function(m) m.ファイル名 = "d.mp3").再生数
+        Dim before = count()
+        pop.SetControls_数値設定("再生数", before, Grid.Font)
+        box.Text = "-1"
+        List.ControlsKeyDown_再生数設定(box, box, New KeyEventArgs(Keys.Enter))
+        Assert.Equal(before + 1, count())
+        pop.SetControls_数値設定("再生数", count(), Grid.Font)
+        box.Text = "3"
+        List.ControlsKeyDown_再生数設定(box, box, New KeyEventArgs(Keys.Enter))
+        Assert.Equal(before + 4, count())
+    End Sub
+
 End Class
