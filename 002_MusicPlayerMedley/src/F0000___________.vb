@@ -93,7 +93,7 @@ Public NotInheritable Class F0000スプラッシュスクリーン
                         Exit For
                     End If
 
-                    Application.DoEvents()
+                    ' No DoEvents here: this is a pool thread (under Mono it took the main window's close message).
                     System.Threading.Thread.Sleep(100)
 
                     '値が上がっている場合のみ更新

@@ -285,9 +285,10 @@ Public Class F0001ミュージックメイン
     ''' <param name="blnイベント">False：ボタンの表示だけを合わせ、DropDownItemClicked の処理（リストの表示）は行わない</param>
     Public Sub SetSplitButton_tsSplitBtn検索対象(blnイベント As Boolean)
         ' フォーカスのあるウィンドウがリストでない時は、選択中のドキュメントタブのリスト
+        ' （ActiveDocument はフォーカスから決まり、Mono では更新されないため、ドキュメントペインの選択タブを見る）
         Dim dc As IDockContent = Me.DockPanelMusicMain.ActiveContent
         If dc IsNot Me.frmDockプレイリスト AndAlso dc IsNot Me.frmDockミュージックリスト Then
-            dc = Me.DockPanelMusicMain.ActiveDocument
+            dc = Me.DockPanelMusicMain.ActiveDocumentPane?.ActiveContent
         End If
 
         Dim tsmi対象 As ToolStripMenuItem

@@ -351,11 +351,11 @@ Public Class F0002ミュージックフォルダ
     Private Sub ミュージックフォルダ行削除()
 
         '選択されている行を全削除
-        For Each selectRow As DataGridViewRow In Me.dgvMusicFolder.SelectedRows
+        For Each selectRow As DataGridViewRow In Me.dgvMusicFolder.SelectedRows.Cast(Of DataGridViewRow).ToList
             If selectRow.IsNewRow = False Then
-                ' With a bound list as the data source, removing the grid row also removes its
-                ' entity, and save copies that list.
-                Me.dgvMusicFolder.Rows.Remove(selectRow)
+                ' The entity is removed from the bound list (save copies that list) and its row goes with it;
+                ' Mono's Rows.Remove drops only the grid row.
+                CType(Me.dgvMusicFolder.DataSource, IList).Remove(selectRow.DataBoundItem)
             End If
         Next
 

@@ -1,0 +1,194 @@
+Imports System.IO
+Imports System.Reflection
+Imports MusicPlayerMedley
+Imports Repository
+Imports Xunit
+
+' Issue 8: the main window's own jobs (J82–J89, J92, J93) through F0001 as the start creates it.
+Public Class MainWindowJobsTests
+
+    Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mwj_" & Guid.NewGuid.ToString("N"))).FullName
+    ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
+
+    Shared Function Item(name As String) As ToolStripMenuItem
+        Return C(Of ToolStripMenuItem)(Main, name)
+    End Function
+
+    ' Opens a modal window with act. One timer on this thread runs the steps on that window one at a time; another
+    ' (a timer's tick doesn't re-enter while a step waits in a nested dialog) answers each message box with the next
+    ' answer (Cancel when none is left) and picks pick in a folder picker.
+    Shared Sub Drive(Of T As Form)(act As Action, answers As DialogResult(), pick As String, ParamArray steps As Action(Of T)())
+        Dim a As New Queue(Of DialogResult)(answers), s As New Queue(Of Action(Of T))(steps), busy = False, seen = False
+        Dim known = Application.OpenForms.Cast(Of Form).ToList
+        Using answer As New Timer With {.Interval = 100}, stepper As New Timer With {.Interval = 100}
+            AddHandler answer.Tick,
+                Sub()
+                    For Each f In Application.OpenForms.Cast(Of Form).Except(known).ToList
+                        If f.GetType.DeclaringType Is GetType(MessageBox) Then
+                            known.Add(f) : f.DialogResult = If(a.Count > 0, a.Dequeue, DialogResult.Cancel)
+                        ElseIf f.GetType.DeclaringType Is GetType(CommonDialog) Then
+                            known.Add(f)
+                            CType(f.GetType.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), FolderBrowserDialog).SelectedPath = pick
+                            f.DialogResult = DialogResult.OK
+                        End If
+                    Next
+                End Sub
+            AddHandler stepper.Tick,
+                Sub()
+                    Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(w) w.Visible)
+                    If f Is Nothing OrElse busy OrElse s.Count = 0 Then Return
+                    If seen Then busy = True : s.Dequeue()(f) : busy = False Else seen = True
+                End Sub
+            answer.Start() : stepper.Start()
+            act()
+        End Using
+    End Sub
+
+    Shared Function Folders() As List(Of String)
+        Return Query(Of MD_T_ミュージックフォルダ)("SELECT * FROM T_ミュージックフォルダ").Select(Function(m) m.フォルダパス).ToList
+    End Function
+
+    ' Silent MPEG-1 layer III frames, enough for TagLib to read a length.
+    Shared Sub Mp3(name As String)
+        Dim frame(416) As Byte
+        frame(0) = &HFF : frame(1) = &HFB : frame(2) = &H90 : frame(3) = &H64
+        File.WriteAllBytes(Path.Combine(Dir, name), Enumerable.Repeat(frame, 40).SelectMany(Function(f) f).ToArray)
+    End Sub
+
+    Function MyRows() As List(Of ET_ミュージックリスト)
+        Return List.lstMusicListAll.Where(Function(m) m.フォルダパス = Dir).ToList
+    End Function
+
+    ' J89 (J03, J04, J06, J09): ファイル → ミュージックフォルダ管理, add a folder through the picker, save; the list re-reads.
+    Sub AddFolder()
+        If Folders.Contains(Dir) Then Return
+        Mp3("x1.mp3") : Mp3("x2.mp3") : File.WriteAllText(Path.Combine(Dir, "note.txt"), "no music")
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+            {DialogResult.Yes}, Dir,
+            Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),
+            Sub(f) Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty))
+    End Sub
+
+    <Fact>
+    Sub MusicFolderDialog_AddAndSave_ListsTheFolderMusic()
+        AddFolder()
+        Assert.Contains(Dir, Folders)
+        Assert.Equal({"x1.mp3", "x2.mp3"}, MyRows.Select(Function(m) m.ファイル名).OrderBy(Function(n) n))
+    End Sub
+
+    ' J05 + J07: a row removed and then cancelled leaves the table as it was.
+    <Fact>
+    Sub MusicFolderDialog_DeleteThenCancel_SavesNothing()
+        AddFolder()
+        Dim listed As Boolean = True
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty), {}, Nothing,
+            Sub(f)
+                Dim grid = C(Of DataGridView)(f, "dgvMusicFolder")
+                Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, ET_ミュージックフォルダ).フォルダパス = Dir)
+                grid.CurrentCell = row.Cells(0)
+                Raise(C(Of Button)(f, "btn削除"), "OnClick", EventArgs.Empty)
+                listed = CType(grid.DataSource, IList(Of ET_ミュージックフォルダ)).Any(Function(m) m.フォルダパス = Dir)
+            End Sub,
+            Sub(f) Raise(C(Of Button)(f, "btnキャンセル"), "OnClick", EventArgs.Empty))
+        Assert.False(listed)
+        Assert.Contains(Dir, Folders)
+    End Sub
+
+    ' J83–J85: オプション → 各種設定; a lyrics folder that doesn't exist is refused with its message; the picker's
+    ' folder is saved to M_オプション.
+    <Fact>
+    Sub Settings_RefuseMissingFolder_SavePickedOne()
+        Dim opt = Main.lstオプション.Single(Function(o) o.キー = "txt歌詞データフォルダ"), before = opt.値
+        Dim Stored = Function() Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値
+        Dim shownOpen = False
+        Try
+            Drive(Of F9001設定)(Sub() Raise(Item("tsmi設定"), "OnClick", EventArgs.Empty),
+                {DialogResult.Yes, DialogResult.OK, DialogResult.Yes}, Dir,
+                Sub(f)
+                    f.txt歌詞データフォルダ.Text = Path.Combine(Dir, "missing")
+                    Raise(f.btn保存, "OnClick", EventArgs.Empty)
+                    shownOpen = f.Visible AndAlso f.DialogResult = DialogResult.None
+                End Sub,
+                Sub(f) Raise(f.btn参照_歌詞データフォルダ, "OnClick", EventArgs.Empty),
+                Sub(f) Raise(f.btn保存, "OnClick", EventArgs.Empty))
+            Assert.True(shownOpen)
+            Assert.Equal(Dir, Stored())
+        Finally
+            opt.値 = before
+            Main.frm設定.UpDate_T_ミュージックフォルダ()
+        End Try
+        Assert.Equal(before, Stored())
+    End Sub
+
+    ' J82: ヘルプ → 情報 shows the version and closes with OK.
+    <Fact>
+    Sub Info_ShowsVersion()
+        Dim text As String = Nothing
+        Drive(Of F9000情報)(Sub() Raise(Item("tsmi情報"), "OnClick", EventArgs.Empty), {}, Nothing,
+            Sub(f)
+                text = C(Of Label)(f, "Version").Text
+                Raise(C(Of Button)(f, "btnOK"), "OnClick", EventArgs.Empty)
+            End Sub)
+        Assert.Contains(My.Application.Info.Version.Major.ToString, text)
+        Assert.DoesNotContain("{0}", text)
+    End Sub
+
+    ' J87: 表示 hides and shows a dock window (its VisibleChanged keeps the check) and the status bar.
+    <Fact>
+    Sub ViewMenu_HidesAndShowsWindowAndStatusBar()
+        Dim frm = Main.frmDockミュージックメドレー設定, tsmi = Item("tsmi表示_ミュージックメドレー設定")
+        If frm.IsHidden Then Raise(tsmi, "OnClick", EventArgs.Empty)
+        Raise(tsmi, "OnClick", EventArgs.Empty)
+        Assert.True(frm.IsHidden) : Assert.False(tsmi.Checked)
+        Raise(tsmi, "OnClick", EventArgs.Empty)
+        Assert.False(frm.IsHidden) : Assert.True(tsmi.Checked)
+        Dim bar = C(Of StatusStrip)(Main, "StatusStripMain")
+        Raise(Item("tsmi表示_ステータスバー"), "OnClick", EventArgs.Empty)
+        Assert.False(bar.Visible)
+        Raise(Item("tsmi表示_ステータスバー"), "OnClick", EventArgs.Empty)
+        Assert.True(bar.Visible)
+    End Sub
+
+    ' J88: ヘルプ → ツールチップ表示 switches the windows' help tooltips.
+    <Fact>
+    Sub HelpMenu_SwitchesTooltips()
+        Dim col = List.dgvMusicList.Columns("ドラッグアンドドロップ")
+        Item("tsmiヘルプ_ツールチップ表示").Checked = True
+        Assert.NotEqual("", col.ToolTipText)
+        Item("tsmiヘルプ_ツールチップ表示").Checked = False
+        Assert.Equal("", col.ToolTipText)
+    End Sub
+
+    ' J92: the status bar counts the lists' rows; the split button follows the active list without showing it.
+    <Fact>
+    Sub StatusBar_And_SplitButton()
+        Main.SetData_ステータスバー()
+        Assert.Equal("ミュージックリスト：" & Main.frmDockミュージックリスト.dgvMusicList.RowCount & "曲", C(Of ToolStripStatusLabel)(Main, "tsslblミュージックリスト").Text)
+        Main.frmDockプレイリスト.Activate()
+        Main.SetSplitButton_tsSplitBtn検索対象(False)
+        Assert.Equal("プレイリスト", C(Of ToolStripSplitButton)(Main, "tsSplitBtn検索対象").Text)
+        Main.frmDockミュージックリスト.Activate()
+        Main.SetSplitButton_tsSplitBtn検索対象(False)
+        Assert.Equal("ミュージックリスト", C(Of ToolStripSplitButton)(Main, "tsSplitBtn検索対象").Text)
+    End Sub
+
+    ' J93: closing saves the music list's play order. The shared window is not closed: its FormClosing is raised as
+    ' closing raises it (the handler saves; closing itself would dispose the window the other tests use). The other
+    ' panes first re-read their tables (as after an import), so their saves write back what other tests put there.
+    <Fact>
+    Sub Closing_SavesPlayOrder()
+        AddFolder()
+        Main.frmDockプレイリスト.SetData_プレイリスト_データベース()
+        Main.frmDockプレイリスト.SetData_AutoComplete()
+        Main.frmDockミュージックメドレー設定.SetData_メドレー設定リスト_データベース()
+        Main.frmDockアートメドレー設定.SetData_アートメドレーリスト_データベース()
+        Dim rows = MyRows()
+        rows(0).並び順 = 9001 : rows(1).並び順 = 9002
+        Raise(Main, "OnFormClosing", New FormClosingEventArgs(CloseReason.UserClosing, False))
+        Dim saved = Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).ToDictionary(Function(m) m.ファイル名, Function(m) m.並び順)
+        Assert.Equal(9001, saved(rows(0).ファイル名))
+        Assert.Equal(9002, saved(rows(1).ファイル名))
+        Assert.False(Main.IsDisposed)
+    End Sub
+
+End Class

@@ -1,0 +1,47 @@
+Imports MusicPlayerMedley
+Imports Repository
+Imports WeifenLuo.WinFormsUI.Docking
+Imports Xunit
+
+' Issue 7: the start as the application framework runs it: the splash F0000 saves its load gauge, the main form F0001
+' creates every dock window and shows it in DockPanelMusicMain, with the options read from M_オプション.
+Public Class StartTests
+
+    <Fact>
+    Sub MainForm_CreatesAndShowsEveryDockWindow_WithSeedOptions()
+        Dim docks As DockContent() = {Main.frmDockミュージックリスト, Main.frmDockミュージックメドレー設定, Main.frmDockプレイリスト,
+                                      Main.frmDockアートワーク, Main.frmDockアートメドレー設定, Main.frmDock歌詞ビュー}
+        For Each d In docks
+            Assert.Contains(d, Main.DockPanelMusicMain.Contents.Cast(Of DockContent))
+        Next
+        ' The player may have been swapped for the mini player by another test; the docked one stays in the panel.
+        Assert.NotNull(Main.frmDockミュージックプレイヤー)
+        Assert.Contains(Main.DockPanelMusicMain.Contents, Function(c) TypeOf c Is F0004ミュージックプレイヤー)
+        For Each key In {"スプラッシュスクリーンロード時間", "txt歌詞データフォルダ", "アートワーク登録機能", "歌詞登録機能", "ファイルタグ登録機能"}
+            Assert.Contains(Main.lstオプション, Function(o) o.キー = key)
+        Next
+    End Sub
+
+    ' J01: the splash's Load (as the framework shows it) steps its gauge against the stored working set, then stores
+    ' the current one (0 under Mono).
+    <Fact>
+    Sub Splash_StoresItsLoadGauge()
+        Assert.NotNull(Main) ' the fixture points DataAccess at the database stand-in
+        Dim Stored = Function() Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'スプラッシュスクリーンロード時間'").Single.値.ToString
+        Dim rp As New RP_M_オプション With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
+        rp.DA_SQLServer.DBConnectionOpen()
+        Dim lst = rp.Find(Nothing)
+        lst.Single(Function(o) o.キー = "スプラッシュスクリーンロード時間").値 = "2"
+        Dim tr = rp.DA_SQLServer.BeginTransaction
+        rp.Delete_M_オプション(tr) : rp.Insert_BulkCopy_M_オプション(lst, tr) : tr.Commit()
+        Using splash As New F0000スプラッシュスクリーン
+            splash.Show()
+            Dim limit = Date.Now.AddSeconds(10)
+            Do While Stored() = "2" AndAlso Date.Now < limit
+                Application.DoEvents() : Threading.Thread.Sleep(50)
+            Loop
+        End Using
+        Assert.Equal(Environment.WorkingSet.ToString, Stored())
+    End Sub
+
+End Class
