@@ -202,4 +202,27 @@ Public Class MusicListJobsTests
         Assert.Equal(before + 4, count())
     End Sub
 
+    ' J11 (standard view): once the player marks the playing row "P1" (its timer's step, run here), 次に再生 puts the
+    ' selection right after it.
+    <Fact>
+    Sub PlayNext_PutsTheSelectionAfterThePlayingRow()
+        Load()
+        Dim menu = C(Of ToolStripMenuItem)(List, "tsmiランダムリスト表示")
+        Try
+            menu.Checked = False
+            Dim playing = Rows(1).フォルダファイル名, nxt = Rows(Grid.RowCount - 1).フォルダファイル名
+            Grid.CurrentCell = Grid.Rows(1).Cells("タイトル")
+            Raise(C(Of ToolStripItem)(List, "tsmi再生"), "OnClick", EventArgs.Empty)
+            Main.frmDockミュージックプレイヤー.SetData_アクティブリスト_ファイル状態表示()
+            Dim at = Rows.FindIndex(Function(m) m.フォルダファイル名 = playing)
+            Assert.Equal("P1", Rows(at).ファイル状態区分)
+            Grid.CurrentCell = Grid.Rows(Grid.RowCount - 1).Cells("タイトル")
+            Grid.ClearSelection() : Grid.Rows(Grid.RowCount - 1).Selected = True
+            Raise(C(Of ToolStripItem)(List, "tsmi次に再生"), "OnClick", EventArgs.Empty)
+            Assert.Equal(nxt, Rows(Rows.FindIndex(Function(m) m.フォルダファイル名 = playing) + 1).フォルダファイル名)
+        Finally
+            menu.Checked = True
+        End Try
+    End Sub
+
 End Class
