@@ -95,6 +95,9 @@ Public Class BackupJobsTests
         Answer(DialogResult.OK, AddressOf L.SetData_ミュージックリスト_データベース)
         RoundTrip("T_ミュージック", Function(n) L.Export_ミュージックリスト(Dir, n), imp, Write("ml2.csv", H, T("c.mp3", "/bk", "", "1", "1", "0", "0", "C", "")))
         Refused("T_ミュージック", imp, Write("ml3.csv", H, T("d.mp3", "/bk", "", "1", "1", "0", "0", "D", ""), T("e.mp3", "/bk", "", "2", "2", "0", "X", "E", "")))
+        ' Add mode: a new song follows the pane's list in 並び順標準.
+        Assert.True(Run(Function(n) L.Import_ミュージックリスト(Dir, n, CM_Const.ImportMode.追加), Write("ml4.csv", H, T("n.mp3", "/bk", "", "1", "1", "0", "0", "N", "")))("更新結果"))
+        Assert.Equal(3, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック WHERE ファイル名 = 'n.mp3'").Single.並び順標準)
     End Sub
 
     ' リスト名 is read from the playlist row (T_プレイリスト); these rows belong to none, so theirs is empty.
@@ -146,6 +149,9 @@ Public Class BackupJobsTests
         Answer(DialogResult.OK, AddressOf F.SetData_アートメドレーリスト_データベース)
         RoundTrip("T_アートメドレー", Function(n) F.Export_アートメドレー設定(Dir, n), imp, Write("am2.csv", H, T("b.mp3", "/bk", "2", "0", "1", "", "", "", "False")))
         Refused("T_アートメドレー", imp, Write("am3.csv", H, T("c.mp3", "/bk", "X", "0", "1", "", "", "", "False")))
+        ' Add mode: a row with the key of a pane row (file, medley, index, start) replaces it, other rows are kept.
+        Assert.True(Run(Function(n) F.Import_アートメドレー設定(Dir, n, CM_Const.ImportMode.追加), Write("am4.csv", H, T("a.mp3", "/bk", "5", "0", "1", "00:00:01", "500", "00:00:04", "True"), T("d.mp3", "/bk", "6", "0", "1", "", "", "", "True")))("更新結果"))
+        Assert.Equal({"a.mp3 5", "d.mp3 6"}, Query(Of MD_T_アートメドレー)("SELECT * FROM T_アートメドレー").Select(Function(r) r.ファイル名 & " " & r.アートID).OrderBy(Function(x) x))
     End Sub
 
     ' Add mode merges into the registered rows (kept); replace mode asks and replaces the table.
