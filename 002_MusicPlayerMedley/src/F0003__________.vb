@@ -66,6 +66,7 @@ Partial Public Class F0003ミュージックリスト
         検証処理_ミュージックリストと読込フォルダのファイル比較(lstMusicListAll)
 
         If Not SetData_ミュージックリスト_最新化(frmプログレスバー, lstDirInfo, lstMusicListAll) Then
+            frmプログレスバー.Close()
             MsgBox("キャンセルしました")
             Exit Sub
         End If

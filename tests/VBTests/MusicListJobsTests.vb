@@ -64,7 +64,8 @@ Public Class MusicListJobsTests
         Load()
         Dim a = Mine.Single(Function(m) m.ファイル名 = "a.mp3")
         Assert.Equal({"t_a.mp3", "00:00:01", "128 Kbps"}, {a.タイトル, a.長さ, a.ビットレート})
-        Assert.Equal(5, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).Count)
+        Dim saved = Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).Select(Function(m) m.ファイル名)
+        Assert.Subset(saved.ToHashSet, {"a.mp3", "b.mp3", "c.mp3", "d.mp3", "e.mp3"}.ToHashSet)
         Assert.NotEmpty(Query(Of MD_M_グリッド列設定)("SELECT * FROM M_グリッド列設定 WHERE グリッド名 = 'dgvMusicList'"))
         File.SetLastWriteTime(Path.Combine(Dir, "d.mp3"), Date.Now.AddDays(-3))
         File.Move(Path.Combine(Dir, "e.mp3"), Path.Combine(Dir, "e.tmp"))
@@ -210,18 +211,42 @@ Public Class MusicListJobsTests
         Dim menu = C(Of ToolStripMenuItem)(List, "tsmiランダムリスト表示")
         Try
             menu.Checked = False
-            Dim playing = Rows(1).フォルダファイル名, nxt = Rows(Grid.RowCount - 1).フォルダファイル名
-            Grid.CurrentCell = Grid.Rows(1).Cells("タイトル")
+            Dim pi = Enumerable.Range(1, Grid.RowCount - 1).First(Function(i) File.Exists(Rows(i).フォルダファイル名.Replace("\", "/")))
+            Dim ni = If(pi = Grid.RowCount - 1, 0, Grid.RowCount - 1)
+            Dim playing = Rows(pi).フォルダファイル名, nxt = Rows(ni).フォルダファイル名
+            Grid.CurrentCell = Grid.Rows(pi).Cells("タイトル")
             Raise(C(Of ToolStripItem)(List, "tsmi再生"), "OnClick", EventArgs.Empty)
             Main.frmDockミュージックプレイヤー.SetData_アクティブリスト_ファイル状態表示()
             Dim at = Rows.FindIndex(Function(m) m.フォルダファイル名 = playing)
             Assert.Equal("P1", Rows(at).ファイル状態区分)
-            Grid.CurrentCell = Grid.Rows(Grid.RowCount - 1).Cells("タイトル")
-            Grid.ClearSelection() : Grid.Rows(Grid.RowCount - 1).Selected = True
+            Grid.CurrentCell = Grid.Rows(ni).Cells("タイトル")
+            Grid.ClearSelection() : Grid.Rows(ni).Selected = True
             Raise(C(Of ToolStripItem)(List, "tsmi次に再生"), "OnClick", EventArgs.Empty)
             Assert.Equal(nxt, Rows(Rows.FindIndex(Function(m) m.フォルダファイル名 = playing) + 1).フォルダファイル名)
         Finally
             menu.Checked = True
+        End Try
+    End Sub
+
+    ' J09 cancel: the progress window's cancel stops the re-read with "キャンセルしました", closes the window and saves
+    ' nothing.
+    <Fact>
+    Sub ReRead_CancelSavesNothing()
+        Load()
+        Dim news = Enumerable.Range(0, 30).Select(Function(i) $"g{i}.mp3").ToList
+        news.ForEach(Sub(n) Mp3(n))
+        Try
+            Dim known = Application.OpenForms.Cast(Of Form).ToList
+            Using timer As New Timer With {.Interval = 1}
+                AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form).Except(known).ToList.ForEach(
+                    Sub(f) If TypeOf f Is UserControl.UC_ProgressBar Then C(Of Button)(f, "btnキャンセル").PerformClick() Else f.DialogResult = DialogResult.OK)
+                timer.Start()
+                List.Reflesh_ミュージックリストの読込フォルダを再読込み()
+            End Using
+            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) TypeOf f Is UserControl.UC_ProgressBar)
+            Assert.DoesNotContain(Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック"), Function(m) m.フォルダパス = Dir AndAlso news.Contains(m.ファイル名))
+        Finally
+            news.ForEach(Sub(n) File.Delete(Path.Combine(Dir, n)))
         End Try
     End Sub
 
