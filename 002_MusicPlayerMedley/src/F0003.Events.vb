@@ -542,6 +542,7 @@ Partial Public Class F0003ミュージックリスト
         lstMusicListAll = New SortableBindingList(Of ET_ミュージックリスト)(lstMusicListAll.Where(Function(w) Not lst削除キー.Contains(w.フォルダファイル名 & "|" & w.ファイル重複枝番)).ToList)
         dgvMusicList.DataSource = lst
         SetData_ミュージックリスト_並替え時編集()
+        MainForm.SetData_ステータスバー()
     End Sub
 
     ''' <summary>
