@@ -120,6 +120,19 @@ Public Class MainWindowJobsTests
         Assert.Equal(before, Stored())
     End Sub
 
+    ' J86: キャンセル leaves the stored options as they were.
+    <Fact>
+    Sub Settings_Cancel_SavesNothing()
+        Dim before = Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値
+        Drive(Of F9001設定)(Sub() Raise(Item("tsmi設定"), "OnClick", EventArgs.Empty), {}, Nothing,
+            Sub(f)
+                f.txt歌詞データフォルダ.Text = Dir
+                Raise(C(Of Button)(f, "btnキャンセル"), "OnClick", EventArgs.Empty)
+            End Sub)
+        Assert.Equal(DialogResult.Cancel, Main.frm設定.DialogResult)
+        Assert.Equal(before, Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値)
+    End Sub
+
     ' J82: ヘルプ → 情報 shows the version and closes with OK.
     <Fact>
     Sub Info_ShowsVersion()
@@ -142,6 +155,12 @@ Public Class MainWindowJobsTests
         Assert.True(frm.IsHidden) : Assert.False(tsmi.Checked)
         Raise(tsmi, "OnClick", EventArgs.Empty)
         Assert.False(frm.IsHidden) : Assert.True(tsmi.Checked)
+        ' アートワーク is shared by the artwork and art medley windows: it hides both, then shows both.
+        If Main.frmDockアートワーク.IsHidden Then Raise(Item("tsmi表示_アートワーク"), "OnClick", EventArgs.Empty)
+        Raise(Item("tsmi表示_アートワーク"), "OnClick", EventArgs.Empty)
+        Assert.True(Main.frmDockアートワーク.IsHidden AndAlso Main.frmDockアートメドレー設定.IsHidden)
+        Raise(Item("tsmi表示_アートワーク"), "OnClick", EventArgs.Empty)
+        Assert.False(Main.frmDockアートワーク.IsHidden OrElse Main.frmDockアートメドレー設定.IsHidden)
         Dim bar = C(Of StatusStrip)(Main, "StatusStripMain")
         Raise(Item("tsmi表示_ステータスバー"), "OnClick", EventArgs.Empty)
         Assert.False(bar.Visible)
