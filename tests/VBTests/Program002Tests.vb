@@ -45,12 +45,12 @@ Public Class Program002Tests
         Assert.Equal(MsgBoxResult.Cancel, CM_Form.glMsgResult)
     End Sub
 
-    ' Columns split at tabs (glTxtDelimiter_Tab); a row whose 並び順 is no number is skipped and logged at the
-    ' warning level with the class and method (glLogLevel_Warn, the four-part WriteFormat).
+    ' Columns split at tabs (glTxtDelimiter_Tab); a row whose 並び順 is no number refuses the file and is logged at
+    ' the warning level with the class and method (glLogLevel_Warn, the four-part WriteFormat).
     <Fact>
-    Sub Import_BadNumberRowIsSkippedWithWarning()
+    Sub Import_BadNumberRowIsRefusedWithWarning()
         Dim ret = Import("bad.txt", CM_Const.ImportMode.EditMode, DialogResult.OK, "x.mp3" & vbTab & "/x" & vbTab & "" & vbTab & "1" & vbTab & "X" & vbTab & "0")
-        Assert.False(ret("入力データ０件チェック"))
+        Assert.False(ret("データ型不正チェック"))
         Assert.Contains(CM_Log.Level.Wrn & " [MusicPlayerMedley.F0003ミュージックリスト.Import_ミュージックリスト] [ 取込アベンド ]", LogText())
     End Sub
 
@@ -144,7 +144,7 @@ Public Class Program002Tests
         name.Text = "未登録"
         Raise(add, "OnClick", EventArgs.Empty)
         Assert.Equal({"a.mp3"}, Rows(C(Of DataGridView)(pl, "dgvPlayList")))
-        Assert.Equal({"未登録"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Select(Function(m) m.リスト名))
+        Assert.Equal({"a.mp3"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト WHERE リスト名 = N'未登録'").Select(Function(m) m.ファイル名))
         name.Text = ""
     End Sub
 
