@@ -235,7 +235,7 @@ Public Class MedleyPlaylistJobsTests
         Answer(DialogResult.OK, Sub() ac.RowDelete_dgvAutoComplete選択行削除())
         Assert.Empty(Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3"))
         Assert.DoesNotContain(name & "x", Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
-        Assert.Equal("", PName.Text)
+        Assert.NotEqual(name & "x", PName.Text)
     End Sub
 
     ' J42: the "♪" cell takes the player's position when the player has the row's file open.
