@@ -173,6 +173,8 @@ Partial Public Class F0004ミュージックプレイヤー
             Case "プレイリスト"
                 再生リスト = MainForm.frmDockプレイリスト.dgvPlayList.DataSource
         End Select
+        ' No list is active before the first play: there is nothing to shuffle yet.
+        If IsNothing(再生リスト) Then Exit Sub
         Dim strPlayerSource = ""
         Dim intファイル重複枝番 As Integer = -1
         If Not IsNothing(Player(PIndex)) AndAlso

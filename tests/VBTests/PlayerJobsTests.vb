@@ -90,18 +90,21 @@ Public Class PlayerJobsTests
         Assert.Equal(0, l(0).再生数)
     End Sub
 
-    ' Before any list is active (an empty music list at the start) play and next do nothing.
+    ' Before any list is active (an empty music list at the start) play, next and shuffle do nothing.
     <Fact>
     Sub PlayAndNext_WithoutAnActiveListDoNothing()
         Active(0, "e1.mp3")
-        Dim keep = P.再生リスト
+        Dim keep = P.再生リスト, keepName = P.アクティブリスト
         Try
             P.再生リスト = Nothing
             Assert.False(P.Play_再生())
             Click("btn次曲へ")
             Click("btn前曲へ")
+            P.アクティブリスト = ""
+            P.SetData_ランダム値(True)
         Finally
             P.再生リスト = keep
+            P.アクティブリスト = keepName
         End Try
     End Sub
 
