@@ -4,8 +4,8 @@ Imports MusicPlayerMedley
 Imports Repository
 Imports Xunit
 
-' The artwork (F0007, J57–J66) and art-medley (F0008, J67–J77) jobs through the windows the program creates, on small
-' MP3 files made here, each with one picture in its tags, registered as a music folder and read into the music list.
+' F0007 (J57–J66) and F0008 (J67–J77) jobs through the program's windows, on small MP3 files made here, each with one
+' picture in its tags, registered as a music folder and read into the music list.
 Public Class ArtworkJobsTests
 
     Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "art_" & Guid.NewGuid.ToString("N"))).FullName
@@ -37,16 +37,20 @@ Public Class ArtworkJobsTests
         End Using
     End Sub
 
+    Shared Function Px(p As TagLib.IPicture) As Integer
+        Return New Bitmap(New MemoryStream(p.Data.Data)).GetPixel(1, 1).ToArgb
+    End Function
+
     Shared Function Pictures(name As String) As TagLib.IPicture()
         Using t = TagLib.File.Create(Path.Combine(Dir, name))
             Return t.Tag.Pictures
         End Using
     End Function
 
-    ' Registers the folder and re-reads the music list once; switches artwork editing on as the settings screen saves it.
-    Sub Load()
+    ' Registers the folder and re-reads the music list once; sets アートワーク登録機能 as the settings screen saves it.
+    Sub Load(Optional value As String = "使用する")
         If Not Loaded Then
-            Mp3("a.mp3") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3")
+            Mp3("a.mp3") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3") : Mp3("e.mp3")
             Dim rp As New RP_T_ミュージックフォルダ With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
             rp.DA_SQLServer.DBConnectionOpen()
             Dim tr = rp.DA_SQLServer.BeginTransaction
@@ -55,30 +59,30 @@ Public Class ArtworkJobsTests
             Main.frmDockミュージックリスト.Reflesh_ミュージックリストの読込フォルダを再読込み()
             Loaded = True
         End If
-        Main.lstオプション.Single(Function(o) o.項目名 = "アートワーク" AndAlso o.キー = "アートワーク登録機能").値 = Main.frm設定.rdoアートワークの登録機能_使用する.Text
+        Main.lstオプション.Single(Function(o) o.項目名 = "アートワーク" AndAlso o.キー = "アートワーク登録機能").値 = value
         Art.SetData_機能解除フラグ_アートワーク保存機能()
     End Sub
 
-    ' Selects the music list row of this file, as a click does, and lets both windows show it (their Paint step).
-    Sub SelectSong(name As String)
+    ' Selects these songs' rows as clicks do; both windows show them (their Paint step).
+    Sub SelectSong(ParamArray names As String())
         Dim rows = CType(MusicGrid.DataSource, IList(Of ET_ミュージックリスト)).ToList
-        Dim i = rows.FindIndex(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名 = name)
-        MusicGrid.CurrentCell = MusicGrid.Rows(i).Cells("タイトル")
+        Dim idx = names.Select(Function(n) rows.FindIndex(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名 = n)).ToList
+        MusicGrid.CurrentCell = MusicGrid.Rows(idx(0)).Cells("タイトル")
         MusicGrid.ClearSelection()
-        MusicGrid.Rows(i).Selected = True
+        idx.ForEach(Sub(i) MusicGrid.Rows(i).Selected = True)
         Raise(C(Of Button)(Art, "btn標準値"), "OnClick", EventArgs.Empty)
         Art.SetData_アートワークリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
         Medley.SetData_アートメドレーリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
         Settle()
     End Sub
 
-    ' The art medley merges on a worker thread (Merge_アートメドレー全曲リスト): wait until none is pending.
+    ' F0008 merges on a worker thread: wait until none is pending.
     Sub Settle()
-        Dim count = GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim count = GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", CType(40, Reflection.BindingFlags))
         For n = 1 To 250
             Application.DoEvents()
             Threading.Thread.Sleep(20)
-            If CInt(count.GetValue(Nothing)) = 0 AndAlso n > 10 Then Exit For
+            If CInt(count.GetValue(Nothing)) = 0 AndAlso n > 20 Then Exit For
         Next
     End Sub
 
@@ -119,8 +123,7 @@ Public Class ArtworkJobsTests
         Assert.Equal(Saved("a.mp3").Select(Function(r) r.アートID), ArtRows("a.mp3").Select(Function(r) r.アートID))
     End Sub
 
-    ' J60: the selected rows' pictures are written to the folder as <song>.png and <song>(1).png; a relative folder
-    ' writes nothing.
+    ' J60: selected pictures are written as <song>.png, <song>(1).png; a relative folder writes nothing.
     <Fact>
     Sub Export_WritesImageFiles()
         Load()
@@ -149,13 +152,13 @@ Public Class ArtworkJobsTests
         SelectSong("c.mp3")
         AddPicture("c.mp3", Color.Blue)
         Dim ids = ArtRows("c.mp3").Select(Function(r) r.アートID).ToList
-        ' The grid's row drag moves the second row above the first in its list, then hands the drop to the window.
+        ' The grid's row drag moves row 2 above row 1 in its list, then hands the drop to the window.
         Dim moved = Art.lstArtWorkSel(Row("c.mp3", 2))
         Art.lstArtWorkSel.Remove(moved)
         Art.lstArtWorkSel.Insert(Row("c.mp3", 1), moved)
         Art.SetData_アートワーク画像("", Row("c.mp3", 1))
         Assert.Equal({ids(1), ids(0)}, Saved("c.mp3").Select(Function(r) r.アートID))
-        Assert.Equal(Color.Blue.ToArgb, New Bitmap(New MemoryStream(Pictures("c.mp3")(0).Data.Data)).GetPixel(1, 1).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, Px(Pictures("c.mp3")(0)))
         Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
         grid.ClearSelection()
         grid.Rows(Row("c.mp3", 1)).Selected = True
@@ -164,11 +167,11 @@ Public Class ArtworkJobsTests
         Answer(DialogResult.OK, Sub() Art.RowDelete_メドレー設定リスト選択行削除())
         Dim rest = Assert.Single(Saved("c.mp3"))
         Assert.Equal({ids(0), 1, 0}, {rest.アートID, rest.アート番号, rest.アートINDEX})
-        Assert.Equal(Color.Red.ToArgb, New Bitmap(New MemoryStream(Assert.Single(Pictures("c.mp3")).Data.Data)).GetPixel(1, 1).ToArgb)
+        Assert.Equal(Color.Red.ToArgb, Px(Assert.Single(Pictures("c.mp3"))))
     End Sub
 
-    ' J68 + J71 + J69 + J70 + J76: the song's default row (its first picture, 00:00:00.000 to its length) and a row
-    ' added under it, given F0007's second picture in the picker and a start time, are saved and come back after a reload.
+    ' J68 + J71 + J69 + J70 + J76: the default row (first picture, 0 to the song's length) and a row added under it,
+    ' given the second picture in the picker and a start time, are saved and come back after a reload.
     <Fact>
     Sub ArtMedleyRow_AddedTimedSaved_ComesBack()
         Load()
@@ -200,6 +203,68 @@ Public Class ArtworkJobsTests
         Medley.SetData_アートメドレーリスト_データベース()
         Dim back = Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "d.mp3").ToList
         Assert.Equal({"0|000", "1|005"}, back.Select(Function(r) r.アートINDEX & "|" & r.メドレー開始時間ミリ秒))
+    End Sub
+
+    ' J57 + J64 + J65: with アートワーク登録機能 "使用しない" the add and drag columns are hidden, the type is read-only and
+    ' delete does nothing (no prompt).
+    <Fact>
+    Sub FlagOff_NoEditing()
+        Load("使用しない")
+        Try
+            SelectSong("e.mp3")
+            Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+            Assert.False(grid.Columns("アート追加").Visible Or grid.Columns("ドラッグアンドドロップ").Visible)
+            Assert.True(grid.Columns("アートタイプ").ReadOnly)
+            grid.ClearSelection()
+            grid.Rows(Row("e.mp3", 1)).Selected = True
+            Art.RowDelete_メドレー設定リスト選択行削除()
+            Assert.Single(ArtRows("e.mp3"))
+            Assert.Single(Pictures("e.mp3"))
+        Finally
+            Load()
+        End Try
+        Assert.True(C(Of DataGridView)(Art, "dgvArtWork").Columns("アート追加").Visible)
+    End Sub
+
+    ' J61: a song loaded in the player keeps its pictures (the notice is shown instead).
+    <Fact>
+    Sub SetPicture_RefusedWhileInPlayer()
+        Load()
+        SelectSong("e.mp3")
+        Raise(MusicGrid, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, MusicGrid.CurrentRow.Index))
+        Raise(C(Of DataGridView)(Art, "dgvArtWork"), "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0))
+        Art.SetData_アートワーク画像(Png("pic.png", Color.Blue), Row("e.mp3", 1))
+        Assert.Equal(Color.Red.ToArgb, Px(Assert.Single(Pictures("e.mp3"))))
+    End Sub
+
+    ' J58: only the first N selected songs (the display limit) are shown.
+    <Fact>
+    Sub DisplayLimit_KeepsFirstSongs()
+        Load()
+        SelectSong("a.mp3", "b.mp3")
+        Assert.NotEmpty(ArtRows("b.mp3"))
+        C(Of Control)(Art, "txtアートワーク表示上限数").Text = "1"
+        Art.SetData_アートワークリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
+        Dim first = CType(MusicGrid.DataSource, IList(Of ET_ミュージックリスト)).First(Function(m) m.フォルダパス = Dir AndAlso {"a.mp3", "b.mp3"}.Contains(m.ファイル名)).ファイル名
+        Assert.Equal({first}, Art.lstArtWorkSel.Select(Function(r) r.ファイル名).Distinct)
+    End Sub
+
+    ' J74: "処理方法を選択" changes nothing; the split choice numbers メドレー番号 1, 2, … across the selected songs.
+    <Fact>
+    Sub BulkProcessing_RenumbersMedleyNumbers()
+        Load()
+        SelectSong("a.mp3", "b.mp3")
+        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim combo = C(Of ComboBox)(Medley, "cmbアートメドレー一括処理")
+        Medley.lstArtMedleySel.ToList.ForEach(Sub(r) r.メドレー番号 = 7)
+        grid.SelectAll()
+        combo.SelectedIndex = 0
+        Raise(C(Of Button)(Medley, "btnアートメドレー一括処理"), "OnClick", EventArgs.Empty)
+        Assert.All(Medley.lstArtMedleySel, Sub(r) Assert.Equal(7, r.メドレー番号))
+        combo.SelectedIndex = 1
+        Raise(C(Of Button)(Medley, "btnアートメドレー一括処理"), "OnClick", EventArgs.Empty)
+        Settle()
+        Assert.Equal(Enumerable.Range(1, Medley.lstArtMedleySel.Count), Medley.lstArtMedleySel.OrderBy(Function(r) r.メドレー番号).Select(Function(r) r.メドレー番号))
     End Sub
 
 End Class
