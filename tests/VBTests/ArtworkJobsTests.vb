@@ -152,14 +152,14 @@ Public Class ArtworkJobsTests
         SelectSong("c.mp3")
         AddPicture("c.mp3", Color.Blue)
         Dim ids = ArtRows("c.mp3").Select(Function(r) r.アートID).ToList
-        ' The grid's row drag moves row 2 above row 1 in its list, then hands the drop to the window.
-        Dim moved = Art.lstArtWorkSel(Row("c.mp3", 2))
-        Art.lstArtWorkSel.Remove(moved)
-        Art.lstArtWorkSel.Insert(Row("c.mp3", 1), moved)
-        Art.SetData_アートワーク画像("", Row("c.mp3", 1))
+        ' Row 2 dragged and dropped on row 1.
+        Art.Activate() : Application.DoEvents()
+        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        Dim rc = grid.GetCellDisplayRectangle(grid.Columns("アート番号").Index, Row("c.mp3", 1), False)
+        Dim p = grid.PointToScreen(New Point(rc.X + 2, rc.Y + rc.Height \ 2))
+        Raise(grid, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, grid.Rows(Row("c.mp3", 2))), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
         Assert.Equal({ids(1), ids(0)}, Saved("c.mp3").Select(Function(r) r.アートID))
         Assert.Equal(Color.Blue.ToArgb, Px(Pictures("c.mp3")(0)))
-        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
         grid.ClearSelection()
         grid.Rows(Row("c.mp3", 1)).Selected = True
         Answer(DialogResult.Cancel, Sub() Art.RowDelete_メドレー設定リスト選択行削除())
