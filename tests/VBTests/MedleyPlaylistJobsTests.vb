@@ -24,11 +24,13 @@ Public Class MedleyPlaylistJobsTests
     End Sub
 
     Sub Songs(ParamArray names As String())
+        WaitMerge()
         Dim lst = New SortableBindingList(Of ET_ミュージックリスト)(names.Select(Function(n, i) New ET_ミュージックリスト With {.ファイル名 = n, .フォルダパス = Dir, .長さ = "00:03:20", .並び順 = i + 1, .並び順標準 = i + 1}).ToList)
         List.lstMusicListAll = lst
         List.dgvMusicList.DataSource = lst
         List.dgvMusicList.SelectAll()
         List.SetData_ミュージックメドレー設定リスト()
+        WaitMerge()
     End Sub
 
     ' J50: 保存 as a user clicks it; returns the number of message boxes it showed.
