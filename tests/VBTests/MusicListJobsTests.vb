@@ -57,6 +57,17 @@ Public Class MusicListJobsTests
         idx.ForEach(Sub(i) Grid.Rows(i).Selected = True)
     End Sub
 
+    ' J15: the context menu copies the current row's title and its row number.
+    <Fact>
+    Sub Copy_TitleAndRowNumber()
+        Load()
+        SelectFiles("b.mp3")
+        Raise(C(Of ToolStripItem)(List, "tsmiタイトル名コピー"), "OnClick", EventArgs.Empty)
+        Assert.Equal("t_b.mp3", Clipboard.GetText())
+        Raise(C(Of ToolStripItem)(List, "tsmi行Noコピー"), "OnClick", EventArgs.Empty)
+        Assert.Equal(CStr(Mine.Single(Function(m) m.ファイル名 = "b.mp3").並び順), Clipboard.GetText())
+    End Sub
+
     ' J09 + J08: the re-read reads each new file's tags and length/bit rate and saves the list and grid layout; loading
     ' the list again marks a changed file "UP" and a missing one "×".
     <Fact>
