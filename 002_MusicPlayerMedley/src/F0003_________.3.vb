@@ -92,13 +92,13 @@ Partial Public Class F0003ミュージックリスト
                                     ' other number is added as given, so 5 adds five and -3
                                     ' subtracts three.
                                     Case "-1"
-                                        s.Item.__再生数__ += 1
+                                        s.Item.再生数 += 1
                                     Case Else
-                                        s.Item.__再生数__ = s.Item.__再生数__ + CInt(txt数値設定Val)
+                                        s.Item.再生数 = s.Item.再生数 + CInt(txt数値設定Val)
                                 End Select
                                 ' Counts never go below zero, so a count of 2 with -5 entered ends
                                 ' at 0.
-                                If s.Item.__再生数__ < 0 Then s.Item.__再生数__ = 0
+                                If s.Item.再生数 < 0 Then s.Item.再生数 = 0
 
                         End Select
                         '-------------------------------------------------------

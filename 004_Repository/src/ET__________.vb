@@ -72,17 +72,6 @@ Public Class ET_ミュージックリスト
     End Property
     ''' <summary>ドラッグアンドドロップ</summary>
     Public Property ドラッグアンドドロップ As Image
-    ''' <summary>
-    ''' 再生数（別名）。引数付きのため、テーブル型の列・グリッドの列にはならない。
-    ''' </summary>
-    Public Property __再生数__(Optional ByVal 未使用 As Integer = 0) As Integer
-        Get
-            Return 再生数
-        End Get
-        Set(value As Integer)
-            再生数 = value
-        End Set
-    End Property
     ''' <summary>フルパス（＝フォルダファイル名。関数なので列にはならない）</summary>
     Public Function FullPath() As String
         Return フォルダファイル名
