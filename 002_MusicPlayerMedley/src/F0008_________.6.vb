@@ -368,7 +368,7 @@ Partial Public Class F0008アートメドレー設定
             FormContextMenuStripContents_Popupアートワーク.SetData_Popupアートワーク(lstArtMedleySel(dgvArtMedley.MousePointHitTest.RowIndex).アートワーク, "", New Size(435, 435), Nothing)
             FormContextMenuStrip_Popupアートワーク.Show(p)
         Else
-            MainForm.frmDockアートワーク.FormContextMenuStrip_Popupアートワーク.Visible = False
+            FormContextMenuStrip_Popupアートワーク.Visible = False
         End If
 
     End Sub

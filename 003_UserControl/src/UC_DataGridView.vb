@@ -412,6 +412,8 @@ Public Class UC_DataGridView
     End Function
 
     Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+        ' A key a KeyDown handler has handled is not the grid's to process (Mono's OnKeyDown would still delete rows on Delete).
+        If e.Handled Then Return True
         If Me.CurrentCell IsNot Nothing AndAlso Me.Rows.Count > 1 AndAlso e.Modifiers = Keys.None Then
             Dim col = Me.CurrentCell.ColumnIndex
             If e.KeyCode = Keys.Up AndAlso 行選択_先頭行To最終行 AndAlso Me.CurrentCell.RowIndex = 0 Then

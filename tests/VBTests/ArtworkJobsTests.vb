@@ -267,4 +267,134 @@ Public Class ArtworkJobsTests
         Assert.Equal(Enumerable.Range(1, Medley.lstArtMedleySel.Count), Medley.lstArtMedleySel.OrderBy(Function(r) r.メドレー番号).Select(Function(r) r.メドレー番号))
     End Sub
 
+    ' The mouse moved over a cell, as the grid's MouseMove reports it.
+    Sub MoveTo(grid As DataGridView, row As Integer, column As String, Optional button As MouseButtons = MouseButtons.None)
+        Dim rc = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, False)
+        Dim e As New MouseEventArgs(button, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
+        Raise(grid, "OnMouseMove", e)
+        If button <> MouseButtons.None Then Raise(grid, "OnMouseClick", e)
+    End Sub
+
+    ' J59 + J75: over a picture cell the 435x435 pop-up shows that picture and hides off it; a click on the picture
+    ' closes it. In the art medley the pop-up follows the two アートワーク拡大表示 choices.
+    <Fact>
+    Sub HoverPopups_ShowThePicture()
+        Load()
+        SelectSong("a.mp3")
+        Art.Activate() : Application.DoEvents()
+        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        Dim i = Row("a.mp3", 1)
+        MoveTo(grid, i, F0007アートワーク.Title)
+        Dim pic = Art.FormContextMenuStripContents_Popupアートワーク.picアートワーク
+        Assert.True(Art.FormContextMenuStrip_Popupアートワーク.Visible)
+        Assert.Same(Art.lstArtWorkSel(i).アートワーク, pic.Image)
+        Raise(pic, "OnClick", EventArgs.Empty)
+        Assert.False(Art.FormContextMenuStrip_Popupアートワーク.Visible)
+        MoveTo(grid, i, F0007アートワーク.Title)
+        MoveTo(grid, i, "アート番号")
+        Assert.False(Art.FormContextMenuStrip_Popupアートワーク.Visible)
+        Medley.Activate() : Application.DoEvents()
+        Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "a.mp3" AndAlso r.フォルダパス = Dir)
+        Dim byArt = C(Of ToolStripMenuItem)(Medley, "tsmiアートワーク拡大表示_アートワークのHover時")
+        byArt.Checked = False
+        MoveTo(mgrid, j, "アートワーク")
+        Assert.False(Medley.FormContextMenuStrip_Popupアートワーク.Visible)
+        byArt.PerformClick()
+        MoveTo(mgrid, j, "アートワーク")
+        Assert.True(Medley.FormContextMenuStrip_Popupアートワーク.Visible)
+        Assert.Same(Medley.lstArtMedleySel(j).アートワーク, Medley.FormContextMenuStripContents_Popupアートワーク.picアートワーク.Image)
+        MoveTo(mgrid, j, "ファイル名")
+        Assert.False(Medley.FormContextMenuStrip_Popupアートワーク.Visible)
+        byArt.PerformClick()
+    End Sub
+
+    ' J72: a click on 使用可否 flips it and merges it into the full list; the right-click pop-up sets it on every
+    ' selected row.
+    <Fact>
+    Sub UseToggle_ClickAndBulk()
+        Load()
+        SelectSong("b.mp3", "c.mp3")
+        Medley.Activate() : Application.DoEvents()
+        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim all = Function() Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso {"b.mp3", "c.mp3"}.Contains(r.ファイル名)).Select(Function(r) r.使用可否).ToList
+        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "b.mp3" AndAlso r.フォルダパス = Dir)
+        Dim was = CBool(Medley.lstArtMedleySel(j).使用可否)
+        grid.CurrentCell = grid.Rows(j).Cells("使用可否")
+        MoveTo(grid, j, "使用可否")
+        Raise(grid, "OnClick", EventArgs.Empty)
+        Settle()
+        Assert.Equal(Not was, CBool(Medley.lstArtMedleySel(j).使用可否))
+        Assert.Contains(Not was, all())
+        grid.SelectAll()
+        MoveTo(grid, j, "使用可否", MouseButtons.Right)
+        Dim box = Medley.FormContextMenuStripContentsチェックボックス設定
+        Assert.True(Medley.FormContextMenuStripチェックボックス設定.Visible)
+        box.chkチェックボックス設定.Checked = False
+        Raise(box.btnチェックボックス設定, "OnClick", EventArgs.Empty)
+        Settle()
+        Assert.All(Medley.lstArtMedleySel, Sub(r) Assert.False(CBool(r.使用可否)))
+        Assert.Equal({False}, all().Distinct)
+    End Sub
+
+    ' J73: the Delete key asks first; Cancel keeps the selected art-medley row, OK removes it from both lists.
+    <Fact>
+    Sub DeleteKey_RemovesRowsAfterOk()
+        Load()
+        SelectSong("e.mp3")
+        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim mine = Function(l As IEnumerable(Of ET_アートメドレー設定)) l.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "e.mp3").Count
+        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "e.mp3" AndAlso r.フォルダパス = Dir)
+        Medley.Activate() : Application.DoEvents()
+        grid.CurrentCell = grid.Rows(j).Cells("メドレー追加")
+        MoveTo(grid, j, "メドレー追加")
+        Raise(grid, "OnClick", EventArgs.Empty)
+        Settle()
+        grid.ClearSelection()
+        grid.Rows(j + 1).Selected = True
+        Answer(DialogResult.Cancel, Sub() Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        Assert.Equal(2, mine(Medley.lstArtMedleySel))
+        Answer(DialogResult.OK, Sub() Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        Settle()
+        Assert.Equal(1, mine(Medley.lstArtMedleySel))
+        Assert.Equal(1, mine(Medley.lstArtMedleyAll))
+    End Sub
+
+    ' J66 + J77: the menu toggles the panel rows; すべて選択 selects every row; a right-click on the header opens the
+    ' column pop-up, whose 設定 hides the columns unticked there.
+    <Fact>
+    Sub PanelsAndLayout()
+        Load()
+        SelectSong("a.mp3", "b.mp3")
+        Dim rows = Function(f As Form) C(Of TableLayoutPanel)(f, "TableLayoutPanelBase").RowStyles
+        For Each f As Form In {Art, Medley}
+            f.Activate() : Application.DoEvents()
+            Dim bulk = C(Of ToolStripMenuItem)(f, "tsmiアートワーク一括設定")
+            bulk.Checked = True
+            Assert.True(rows(f)(1).Height >= 30)
+            bulk.Checked = False
+            Assert.Equal(0, rows(f)(1).Height)
+            Dim grid = C(Of DataGridView)(f, If(f Is Art, "dgvArtWork", "dgvArtMedley"))
+            grid.ClearSelection()
+            C(Of ToolStripMenuItem)(f, "tsmiすべて選択").PerformClick()
+            Assert.Equal(grid.Rows.Count, grid.SelectedRows.Count)
+        Next
+        C(Of ToolStripMenuItem)(Art, "tsmi表示_アートワーク表示上限数").PerformClick()
+        Assert.Equal(0, rows(Art)(2).Height)
+        C(Of ToolStripMenuItem)(Art, "tsmi表示_アートワーク表示上限数").PerformClick()
+        Assert.True(rows(Art)(2).Height >= 36)
+        Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        MoveTo(mgrid, -1, "ファイル名", MouseButtons.Right)
+        Assert.True(Medley.DgvSettingMusicMedley.Visible)
+        Dim cols = CType(Medley.DgvSettingMusicMedley.DataGridView.DataSource, IList(Of ET_グリッド設定_表示非表示ソート順))
+        cols.Single(Function(o) o.列ID = "メドレー番号").表示 = False
+        Raise(Medley.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.OfType(Of Button).Single(Function(b) b.Name.EndsWith("設定")), "OnClick", EventArgs.Empty)
+        Try
+            Assert.False(mgrid.Columns("メドレー番号").Visible)
+            Assert.True(mgrid.Columns("ファイル名").Visible)
+        Finally
+            mgrid.Columns("メドレー番号").Visible = True
+        End Try
+    End Sub
+
 End Class
