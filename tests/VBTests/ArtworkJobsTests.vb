@@ -50,7 +50,7 @@ Public Class ArtworkJobsTests
     ' Registers the folder and re-reads the music list once; sets アートワーク登録機能 as the settings screen saves it.
     Sub Load(Optional value As String = "使用する")
         If Not Loaded Then
-            Mp3("a.mp3") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3") : Mp3("e.mp3")
+            Mp3("a.mp3") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3") : Mp3("e.mp3") : Mp3("f.mp3")
             Dim rp As New RP_T_ミュージックフォルダ With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
             rp.DA_SQLServer.DBConnectionOpen()
             Dim tr = rp.DA_SQLServer.BeginTransaction
@@ -100,11 +100,11 @@ Public Class ArtworkJobsTests
 
     ' J62 + J61: "アート追加" adds an empty row after the song's picture; a picture set on it is written into the file's
     ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2.
-    Sub AddPicture(name As String, color As Color)
+    Sub AddPicture(name As String, color As Color, Optional file As String = Nothing)
         Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
         grid.CurrentCell = grid.Rows(Row(name, ArtRows(name).Max(Function(r) r.アート番号))).Cells("アート番号")
         Raise(grid, "OnCellClick", New DataGridViewCellEventArgs(grid.Columns("アート追加").Index, grid.CurrentRow.Index))
-        Art.SetData_アートワーク画像(Png("pic.png", color, 12, 10), Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1))
+        Art.SetData_アートワーク画像(If(file, Png("pic.png", color, 12, 10)), Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1))
     End Sub
 
     <Fact>
@@ -280,10 +280,10 @@ Public Class ArtworkJobsTests
     <Fact>
     Sub HoverPopups_ShowThePicture()
         Load()
-        SelectSong("a.mp3")
+        SelectSong("f.mp3")
         Art.Activate() : Application.DoEvents()
         Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
-        Dim i = Row("a.mp3", 1)
+        Dim i = Row("f.mp3", 1)
         MoveTo(grid, i, F0007アートワーク.Title)
         Dim pic = Art.FormContextMenuStripContents_Popupアートワーク.picアートワーク
         Assert.True(Art.FormContextMenuStrip_Popupアートワーク.Visible)
@@ -293,9 +293,16 @@ Public Class ArtworkJobsTests
         MoveTo(grid, i, F0007アートワーク.Title)
         MoveTo(grid, i, "アート番号")
         Assert.False(Art.FormContextMenuStrip_Popupアートワーク.Visible)
+        ' A two-frame GIF is shown through the animation, its frames counted.
+        Dim gif = Path.Combine(Dir, "two.gif")
+        File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhAgACAPAAAP8AAAAAACH5BAAAAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAAAgACAAACAoRRACH5BAAAAAAALAAAAAACAAIAgAAA/wAAAAIChFEAOw=="))
+        AddPicture("f.mp3", Color.Empty, gif)
+        MoveTo(grid, Row("f.mp3", ArtRows("f.mp3").Count), F0007アートワーク.Title)
+        Assert.True(Art.FormContextMenuStrip_Popupアートワーク.Visible)
+        Assert.Equal(2, Art.FormContextMenuStripContents_Popupアートワーク.ArtWork_GifAnimetion.FrameCountMax)
         Medley.Activate() : Application.DoEvents()
         Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
-        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "a.mp3" AndAlso r.フォルダパス = Dir)
+        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "f.mp3" AndAlso r.フォルダパス = Dir)
         Dim byArt = C(Of ToolStripMenuItem)(Medley, "tsmiアートワーク拡大表示_アートワークのHover時")
         byArt.Checked = False
         MoveTo(mgrid, j, "アートワーク")
