@@ -125,7 +125,7 @@ Partial Public Class F0008アートメドレー設定
 
             ' Times are taken only when the player's loaded file is this row's file. Otherwise
             ' nothing changes, but True is still returned.
-            If MainForm.frmDockミュージックプレイヤー.Player(Pin).Source.LocalPath = lstArtMedleySel(dgvArtMedley.CurrentRow.Index).フォルダファイル名 Then
+            If MainForm.frmDockミュージックプレイヤー.Player(Pin).Source.OriginalString = lstArtMedleySel(dgvArtMedley.CurrentRow.Index).フォルダファイル名 Then
                 Dim str列名 As String = dgvArtMedley.Columns(dgvArtMedley.CurrentCell.ColumnIndex).Name
                 Select Case str列名
                     Case "メドレー開始時間設定"

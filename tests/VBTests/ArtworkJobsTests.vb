@@ -170,6 +170,28 @@ Public Class ArtworkJobsTests
         Assert.Equal(Color.Red.ToArgb, Px(Assert.Single(Pictures("c.mp3"))))
     End Sub
 
+    ' J70 "♪": with the player holding the row's file, a click on ♪ takes the player's position as the start time.
+    <Fact>
+    Sub NoteCell_TakesThePlayersPosition()
+        Load()
+        SelectSong("b.mp3")
+        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim j = MedleyRow("b.mp3")
+        Dim mp As Object = CObj(Main.frmDockミュージックプレイヤー.Player)(Main.frmDockミュージックプレイヤー.PIndex)
+        mp.Open(New Uri(Medley.lstArtMedleySel(j).フォルダファイル名))
+        Try
+            mp.Position = TimeSpan.FromMilliseconds(500)
+            grid.CurrentCell = grid.Rows(j).Cells("メドレー開始時間設定")
+            MoveTo(grid, j, "メドレー開始時間設定")
+            Raise(grid, "OnClick", EventArgs.Empty)
+            Settle()
+        Finally
+            mp.Close()
+        End Try
+        Dim row0 = Medley.lstArtMedleyAll.First(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名 = "b.mp3")
+        Assert.Equal("00:00:00.500", row0.メドレー開始時間 & "." & row0.メドレー開始時間ミリ秒)
+    End Sub
+
     ' J68 + J71 + J69 + J70 + J76: the default row (first picture, 0 to the song's length) and a row added under it,
     ' given the second picture in the picker and a start time, are saved and come back after a reload.
     <Fact>
@@ -267,6 +289,12 @@ Public Class ArtworkJobsTests
         Assert.Equal(Enumerable.Range(1, Medley.lstArtMedleySel.Count), Medley.lstArtMedleySel.OrderBy(Function(r) r.メドレー番号).Select(Function(r) r.メドレー番号))
     End Sub
 
+    ' The art-medley pane shown, and the index of the song's first row in it.
+    Function MedleyRow(name As String) As Integer
+        Medley.Activate() : Application.DoEvents()
+        Return Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir)
+    End Function
+
     ' The mouse moved over a cell, as the grid's MouseMove reports it.
     Sub MoveTo(grid As DataGridView, row As Integer, column As String, Optional button As MouseButtons = MouseButtons.None)
         Dim rc = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, False)
@@ -300,9 +328,8 @@ Public Class ArtworkJobsTests
         MoveTo(grid, Row("f.mp3", ArtRows("f.mp3").Count), F0007アートワーク.Title)
         Assert.True(Art.FormContextMenuStrip_Popupアートワーク.Visible)
         Assert.Equal(2, Art.FormContextMenuStripContents_Popupアートワーク.ArtWork_GifAnimetion.FrameCountMax)
-        Medley.Activate() : Application.DoEvents()
         Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
-        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "f.mp3" AndAlso r.フォルダパス = Dir)
+        Dim j = MedleyRow("f.mp3")
         Dim byArt = C(Of ToolStripMenuItem)(Medley, "tsmiアートワーク拡大表示_アートワークのHover時")
         byArt.Checked = False
         MoveTo(mgrid, j, "アートワーク")
@@ -322,10 +349,9 @@ Public Class ArtworkJobsTests
     Sub UseToggle_ClickAndBulk()
         Load()
         SelectSong("b.mp3", "c.mp3")
-        Medley.Activate() : Application.DoEvents()
         Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
         Dim all = Function() Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso {"b.mp3", "c.mp3"}.Contains(r.ファイル名)).Select(Function(r) r.使用可否).ToList
-        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "b.mp3" AndAlso r.フォルダパス = Dir)
+        Dim j = MedleyRow("b.mp3")
         Dim was = CBool(Medley.lstArtMedleySel(j).使用可否)
         grid.CurrentCell = grid.Rows(j).Cells("使用可否")
         MoveTo(grid, j, "使用可否")
@@ -351,8 +377,7 @@ Public Class ArtworkJobsTests
         SelectSong("e.mp3")
         Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
         Dim mine = Function(l As IEnumerable(Of ET_アートメドレー設定)) l.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "e.mp3").Count
-        Dim j = Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = "e.mp3" AndAlso r.フォルダパス = Dir)
-        Medley.Activate() : Application.DoEvents()
+        Dim j = MedleyRow("e.mp3")
         grid.CurrentCell = grid.Rows(j).Cells("メドレー追加")
         MoveTo(grid, j, "メドレー追加")
         Raise(grid, "OnClick", EventArgs.Empty)
