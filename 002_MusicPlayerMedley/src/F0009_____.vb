@@ -300,6 +300,8 @@ Public Class F0009歌詞ビュー
                 ' The point is in the text box's client coordinates, which is what Show(control,
                 ' point) expects.
                 Dim point As New Point(e.X, e.Y)
+                ' The menu's keystrokes (SendKeys) go to the focused control, so the box takes focus first.
+                Me.txtファイル名.Focus()
                 Me.ContextMenuStrip1.Show(Me.txtファイル名, point)
         End Select
     End Sub
@@ -310,6 +312,7 @@ Public Class F0009歌詞ビュー
         Select Case e.Button
             Case MouseButtons.Right
                 Dim point As New Point(e.X, e.Y)
+                Me.txt歌詞.Focus()
                 Me.ContextMenuStrip1.Show(Me.txt歌詞, point)
         End Select
     End Sub

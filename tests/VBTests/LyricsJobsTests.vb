@@ -78,4 +78,37 @@ Public Class LyricsJobsTests
         End Try
     End Sub
 
+    ' J81: the menu opened on txt歌詞 cuts and pastes there, though another control had the focus. SendKeys types into
+    ' the active window: the main window gets the X focus as a desktop gives it.
+    <Fact>
+    Sub TextMenu_CutsAndPastesInTheBoxItWasOpenedOn()
+        Dim box = V.txt歌詞, d = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(d, Main.Handle, 1, IntPtr.Zero) : XCloseDisplay(d)
+        Dim use = Sub(item As ToolStripMenuItem)
+                      V.chk再生中曲の歌詞表示.Focus()
+                      Raise(box, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+                      item.PerformClick()
+                      V.ContextMenuStrip1.Close()
+                      Application.DoEvents()
+                  End Sub
+        Try
+            SaveOption(True)
+            V.chk再生中曲の歌詞表示.Checked = False
+            box.Text = "abc def"
+            box.Select(4, 3)
+            use(V.tsmi切り取り)
+            Assert.Equal("abc ", box.Text)
+            box.Select(0, 0)
+            use(V.tsmi貼り付け)
+            Assert.Equal("defabc ", box.Lines(0)) ' Mono's paste adds a line end
+        Finally
+            V.chk再生中曲の歌詞表示.Checked = True
+            SaveOption(False)
+        End Try
+    End Sub
+
+    Declare Function XOpenDisplay Lib "libX11" (n As IntPtr) As IntPtr
+    Declare Function XSetInputFocus Lib "libX11" (d As IntPtr, w As IntPtr, r As Integer, t As IntPtr) As Integer
+    Declare Function XCloseDisplay Lib "libX11" (d As IntPtr) As Integer
+
 End Class
