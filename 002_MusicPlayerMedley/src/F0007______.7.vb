@@ -346,7 +346,7 @@ Partial Public Class F0007アートワーク
             'ファイル選択権限判定
             If .bln機能解除フラグ_アートワーク保存機能 = True Then
                 '曲再生中の場合、変更不可
-                If IsNothing(MainForm.frmDockミュージックプレイヤー.Player(MainForm.frmDockミュージックプレイヤー.PIndex).Source) = False AndAlso
+                If IsNothing(MainForm.frmDockミュージックプレイヤー.Player(MainForm.frmDockミュージックプレイヤー.PIndex)?.Source) = False AndAlso
                         .lstArtWorkSel(iRow設定先).フォルダファイル名 = MainForm.frmDockミュージックプレイヤー.Player(MainForm.frmDockミュージックプレイヤー.PIndex).Source.OriginalString Then
                     ' This is reached when the target row's file is the current player's source.
                     ' The notice is shown above the cursor and no tags are changed.

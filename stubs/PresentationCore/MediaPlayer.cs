@@ -1,6 +1,7 @@
 // Stand-in for WPF's System.Windows.Media.MediaPlayer (PresentationCore), because Mono has no PresentationCore.
 // A silent player: it keeps the state the callers read (Source, Position moving while playing, Volume, SpeedRatio,
 // IsMuted, NaturalDuration from the file's length as TagLibSharp reads it) but makes no sound.
+// The first one created on a thread starts DispatcherPump there, so that WPF DispatcherTimers tick under Mono.
 using System;
 using System.Diagnostics;
 using System.IO;
@@ -21,6 +22,7 @@ namespace System.Windows.Media
 
         public MediaPlayer()
         {
+            DispatcherPump.Start();
         }
 
         public event EventHandler<ExceptionEventArgs> MediaFailed;
