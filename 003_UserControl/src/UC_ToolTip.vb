@@ -658,6 +658,8 @@ Public Class UC_ToolTip
         Me.AutoPopDelay = 30000
         Me.InitialDelay = 500
         Me.UseFading = True
+        ' The controls sit on docked windows, which are never the active form themselves.
+        Me.ShowAlways = True
 
         Init_タイマー()
     End Sub

@@ -177,8 +177,9 @@ Public Class ArtworkJobsTests
         SelectSong("b.mp3")
         Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
         Dim j = MedleyRow("b.mp3")
+        Raise(MusicGrid, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, MusicGrid.CurrentRow.Index))
+        Raise(Main.frmDockミュージックプレイヤー.btn一時停止, "OnClick", EventArgs.Empty)
         Dim mp As Object = CObj(Main.frmDockミュージックプレイヤー.Player)(Main.frmDockミュージックプレイヤー.PIndex)
-        mp.Open(New Uri(Medley.lstArtMedleySel(j).フォルダファイル名))
         Try
             mp.Position = TimeSpan.FromMilliseconds(500)
             grid.CurrentCell = grid.Rows(j).Cells("メドレー開始時間設定")
@@ -186,7 +187,7 @@ Public Class ArtworkJobsTests
             Raise(grid, "OnClick", EventArgs.Empty)
             Settle()
         Finally
-            mp.Close()
+            Main.frmDockミュージックプレイヤー.Play_停止()
         End Try
         Dim row0 = Medley.lstArtMedleyAll.First(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名 = "b.mp3")
         Assert.Equal("00:00:00.500", row0.メドレー開始時間 & "." & row0.メドレー開始時間ミリ秒)
@@ -225,6 +226,12 @@ Public Class ArtworkJobsTests
         Medley.SetData_アートメドレーリスト_データベース()
         Dim back = Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "d.mp3").ToList
         Assert.Equal({"0|000", "1|005"}, back.Select(Function(r) r.アートINDEX & "|" & r.メドレー開始時間ミリ秒))
+        ' J38: played, the song shows the first picture, and the artwork timer switches to the second from 5 ms on.
+        SelectSong("d.mp3")
+        Raise(MusicGrid, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, MusicGrid.CurrentRow.Index))
+        Dim shown = Function() CType(Main.frmDockミュージックプレイヤー.picアートワーク.Image, Bitmap).GetPixel(1, 1).ToArgb
+        Wait(500, Function() shown() = Color.Blue.ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, shown())
     End Sub
 
     ' J57 + J64 + J65: with アートワーク登録機能 "使用しない" the add and drag columns are hidden, the type is read-only and

@@ -62,14 +62,14 @@ Public Class LyricsJobsTests
             Assert.True(V.btn保存.Visible)
             p.SetData_アクティブリスト(F0003ミュージックリスト.Title, l, 0)
             p.Play_再生()
-            V.SetVisible_保存ボタン()
+            Wait(100)
             Assert.False(V.btn保存.Visible)
             p.Play_停止()
-            V.SetVisible_保存ボタン()
+            Wait(100)
             Assert.True(V.btn保存.Visible)
             SaveOption(False)
             V.chk再生中曲の歌詞表示.Checked = False
-            V.SetVisible_保存ボタン()
+            Wait(100)
             Assert.False(V.btn保存.Visible)
         Finally
             V.chk再生中曲の歌詞表示.Checked = True

@@ -214,7 +214,7 @@ Public Class MusicListJobsTests
         Assert.Equal(before + 4, count())
     End Sub
 
-    ' J11 (standard view): once the player marks the playing row "P1" (its timer's step, run here), 次に再生 puts the
+    ' J11 (standard view): once the player's timer marks the playing row "P1", 次に再生 puts the
     ' selection right after it.
     <Fact>
     Sub PlayNext_PutsTheSelectionAfterThePlayingRow()
@@ -227,7 +227,7 @@ Public Class MusicListJobsTests
             Dim playing = Rows(pi).フォルダファイル名, nxt = Rows(ni).フォルダファイル名
             Grid.CurrentCell = Grid.Rows(pi).Cells("タイトル")
             Raise(C(Of ToolStripItem)(List, "tsmi再生"), "OnClick", EventArgs.Empty)
-            Main.frmDockミュージックプレイヤー.SetData_アクティブリスト_ファイル状態表示()
+            Wait(100)
             Dim at = Rows.FindIndex(Function(m) m.フォルダファイル名 = playing)
             Assert.Equal("P1", Rows(at).ファイル状態区分)
             Grid.CurrentCell = Grid.Rows(ni).Cells("タイトル")

@@ -5,7 +5,7 @@ Imports SystemCommon
 Imports Xunit
 
 ' The music player's jobs (J25-J36) through the player window the start creates, on the silent PresentationCore
-' stand-in. Its DispatcherTimers never tick under Mono, so nothing here waits for the seek bar or a track's end.
+' stand-in; its timers tick while a test runs the message loop (Wait).
 Public Class PlayerJobsTests
 
     Friend Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "p10_" & Guid.NewGuid.ToString("N"))).FullName
@@ -181,18 +181,32 @@ Public Class PlayerJobsTests
         Assert.Equal({0, 1, 2}, seen.Skip(k).Concat(seen.Take(k)).Select(Function(m) CInt(m)))
     End Sub
 
-    ' At a track's end (the timer's step) repeat-one plays the same row again and counts the play.
+    Sub Repeat(mode As F0004ミュージックプレイヤー.連続再生選択)
+        While P.連続再生選択状態 <> mode
+            Click("btn連続再生")
+        End While
+    End Sub
+
+    ' While playing, the timer moves the seek bar; at a track's end it does what the repeat mode says: repeat-one plays
+    ' the same row again and counts the play, repeat-all plays the next row (wrapping), no repeat stops.
     <Fact>
-    Sub RepeatOne_AtTrackEndPlaysTheSameRowAgain()
+    Sub TrackEnd_FollowsTheRepeatMode()
         If P.btnメドレー.Checked Then Click("btnメドレー")
         Dim l = Active(1, "r1.mp3", "r2.mp3")
         Click("btn再生")
-        While P.連続再生選択状態 <> F0004ミュージックプレイヤー.連続再生選択.繰返し一曲
-            Click("btn連続再生")
-        End While
-        P.Play_連続再生()
+        Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返し一曲)
+        Wait(400)
+        Assert.InRange(P.gtbシークバー.Value, 200, 1000)
+        Wait(3000, Function() l(1).再生数 = 2)
         Assert.Equal(Dir & "\r2.mp3", Src())
         Assert.Equal(2, l(1).再生数)
+        Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返し全曲)
+        Wait(3000, Function() Src() = Dir & "\r1.mp3")
+        Assert.Equal(1, l(0).再生数)
+        Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返しなし)
+        Wait(3000, Function() P.btn停止.Checked)
+        Assert.Null(Src())
+        Click("btn再生")
     End Sub
 
     ' The volume bar sets Volume (value / 100); the mute button mutes and gives the level back.
@@ -214,19 +228,24 @@ Public Class PlayerJobsTests
     End Sub
 
     ' With medley on (and repeat all), next plays the next row in a new player put in front; the previous track stays
-    ' behind it as the background player (PIndexBkGround) that the timer fades out.
+    ' behind it as the background player (PIndexBkGround) that the timer fades out. At the segment's fade-out start
+    ' the timer moves on the same way.
     <Fact>
     Sub MedleyNext_PlaysInANewInstanceInFrontOfTheFadingOne()
         Active(0, "d1.mp3", "d2.mp3")
         Click("btn再生")
-        While P.連続再生選択状態 <> F0004ミュージックプレイヤー.連続再生選択.繰返し全曲
-            Click("btn連続再生")
-        End While
+        Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返し全曲)
         If Not P.btnメドレー.Checked Then Click("btnメドレー")
         Try
             Click("btn次曲へ")
             Assert.Equal(Dir & "\d2.mp3", Src())
             Assert.Equal(Dir & "\d1.mp3", CObj(P.Player(P.PIndexBkGround)).Source.OriginalString)
+            Wait(3000, Function() Src() = Dir & "\d1.mp3")
+            Dim fading As Object = P.Player(P.PIndexBkGround)
+            Assert.Equal(Dir & "\d2.mp3", fading.Source.OriginalString)
+            Dim volume As Double = fading.Volume
+            Wait(300)
+            Assert.True(fading.Volume < volume)
         Finally
             Click("btnメドレー")
         End Try

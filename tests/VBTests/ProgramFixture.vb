@@ -35,6 +35,15 @@ Public Module ProgramFixture
         End Using
     End Sub
 
+    ''' <summary>Runs the message loop for up to ms milliseconds (until done() holds), so the windows' timers tick.</summary>
+    Public Sub Wait(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
+        Dim clock = Diagnostics.Stopwatch.StartNew
+        Do While clock.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+    End Sub
+
     ''' <summary>Rows of a table, read through DataAccess as the forms read them.</summary>
     Public Function Query(Of T)(sql As String) As List(Of T)
         Dim da As New DA_SQLServer With {.パラメータ_接続文字列 = Nothing}
