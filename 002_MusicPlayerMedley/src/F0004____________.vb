@@ -290,6 +290,8 @@ Partial Public Class F0004ミュージックプレイヤー
       Player(CInt(PIndex)).再生曲キー("リスト曲ID") = 再生リスト(再生リスト選択行).リスト曲ID
       Player(CInt(PIndex)).再生曲キー("フォルダファイル名") = 再生リスト(再生リスト選択行).フォルダファイル名
       Player(CInt(PIndex)).再生曲キー("ファイル重複枝番") = 再生リスト(再生リスト選択行).ファイル重複枝番
+      ' The list length becomes the end time before anything below lets the timer tick (an APNG artwork runs DoEvents).
+      Player(CInt(PIndex)).ミュージック終了時間 = TimeSpan.Parse(再生リスト(再生リスト選択行).長さ)
 
       Dim blnプレーヤー遅延再生中 = False
       If IsNothing(Player) = False Then
@@ -336,9 +338,7 @@ Partial Public Class F0004ミュージックプレイヤー
         SetData_ミュージックメドレー準備()
       End If
 
-      ' The list length becomes the end time and, in milliseconds, the seek bar maximum.
-      Player(CInt(PIndex)).ミュージック終了時間 = TimeSpan.Parse(再生リスト(再生リスト選択行).長さ)
-
+      ' The list length, in milliseconds, becomes the seek bar maximum.
       'Playerの長さをシークバーに
       gtbシークバー.MaxValue = CInt(Player(CInt(PIndex)).ミュージック終了時間.TotalMilliseconds)
 

@@ -80,6 +80,23 @@ Public Class PlayerJobsTests
         Assert.Equal(2, l(1).再生数)
     End Sub
 
+    ' From a stop, a song with an animated (APNG) artwork plays: the artwork's DoEvents lets the timer tick before the
+    ' track's end time is set, which must not end the track at once.
+    <Fact>
+    Sub Play_FromStopWithAnApngArtwork()
+        Click("btn停止")
+        Mp3("apng.mp3")
+        Using f = TagLib.File.Create(Path.Combine(Dir, "apng.mp3"))
+            f.Tag.Pictures = {New TagLib.Picture(New TagLib.ByteVector(UserControlTests.MakeApng()))}
+            f.Save()
+        End Using
+        Bind(0, "apng.mp3")
+        P.SetData_アクティブリスト(F0003ミュージックリスト.Title, Main.frmDockミュージックリスト.lstMusicListAll, 0)
+        Assert.True(P.Play_再生())
+        Assert.Equal(Dir & "\apng.mp3", Src())
+        Assert.Equal(2, P.picアートワーク.clsApng.Frames.Length)
+    End Sub
+
     ' A row marked missing ("×") plays nothing and counts nothing.
     <Fact>
     Sub Play_MissingRowPlaysNothing()

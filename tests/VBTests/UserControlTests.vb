@@ -301,7 +301,7 @@ Public Class UserControlTests
             Concat(New Byte() {0, 10, 0, 100, 0, blend}).ToArray      ' 10/100 s, dispose None
     End Function
 
-    Private Shared Function MakeApng() As Byte()
+    Friend Shared Function MakeApng() As Byte()
         Using ms As New MemoryStream
             ms.Write(New Byte() {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA}, 0, 8)
             Chunk(ms, "IHDR", BE(2).Concat(BE(2)).Concat(New Byte() {8, 6, 0, 0, 0}).ToArray)
