@@ -193,11 +193,14 @@ Partial Public Class F0006プレイリスト
                 '末尾行選択時にCurrentRowの値取得を行った上でShallowCopy処理を通す(20230315)
                 If IsNothing(dgvPlayList.CurrentRow) = False _
                    AndAlso dgvPlayList.CurrentRow.Index > -1 Then
-                    ' The new row first receives its IDs, then the order numbers are rebuilt, and
-                    ' only then is the result merged into the full list.
-                    SetData_プレイリスト_曲追加後編集(dgvPlayList.CurrentRow.Index)
-                    SetData_プレイリスト_並替え時編集()
-                    Merge_PlayListAll()
+                    ' The grid leaves the dropped rows selected. Each new row in turn receives its IDs,
+                    ' then the order numbers are rebuilt, and only then is the result merged into the
+                    ' full list (the next row's リスト曲ID follows it).
+                    For Each intRow In dgvPlayList.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) r.Index).OrderBy(Function(i) i).ToList
+                        SetData_プレイリスト_曲追加後編集(intRow)
+                        SetData_プレイリスト_並替え時編集()
+                        Merge_PlayListAll()
+                    Next
 
                     dgvPlayList.Refresh()
                 End If

@@ -38,10 +38,16 @@ Public Class MedleyPlaylistJobsTests
         Return Boxes(Sub() Raise(C(Of Control)(PL, "btn保存"), "OnClick", EventArgs.Empty))
     End Function
 
-    ' J51: drops a music-list row below the playlist's rows, as WinForms calls the grid on a drop.
-    Sub Drop(row As Integer)
+    ' J51: drops music-list rows below the playlist's rows, as WinForms calls the grids: the rows are selected and
+    ' the first is pressed on its drag handle (which takes the whole selection), then dropped.
+    Sub Drop(ParamArray rows As Integer())
+        Dim g = List.dgvMusicList
+        g.ClearSelection()
+        For Each r In rows : g.Rows(r).Selected = True : Next
+        Dim h = g.GetCellDisplayRectangle(g.Columns("ドラッグアンドドロップ").Index, rows(0), False)
+        Raise(g, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, h.X + h.Width \ 2, h.Y + h.Height \ 2, 0))
         Dim p = PL.dgvPlayList.PointToScreen(New Point(5, PL.dgvPlayList.ClientSize.Height - 3))
-        Raise(PL.dgvPlayList, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, List.dgvMusicList.Rows(row)), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
+        Raise(PL.dgvPlayList, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, g.Rows(rows(0))), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
     End Sub
 
     Function PRows() As IEnumerable(Of String)
@@ -166,8 +172,8 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"1:1.50", "2:1.00", "3:2.00"}, ret.OrderBy(Function(m) m.メドレー番号).Select(Function(m) m.メドレー番号 & ":" & CDec(m.再生速度).ToString("0.00")))
     End Sub
 
-    ' J49–J51: a new name goes into T_AutoComplete (message); dropped rows join (same file twice: branches 1, 2);
-    ' 保存 writes them (message) and typing the name again reloads them.
+    ' J49–J51: a new name goes into T_AutoComplete (message); dropped rows join (two rows at once, then the same
+    ' file again: branches 1, 2); 保存 writes them all (message) and typing the name again reloads them.
     <Fact>
     Sub Playlist_NewNameStored_RowsSavedAndReloaded()
         Dim name = "pl_" & Guid.NewGuid.ToString("N")
@@ -182,7 +188,7 @@ Public Class MedleyPlaylistJobsTests
         PName.Text = name
         Assert.Equal(1, Save())
         Assert.Contains(name, Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
-        Drop(0) : Drop(1) : Drop(0)
+        Drop(0, 1) : Drop(0)
         Assert.Equal({"p1.mp3(1)", "p2.mp3(1)", "p1.mp3(2)"}, PRows)
         Assert.Equal(1, Save())
         PName.Text = ""
