@@ -180,8 +180,9 @@ Partial Public Class F0004ミュージックプレイヤー
         If Not IsNothing(Player(PIndex)) AndAlso
                 Not IsNothing(Player(PIndex).Source) Then
             strPlayerSource = Player(PIndex).Source.OriginalString
-            ' Needs 再生リスト選択行 to be a valid index in the list just reloaded.
-            intファイル重複枝番 = 再生リスト(再生リスト選択行).ファイル重複枝番
+            ' The list just reloaded may not hold 再生リスト選択行: deleting the playing playlist empties it
+            ' (and leaves the row at -1).
+            If 再生リスト選択行 >= 0 AndAlso 再生リスト選択行 < 再生リスト.Count Then intファイル重複枝番 = 再生リスト(再生リスト選択行).ファイル重複枝番
         End If
         Dim intPlayerIndex As Integer = -1
         Select Case blnランダム化

@@ -177,7 +177,7 @@ Partial Public Class F0006プレイリスト
             Dim strBefValue As String = Me.AutoCompleteプレイリスト名.DataGridView.Rows(int_変更_行Index).Cells(int_変更_列Index).Tag.ToString
             変更名 = Me.AutoCompleteプレイリスト名.DataGridView.Rows(int_変更_行Index).Cells(int_変更_列Index).Value
             ' A cleared cell restores the old name and cancels the rename.
-            If IsNothing(変更名) Then
+            If String.IsNullOrEmpty(変更名) Then
                 Me.AutoCompleteプレイリスト名.DataGridView.Rows(int_変更_行Index).Cells(int_変更_列Index).Value = strBefValue
                 Return False
             End If

@@ -225,22 +225,37 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"d2.mp3"}, PL.lstPlayListAll.Where(Function(m) m.リスト名 = name).Select(Function(m) m.ファイル名))
     End Sub
 
-    ' J54: renaming the name in the name pop-up renames the playlist's rows; its 削除 cell removes the name and the rows.
+    ' J54: renaming the name in the name pop-up renames the playlist's rows (a cleared name, "" under Mono, is put
+    ' back); its 削除 cell removes the name and the rows, also while the player plays that list.
     <Fact>
     Sub PlaylistName_RenameThenDelete()
         Dim name = "rn_" & Guid.NewGuid.ToString("N"), ac = PL.AutoCompleteプレイリスト名, g = ac.DataGridView
-        Songs("r.mp3")
+        Songs("r.mp3", "r2.mp3")
         PName.Text = name
         Save()
-        Drop(0)
+        Drop(0, 1)
         Save()
         Dim row = ac.lstAutoComplete.ToList.FindIndex(Function(a) a.内容 = name)
         g.CurrentCell = g.Rows(row).Cells("内容")
         g.CurrentCell.Tag = name
+        g.CurrentCell.Value = ""
+        Assert.Equal(name, g.CurrentCell.Value)
+        Assert.Equal({name}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3").Select(Function(m) m.リスト名))
         g.CurrentCell.Value = name & "x"
         Assert.Equal({name & "x"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3").Select(Function(m) m.リスト名))
-        g.CurrentCell = g.Rows(row).Cells("削除")
-        Answer(DialogResult.OK, Sub() ac.RowDelete_dgvAutoComplete選択行削除())
+        ' The player plays the list's second row, as a double-click on it does (J52).
+        Dim pp = Main.frmDockミュージックプレイヤー, mp As Object = CObj(pp.Player)(pp.PIndex), keep = pp.アクティブリスト
+        Try
+            pp.SetData_アクティブリスト(F0006プレイリスト.Title, PL.dgvPlayList.DataSource, 1)
+            mp.Open(New Uri(Path.Combine(Dir, "r2.mp3")))
+            g.CurrentCell = g.Rows(row).Cells("削除")
+            Answer(DialogResult.OK, Sub() ac.RowDelete_dgvAutoComplete選択行削除())
+            Assert.Empty(PRows)
+            PName.Text = name
+        Finally
+            mp.Close()
+            pp.アクティブリスト = keep
+        End Try
         Assert.Empty(Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3"))
         Assert.DoesNotContain(name & "x", Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
         Assert.NotEqual(name & "x", PName.Text)
