@@ -21,8 +21,8 @@ Partial Public Class F0006プレイリスト
         '選択行より上の行に選択行を移動
         Dim lstPlayListSel_Copy As List(Of String)
         ' The top visible row is kept so the scroll position can be restored after the list is
-        ' rebuilt.
-        Dim int再選択行番号 As Integer = dgvPlayList.FirstDisplayedCell.RowIndex
+        ' rebuilt. The first scrolling row is that row (Mono leaves FirstDisplayedCell unset).
+        Dim int再選択行番号 As Integer = dgvPlayList.FirstDisplayedScrollingRowIndex
         Dim int選択行より上の行数 As Integer = 0
         Dim intSelectRowsCount As Integer = dgvPlayList.SelectedRows.Count
         Dim int現在選択行 As Integer

@@ -261,6 +261,22 @@ Public Class MedleyPlaylistJobsTests
         Assert.NotEqual(name & "x", PName.Text)
     End Sub
 
+    ' J55: 行移動 in the playlist's menu moves the selected row before the row of the number given (設定).
+    <Fact>
+    Sub Playlist_MoveRow()
+        Songs("m1.mp3", "m2.mp3", "m3.mp3")
+        PName.Text = "mv_" & Guid.NewGuid.ToString("N")
+        Save()
+        Drop(0, 1, 2)
+        PL.dgvPlayList.CurrentCell = PL.dgvPlayList.Rows(2).Cells("タイトル")
+        PL.dgvPlayList.ClearSelection()
+        PL.dgvPlayList.Rows(2).Selected = True
+        Raise(C(Of ToolStripItem)(PL, "tsmi行移動"), "OnClick", EventArgs.Empty)
+        PL.FormContextMenuStripContents行移動設定.txt行移動設定.Value = 1
+        Raise(PL.FormContextMenuStripContents行移動設定.btn行移動設定, "OnClick", EventArgs.Empty)
+        Assert.Equal({"m3.mp3(1)", "m1.mp3(1)", "m2.mp3(1)"}, PRows)
+    End Sub
+
     ' J42: the "♪" cell takes the player's position when the player has the row's file open.
     <Fact>
     Sub NoteCell_TakesThePlayersPosition()
