@@ -576,6 +576,7 @@ Partial Public Class F0003ミュージックリスト
             frm.SetData_プレイリスト_並替え時編集()
         Next
         frm.UpDate_プレイリスト(frm.GetData_プレイリストID_From_PlayListAll(strプレイリスト名))
+        MainForm.SetData_ステータスバー()
     End Sub
 
     Public Sub SetData_ファイル状態表示()

@@ -130,8 +130,8 @@ Public Class Program002Tests
         Assert.StartsWith(" 設定対象：", label.Text)
     End Sub
 
-    ' プレイリストへ追加 adds the selection to the playlist named in the playlist pane and saves it; an
-    ' unregistered name adds nothing.
+    ' プレイリストへ追加 adds the selection to the playlist named in the playlist pane, saves it and counts it in the
+    ' status bar; an unregistered name adds nothing.
     <Fact>
     Sub AddToPlaylist_OnlyForARegisteredName()
         Dim pl = Main.frmDockプレイリスト, name = C(Of Control)(pl, "txtプレイリスト名"), add = C(Of ToolStripItem)(List, "tsmiプレイリストへ追加")
@@ -144,6 +144,7 @@ Public Class Program002Tests
         name.Text = "未登録"
         Raise(add, "OnClick", EventArgs.Empty)
         Assert.Equal({"a.mp3"}, Rows(C(Of DataGridView)(pl, "dgvPlayList")))
+        Assert.Equal("プレイリスト：1曲", C(Of ToolStripStatusLabel)(Main, "tsslblプレイリスト").Text)
         Assert.Equal({"a.mp3"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト WHERE リスト名 = N'未登録'").Select(Function(m) m.ファイル名))
         name.Text = ""
     End Sub
