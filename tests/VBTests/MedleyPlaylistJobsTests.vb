@@ -38,10 +38,16 @@ Public Class MedleyPlaylistJobsTests
         Return Boxes(Sub() Raise(C(Of Control)(PL, "btn保存"), "OnClick", EventArgs.Empty))
     End Function
 
-    ' J51: drops a music-list row below the playlist's rows, as WinForms calls the grid on a drop.
-    Sub Drop(row As Integer)
+    ' J51: drops music-list rows below the playlist's rows, as WinForms calls the grids: the rows are selected and
+    ' the first is pressed on its drag handle (which takes the whole selection), then dropped.
+    Sub Drop(ParamArray rows As Integer())
+        Dim g = List.dgvMusicList
+        g.ClearSelection()
+        For Each r In rows : g.Rows(r).Selected = True : Next
+        Dim h = g.GetCellDisplayRectangle(g.Columns("ドラッグアンドドロップ").Index, rows(0), False)
+        Raise(g, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, h.X + h.Width \ 2, h.Y + h.Height \ 2, 0))
         Dim p = PL.dgvPlayList.PointToScreen(New Point(5, PL.dgvPlayList.ClientSize.Height - 3))
-        Raise(PL.dgvPlayList, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, List.dgvMusicList.Rows(row)), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
+        Raise(PL.dgvPlayList, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, g.Rows(rows(0))), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
     End Sub
 
     Function PRows() As IEnumerable(Of String)
@@ -166,8 +172,8 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"1:1.50", "2:1.00", "3:2.00"}, ret.OrderBy(Function(m) m.メドレー番号).Select(Function(m) m.メドレー番号 & ":" & CDec(m.再生速度).ToString("0.00")))
     End Sub
 
-    ' J49–J51: a new name goes into T_AutoComplete (message); dropped rows join (same file twice: branches 1, 2);
-    ' 保存 writes them (message) and typing the name again reloads them.
+    ' J49–J51: a new name goes into T_AutoComplete (message); dropped rows join (two rows at once, then the same
+    ' file again: branches 1, 2); 保存 writes them all (message) and typing the name again reloads them.
     <Fact>
     Sub Playlist_NewNameStored_RowsSavedAndReloaded()
         Dim name = "pl_" & Guid.NewGuid.ToString("N")
@@ -182,7 +188,7 @@ Public Class MedleyPlaylistJobsTests
         PName.Text = name
         Assert.Equal(1, Save())
         Assert.Contains(name, Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
-        Drop(0) : Drop(1) : Drop(0)
+        Drop(0, 1) : Drop(0)
         Assert.Equal({"p1.mp3(1)", "p2.mp3(1)", "p1.mp3(2)"}, PRows)
         Assert.Equal(1, Save())
         PName.Text = ""
@@ -219,25 +225,56 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"d2.mp3"}, PL.lstPlayListAll.Where(Function(m) m.リスト名 = name).Select(Function(m) m.ファイル名))
     End Sub
 
-    ' J54: renaming the name in the name pop-up renames the playlist's rows; its 削除 cell removes the name and the rows.
+    ' J54: renaming the name in the name pop-up renames the playlist's rows (a cleared name, "" under Mono, is put
+    ' back); its 削除 cell removes the name and the rows, also while the player plays that list.
     <Fact>
     Sub PlaylistName_RenameThenDelete()
         Dim name = "rn_" & Guid.NewGuid.ToString("N"), ac = PL.AutoCompleteプレイリスト名, g = ac.DataGridView
-        Songs("r.mp3")
+        Songs("r.mp3", "r2.mp3")
         PName.Text = name
         Save()
-        Drop(0)
+        Drop(0, 1)
         Save()
         Dim row = ac.lstAutoComplete.ToList.FindIndex(Function(a) a.内容 = name)
         g.CurrentCell = g.Rows(row).Cells("内容")
         g.CurrentCell.Tag = name
+        g.CurrentCell.Value = ""
+        Assert.Equal(name, g.CurrentCell.Value)
+        Assert.Equal({name}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3").Select(Function(m) m.リスト名))
         g.CurrentCell.Value = name & "x"
         Assert.Equal({name & "x"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3").Select(Function(m) m.リスト名))
-        g.CurrentCell = g.Rows(row).Cells("削除")
-        Answer(DialogResult.OK, Sub() ac.RowDelete_dgvAutoComplete選択行削除())
+        ' The player plays the list's second row, as a double-click on it does (J52).
+        Dim pp = Main.frmDockミュージックプレイヤー, mp As Object = CObj(pp.Player)(pp.PIndex), keep = pp.アクティブリスト
+        Try
+            pp.SetData_アクティブリスト(F0006プレイリスト.Title, PL.dgvPlayList.DataSource, 1)
+            mp.Open(New Uri(Path.Combine(Dir, "r2.mp3")))
+            g.CurrentCell = g.Rows(row).Cells("削除")
+            Answer(DialogResult.OK, Sub() ac.RowDelete_dgvAutoComplete選択行削除())
+            Assert.Empty(PRows)
+            PName.Text = name
+        Finally
+            mp.Close()
+            pp.アクティブリスト = keep
+        End Try
         Assert.Empty(Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3"))
         Assert.DoesNotContain(name & "x", Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
         Assert.NotEqual(name & "x", PName.Text)
+    End Sub
+
+    ' J55: 行移動 in the playlist's menu moves the selected row before the row of the number given (設定).
+    <Fact>
+    Sub Playlist_MoveRow()
+        Songs("m1.mp3", "m2.mp3", "m3.mp3")
+        PName.Text = "mv_" & Guid.NewGuid.ToString("N")
+        Save()
+        Drop(0, 1, 2)
+        PL.dgvPlayList.CurrentCell = PL.dgvPlayList.Rows(2).Cells("タイトル")
+        PL.dgvPlayList.ClearSelection()
+        PL.dgvPlayList.Rows(2).Selected = True
+        Raise(C(Of ToolStripItem)(PL, "tsmi行移動"), "OnClick", EventArgs.Empty)
+        PL.FormContextMenuStripContents行移動設定.txt行移動設定.Value = 1
+        Raise(PL.FormContextMenuStripContents行移動設定.btn行移動設定, "OnClick", EventArgs.Empty)
+        Assert.Equal({"m3.mp3(1)", "m1.mp3(1)", "m2.mp3(1)"}, PRows)
     End Sub
 
     ' J42: the "♪" cell takes the player's position when the player has the row's file open.
