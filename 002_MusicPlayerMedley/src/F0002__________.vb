@@ -338,10 +338,12 @@ Public Class F0002ミュージックフォルダ
     ''' </summary>
     Private Sub dgvMusicFolder_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvMusicFolder.KeyDown
 
-        ' KeyData includes modifier keys, so only Delete pressed alone removes rows.
+        ' KeyData includes modifier keys, so only Delete pressed alone removes rows. The key is handled here,
+        ' so the grid does not delete the row that becomes current as well.
         If e.KeyData = Keys.Delete Then
             'ミュージックフォルダ一覧行削除
             Call ミュージックフォルダ行削除()
+            e.Handled = True
         End If
     End Sub
 

@@ -76,12 +76,23 @@ Public Class MainWindowJobsTests
         Assert.Equal({"x1.mp3", "x2.mp3"}, MyRows.Select(Function(m) m.ファイル名).OrderBy(Function(n) n))
     End Sub
 
-    ' J05 + J07: a row removed and then cancelled leaves the table as it was.
+    ' J05 + J07: one Delete press removes the selected row alone; a row removed and then cancelled leaves the table
+    ' as it was.
     <Fact>
     Sub MusicFolderDialog_DeleteThenCancel_SavesNothing()
         AddFolder()
-        Dim listed As Boolean = True
+        Dim listed As Boolean = True, left As String() = Nothing, counted As String = Nothing
         Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty), {}, Nothing,
+            Sub(f)
+                Dim grid = C(Of DataGridView)(f, "dgvMusicFolder")
+                Dim folders = CType(grid.DataSource, IList(Of ET_ミュージックフォルダ))
+                folders.Add(New ET_ミュージックフォルダ With {.フォルダパス = Dir & "/a"})
+                folders.Add(New ET_ミュージックフォルダ With {.フォルダパス = Dir & "/b"})
+                grid.CurrentCell = grid.Rows(grid.RowCount - 1).Cells("フォルダパス")
+                Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                left = folders.Select(Function(m) m.フォルダパス).ToArray
+                counted = C(Of Label)(f, "lbl件数_MusicList").Text
+            End Sub,
             Sub(f)
                 Dim grid = C(Of DataGridView)(f, "dgvMusicFolder")
                 Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, ET_ミュージックフォルダ).フォルダパス = Dir)
@@ -90,6 +101,8 @@ Public Class MainWindowJobsTests
                 listed = CType(grid.DataSource, IList(Of ET_ミュージックフォルダ)).Any(Function(m) m.フォルダパス = Dir)
             End Sub,
             Sub(f) Raise(C(Of Button)(f, "btnキャンセル"), "OnClick", EventArgs.Empty))
+        Assert.Equal(Folders.Append(Dir & "/a").OrderBy(Function(s) s), left.OrderBy(Function(s) s))
+        Assert.Equal("フォルダ数：" & left.Length.ToString.PadLeft(2), counted)
         Assert.False(listed)
         Assert.Contains(Dir, Folders)
     End Sub
