@@ -10,7 +10,7 @@ Public Class RP_T_ミュージックフォルダ
     ''' </summary>
     Public Enum 追加条件
         フォルダ状態区分_存在ありのみ = 0
-        有効 = フォルダ状態区分_存在ありのみ
+        有効 = NoCondition
         NoCondition = -1
     End Enum
 

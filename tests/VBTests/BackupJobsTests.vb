@@ -79,7 +79,8 @@ Public Class BackupJobsTests
         Assert.NotNull(Main) ' the database setting, as the program starts
         Using f As New F0002ミュージックフォルダ
             Dim imp = Function(n As String) f.Import_ミュージックフォルダ(Dir, n)
-            Assert.True(Run(imp, Write("mf1.csv", H, T("", "/bk/a"), T("", "/bk/b")))("更新結果"))
+            ' A folder saved with its × state is exported too.
+            Assert.True(Run(imp, Write("mf1.csv", H, T("", "/bk/a"), T("×", "/bk/b")))("更新結果"))
             RoundTrip("T_ミュージックフォルダ", Function(n) f.Export_ミュージックフォルダ(Dir, n), imp, Write("mf2.csv", H, T("", "/bk/c")))
             ' The state is at most 2 Shift_JIS bytes.
             Refused("T_ミュージックフォルダ", imp, Write("mf3.csv", H, T("", "/bk/d"), T("abc", "/bk/e")))

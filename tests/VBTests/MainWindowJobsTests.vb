@@ -74,6 +74,24 @@ Public Class MainWindowJobsTests
         AddFolder()
         Assert.Contains(Dir, Folders)
         Assert.Equal({"x1.mp3", "x2.mp3"}, MyRows.Select(Function(m) m.ファイル名).OrderBy(Function(n) n))
+        ' J03 + J06: a folder saved while missing (× after the Yes answer) is listed again, and the next save keeps it.
+        Dim gone = Directory.CreateDirectory(Path.Combine(Dir, "gone")).FullName, shown As String = Nothing
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+            {DialogResult.Yes}, gone,
+            Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),
+            Sub(f)
+                Directory.Delete(gone)
+                Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty)
+            End Sub)
+        Assert.Contains(gone, Folders)
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+            {DialogResult.Yes}, Nothing,
+            Sub(f)
+                shown = CType(C(Of DataGridView)(f, "dgvMusicFolder").DataSource, IList(Of ET_ミュージックフォルダ)).SingleOrDefault(Function(m) m.フォルダパス = gone)?.フォルダ状態区分
+                Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty)
+            End Sub)
+        Assert.Equal("×", shown)
+        Assert.Contains(gone, Folders)
     End Sub
 
     ' J05 + J07: one Delete press removes the selected row alone; a row removed and then cancelled leaves the table
