@@ -77,6 +77,11 @@ Partial Public Class F0003ミュージックリスト
 
         Call UpDate_ミュージックリスト()
 
+        ' As the load does: the player is handed the list when it has none (the first folders registered).
+        If IsNothing(MainForm.frmDockミュージックプレイヤー.再生リスト) AndAlso lstMusicListAll.Count > 0 Then
+            MainForm.frmDockミュージックプレイヤー.SetData_アクティブリスト(Title, dgvMusicList.DataSource, dgvMusicList.CurrentRow.Index)
+        End If
+
     End Sub
 
     ''' <summary>

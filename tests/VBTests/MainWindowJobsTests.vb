@@ -60,6 +60,7 @@ Public Class MainWindowJobsTests
     End Function
 
     ' J89 (J03, J04, J06, J09): ファイル → ミュージックフォルダ管理, add a folder through the picker, save; the list re-reads.
+    ' On the fresh database (the start found no list) the re-read hands its list to the player (J25).
     Sub AddFolder()
         If Folders.Contains(Dir) Then Return
         Mp3("x1.mp3") : Mp3("x2.mp3") : File.WriteAllText(Path.Combine(Dir, "note.txt"), "no music")
@@ -67,6 +68,7 @@ Public Class MainWindowJobsTests
             {DialogResult.Yes}, Dir,
             Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),
             Sub(f) Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty))
+        Assert.NotNull(Main.frmDockミュージックプレイヤー.再生リスト)
     End Sub
 
     <Fact>
@@ -74,6 +76,11 @@ Public Class MainWindowJobsTests
         AddFolder()
         Assert.Contains(Dir, Folders)
         Assert.Equal({"x1.mp3", "x2.mp3"}, MyRows.Select(Function(m) m.ファイル名).OrderBy(Function(n) n))
+        ' J25: 再生 plays the list's song.
+        Dim P = Main.frmDockミュージックプレイヤー
+        Raise(P.btn再生, "OnClick", EventArgs.Empty)
+        Assert.StartsWith(Dir & "\x", CStr(CObj(P.Player(P.PIndex)).Source.OriginalString))
+        Raise(P.btn停止, "OnClick", EventArgs.Empty)
         ' J03 + J06: a folder saved while missing (× after the Yes answer) is listed again, and the next save keeps it.
         Dim gone = Directory.CreateDirectory(Path.Combine(Dir, "gone")).FullName, shown As String = Nothing
         Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
