@@ -428,11 +428,12 @@ Partial Public Class F0004ミュージックプレイヤー
   Public Sub SetData_再生数()
 
     ' Counts the play on the grid's own data at the selected row; any other list name counts
-    ' nothing.
+    ' nothing. The random view's grid holds a copy, so the saved list (lstMusicListAll) takes the count too.
     Select Case アクティブリスト
       Case "ミュージックリスト"
         With MainForm.frmDockミュージックリスト.dgvMusicList.DataSource(再生リスト選択行)
           .再生数 += 1
+          MainForm.frmDockミュージックリスト.lstMusicListAll.Where(Function(w) w.フォルダファイル名 = .フォルダファイル名).ToList.ForEach(Sub(f) f.再生数 = .再生数)
         End With
         MainForm.frmDockミュージックリスト.dgvMusicList.Refresh()
 

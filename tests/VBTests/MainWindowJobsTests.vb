@@ -239,12 +239,23 @@ Public Class MainWindowJobsTests
         Main.frmDockプレイリスト.SetData_AutoComplete()
         Main.frmDockミュージックメドレー設定.SetData_メドレー設定リスト_データベース()
         Main.frmDockアートメドレー設定.SetData_アートメドレーリスト_データベース()
+        ' J93 play counts: the list as the start loads it opens in the random view; a play there counts in what is saved.
+        Answer(DialogResult.OK, AddressOf List.SetData_ミュージックリスト_データベース)
+        Assert.EndsWith(" [ランダム]", List.Text)
+        Dim grid = List.dgvMusicList, at = CType(grid.DataSource, IList(Of ET_ミュージックリスト)).ToList.FindIndex(Function(m) m.フォルダパス = Dir)
+        Dim played As ET_ミュージックリスト = grid.DataSource(at), count = played.再生数 + 1
+        grid.CurrentCell = grid.Rows(at).Cells("タイトル")
+        Raise(grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(grid.CurrentCell.ColumnIndex, at))
+        Raise(Main.frmDockミュージックプレイヤー.btn停止, "OnClick", EventArgs.Empty)
+        Assert.Equal(count, CType(grid.DataSource(at), ET_ミュージックリスト).再生数)
         Dim rows = MyRows()
         rows(0).並び順 = 9001 : rows(1).並び順 = 9002
         Raise(Main, "OnFormClosing", New FormClosingEventArgs(CloseReason.UserClosing, False))
-        Dim saved = Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).ToDictionary(Function(m) m.ファイル名, Function(m) m.並び順)
+        Dim stored = Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).ToList
+        Dim saved = stored.ToDictionary(Function(m) m.ファイル名, Function(m) m.並び順)
         Assert.Equal(9001, saved(rows(0).ファイル名))
         Assert.Equal(9002, saved(rows(1).ファイル名))
+        Assert.Equal(count, stored.Single(Function(m) m.ファイル名 = played.ファイル名).再生数)
         Assert.False(Main.IsDisposed)
     End Sub
 
