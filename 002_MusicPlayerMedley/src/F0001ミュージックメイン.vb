@@ -125,7 +125,10 @@ Public Class F0001ミュージックメイン
     ''' ドッキングウィンドウの表示／非表示を切り替える（チェックは各ウィンドウの VisibleChanged が付ける）
     ''' </summary>
     Private Sub SetVisible_ドッキングウィンドウ(frm As DockContent, blnVisible As Boolean)
-        If blnVisible Then
+        If blnVisible AndAlso IsNothing(frm.DockPanel) Then
+            ' The undocked mini player is in no dock panel (IsHidden stays True): it comes back floating, as it was.
+            frm.Show()
+        ElseIf blnVisible Then
             frm.Show(Me.DockPanelMusicMain)
         Else
             frm.Hide()

@@ -232,8 +232,9 @@ Public Class PlayerJobsTests
         End Try
     End Sub
 
-    ' The mini player is a new window that takes the players over and replaces frmDockミュージックプレイヤー; docking it
-    ' back shows it in the main window's dock panel where the player was.
+    ' The mini player is a new window that takes the players over and replaces frmDockミュージックプレイヤー; closed, it
+    ' hides, and 表示 → ミュージックプレイヤー shows it again floating; docking it back shows it in the main window's dock
+    ' panel where the player was.
     <Fact>
     Sub MiniPlayer_ReplacesThePlayerWindowAndDocksBack()
         Active(0, "k1.mp3")
@@ -247,6 +248,11 @@ Public Class PlayerJobsTests
         Assert.True(mini.Visible)
         Assert.Same(players, mini.Player)
         Assert.Equal(Dir & "\k1.mp3", CObj(mini.Player(mini.PIndex)).Source.OriginalString)
+        mini.Close()
+        Assert.False(mini.Visible)
+        Raise(Main.tsmi表示_ミュージックプレイヤー, "OnClick", EventArgs.Empty)
+        Assert.True(mini.Visible)
+        Assert.Null(mini.DockPanel)
         mini.tsmiミニプレイヤー.Checked = False
         Assert.Same(mini, Main.frmDockミュージックプレイヤー)
         Assert.Same(Main.DockPanelMusicMain, mini.DockPanel)
