@@ -60,6 +60,7 @@ Public Class MainWindowJobsTests
     End Function
 
     ' J89 (J03, J04, J06, J09): ファイル → ミュージックフォルダ管理, add a folder through the picker, save; the list re-reads.
+    ' On the fresh database (the start found no list) the re-read hands its list to the player (J25).
     Sub AddFolder()
         If Folders.Contains(Dir) Then Return
         Mp3("x1.mp3") : Mp3("x2.mp3") : File.WriteAllText(Path.Combine(Dir, "note.txt"), "no music")
@@ -67,6 +68,7 @@ Public Class MainWindowJobsTests
             {DialogResult.Yes}, Dir,
             Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),
             Sub(f) Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty))
+        Assert.NotNull(Main.frmDockミュージックプレイヤー.再生リスト)
     End Sub
 
     <Fact>
@@ -74,14 +76,48 @@ Public Class MainWindowJobsTests
         AddFolder()
         Assert.Contains(Dir, Folders)
         Assert.Equal({"x1.mp3", "x2.mp3"}, MyRows.Select(Function(m) m.ファイル名).OrderBy(Function(n) n))
+        ' J25: 再生 plays the list's song.
+        Dim P = Main.frmDockミュージックプレイヤー
+        Raise(P.btn再生, "OnClick", EventArgs.Empty)
+        Assert.StartsWith(Dir & "\x", CStr(CObj(P.Player(P.PIndex)).Source.OriginalString))
+        Raise(P.btn停止, "OnClick", EventArgs.Empty)
+        ' J03 + J06: a folder saved while missing (× after the Yes answer) is listed again, and the next save keeps it.
+        Dim gone = Directory.CreateDirectory(Path.Combine(Dir, "gone")).FullName, shown As String = Nothing
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+            {DialogResult.Yes}, gone,
+            Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),
+            Sub(f)
+                Directory.Delete(gone)
+                Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty)
+            End Sub)
+        Assert.Contains(gone, Folders)
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+            {DialogResult.Yes}, Nothing,
+            Sub(f)
+                shown = CType(C(Of DataGridView)(f, "dgvMusicFolder").DataSource, IList(Of ET_ミュージックフォルダ)).SingleOrDefault(Function(m) m.フォルダパス = gone)?.フォルダ状態区分
+                Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty)
+            End Sub)
+        Assert.Equal("×", shown)
+        Assert.Contains(gone, Folders)
     End Sub
 
-    ' J05 + J07: a row removed and then cancelled leaves the table as it was.
+    ' J05 + J07: one Delete press removes the selected row alone; a row removed and then cancelled leaves the table
+    ' as it was.
     <Fact>
     Sub MusicFolderDialog_DeleteThenCancel_SavesNothing()
         AddFolder()
-        Dim listed As Boolean = True
+        Dim listed As Boolean = True, left As String() = Nothing, counted As String = Nothing
         Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty), {}, Nothing,
+            Sub(f)
+                Dim grid = C(Of DataGridView)(f, "dgvMusicFolder")
+                Dim folders = CType(grid.DataSource, IList(Of ET_ミュージックフォルダ))
+                folders.Add(New ET_ミュージックフォルダ With {.フォルダパス = Dir & "/a"})
+                folders.Add(New ET_ミュージックフォルダ With {.フォルダパス = Dir & "/b"})
+                grid.CurrentCell = grid.Rows(grid.RowCount - 1).Cells("フォルダパス")
+                Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                left = folders.Select(Function(m) m.フォルダパス).ToArray
+                counted = C(Of Label)(f, "lbl件数_MusicList").Text
+            End Sub,
             Sub(f)
                 Dim grid = C(Of DataGridView)(f, "dgvMusicFolder")
                 Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, ET_ミュージックフォルダ).フォルダパス = Dir)
@@ -90,6 +126,8 @@ Public Class MainWindowJobsTests
                 listed = CType(grid.DataSource, IList(Of ET_ミュージックフォルダ)).Any(Function(m) m.フォルダパス = Dir)
             End Sub,
             Sub(f) Raise(C(Of Button)(f, "btnキャンセル"), "OnClick", EventArgs.Empty))
+        Assert.Equal(Folders.Append(Dir & "/a").OrderBy(Function(s) s), left.OrderBy(Function(s) s))
+        Assert.Equal("フォルダ数：" & left.Length.ToString.PadLeft(2), counted)
         Assert.False(listed)
         Assert.Contains(Dir, Folders)
     End Sub
@@ -201,12 +239,23 @@ Public Class MainWindowJobsTests
         Main.frmDockプレイリスト.SetData_AutoComplete()
         Main.frmDockミュージックメドレー設定.SetData_メドレー設定リスト_データベース()
         Main.frmDockアートメドレー設定.SetData_アートメドレーリスト_データベース()
+        ' J93 play counts: the list as the start loads it opens in the random view; a play there counts in what is saved.
+        Answer(DialogResult.OK, AddressOf List.SetData_ミュージックリスト_データベース)
+        Assert.EndsWith(" [ランダム]", List.Text)
+        Dim grid = List.dgvMusicList, at = CType(grid.DataSource, IList(Of ET_ミュージックリスト)).ToList.FindIndex(Function(m) m.フォルダパス = Dir)
+        Dim played As ET_ミュージックリスト = grid.DataSource(at), count = played.再生数 + 1
+        grid.CurrentCell = grid.Rows(at).Cells("タイトル")
+        Raise(grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(grid.CurrentCell.ColumnIndex, at))
+        Raise(Main.frmDockミュージックプレイヤー.btn停止, "OnClick", EventArgs.Empty)
+        Assert.Equal(count, CType(grid.DataSource(at), ET_ミュージックリスト).再生数)
         Dim rows = MyRows()
         rows(0).並び順 = 9001 : rows(1).並び順 = 9002
         Raise(Main, "OnFormClosing", New FormClosingEventArgs(CloseReason.UserClosing, False))
-        Dim saved = Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).ToDictionary(Function(m) m.ファイル名, Function(m) m.並び順)
+        Dim stored = Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Where(Function(m) m.フォルダパス = Dir).ToList
+        Dim saved = stored.ToDictionary(Function(m) m.ファイル名, Function(m) m.並び順)
         Assert.Equal(9001, saved(rows(0).ファイル名))
         Assert.Equal(9002, saved(rows(1).ファイル名))
+        Assert.Equal(count, stored.Single(Function(m) m.ファイル名 = played.ファイル名).再生数)
         Assert.False(Main.IsDisposed)
     End Sub
 
