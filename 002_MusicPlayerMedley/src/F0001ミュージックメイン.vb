@@ -285,7 +285,7 @@ Public Class F0001ミュージックメイン
     ''' <summary>
     ''' 検索対象のスプリットボタンを、アクティブなリスト（ミュージックリスト／プレイリスト）に合わせる
     ''' </summary>
-    ''' <param name="blnイベント">False：ボタンの表示だけを合わせ、DropDownItemClicked の処理（リストの表示）は行わない</param>
+    ''' <param name="blnイベント">呼出元は False（イベントなし）：ボタンの表示だけを合わせ、リストの表示は行わない</param>
     Public Sub SetSplitButton_tsSplitBtn検索対象(blnイベント As Boolean)
         ' フォーカスのあるウィンドウがリストでない時は、選択中のドキュメントタブのリスト
         ' （ActiveDocument はフォーカスから決まり、Mono では更新されないため、ドキュメントペインの選択タブを見る）
@@ -304,13 +304,9 @@ Public Class F0001ミュージックメイン
                 Exit Sub
         End Select
 
-        If blnイベント Then
-            tsmi対象.PerformClick()
-        Else
-            Me.tsSplitBtn検索対象.Text = tsmi対象.Text
-            Me.tsmi検索対象_ミュージックリスト.Checked = tsmi対象 Is Me.tsmi検索対象_ミュージックリスト
-            Me.tsmi検索対象_プレイリスト.Checked = tsmi対象 Is Me.tsmi検索対象_プレイリスト
-        End If
+        Me.tsSplitBtn検索対象.Text = tsmi対象.Text
+        Me.tsmi検索対象_ミュージックリスト.Checked = tsmi対象 Is Me.tsmi検索対象_ミュージックリスト
+        Me.tsmi検索対象_プレイリスト.Checked = tsmi対象 Is Me.tsmi検索対象_プレイリスト
     End Sub
 
     ''' <summary>

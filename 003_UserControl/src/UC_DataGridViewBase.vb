@@ -46,8 +46,8 @@ Public Class UC_DataGridViewTimeUpDownCell
 
 
     ''' <summary>
-    ''' The base call runs first. The editing control is then cast to the time editor, so EditType
-    ''' must stay that type.
+    ''' On Windows the base call runs first. The editing control is then cast to the time editor, so
+    ''' EditType must stay that type.
     ''' </summary>
     Public Overrides Sub InitializeEditingControl(rowIndex As Integer, initialFormattedValue As Object, dataGridViewCellStyle As DataGridViewCellStyle)
         ' Under Mono the text-box cell's base puts its own shared text box in as the grid's editing control,

@@ -40,10 +40,7 @@ Public Class ET_ファイルタグ
     ''' </summary>
     ''' <param name="項目">ファイルタグの項目名</param>
     ''' <param name="値">入力値</param>
-    ''' <exception cref="ArgumentException">ファイルタグに無い項目名</exception>
     Public Sub SET_ファイルタグ設定_入力値(ByVal 項目 As String, ByVal 値 As String)
-        Dim prop = GetType(ET_ファイルタグ).GetProperty(項目)
-        If prop Is Nothing Then Throw New ArgumentException("ファイルタグに無い項目：" & 項目, NameOf(項目))
-        prop.SetValue(Me, 値, Nothing)
+        GetType(ET_ファイルタグ).GetProperty(項目).SetValue(Me, 値, Nothing)
     End Sub
 End Class

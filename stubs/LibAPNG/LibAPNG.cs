@@ -68,8 +68,7 @@ namespace LibAPNG
 
     public class acTLChunk
     {
-        internal acTLChunk(byte[] d) { NumFrames = Chunk.ReadUInt32(d, 0); NumPlays = Chunk.ReadUInt32(d, 4); }
-        public uint NumFrames { get; }
+        internal acTLChunk(byte[] d) { NumPlays = Chunk.ReadUInt32(d, 4); }
         /// <summary>0 means the animation loops forever.</summary>
         public uint NumPlays { get; }
     }
@@ -78,7 +77,6 @@ namespace LibAPNG
     {
         internal fcTLChunk(byte[] d)
         {
-            SequenceNumber = Chunk.ReadUInt32(d, 0);
             Width = Chunk.ReadUInt32(d, 4);
             Height = Chunk.ReadUInt32(d, 8);
             XOffset = Chunk.ReadUInt32(d, 12);
@@ -89,7 +87,6 @@ namespace LibAPNG
             BlendOp = (BlendOps)d[25];
         }
         internal fcTLChunk(uint width, uint height) { Width = width; Height = height; }
-        public uint SequenceNumber { get; }
         public uint Width { get; }
         public uint Height { get; }
         public uint XOffset { get; }

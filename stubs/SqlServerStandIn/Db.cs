@@ -298,8 +298,7 @@ namespace SqlServerStandIn
             }
             catch (Exception ex) when (!(ex is SqlError))
             {
-                Program.Log("binder: " + ex.Message);   // types then come from SQLite
-                binder = null;
+                binder = null;   // types then come from SQLite
             }
             string text = Render(all, tvps);
             var rows = new List<object[]>();
@@ -327,7 +326,7 @@ namespace SqlServerStandIn
                         }
                         List<(string Name, ColType Type)> inferred = null;
                         try { if (binder?.Top != null && n > 0) inferred = binder.Output(binder.Top); }
-                        catch (Exception ex) { Program.Log("binder: " + ex.Message); }
+                        catch (Exception) { }   // types then come from the declarations or values
                         if (inferred != null && inferred.Count != n) inferred = null;
                         for (int i = 0; i < n; i++)
                             types.Add(inferred?[i].Type ?? ColType.Parse(declared[i]) ?? FromValues(rows, i));

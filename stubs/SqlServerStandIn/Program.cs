@@ -1,7 +1,7 @@
 // Stand-in for SQL Server LocalDB, which can't run here (no LocalDB on Linux; Mono's SqlClient refuses it).
 // A small SQL Server: listens on 127.0.0.1, speaks TDS 7.4 to System.Data.SqlClient (no TLS, SQL logins) and keeps
 // the data in a SQLite file, made from the T-SQL schema script (001_DataAccess/src/DBMedley.sql) when missing.
-//   dotnet SqlServerStandIn.dll --port 0 --db DBMedley.sqlite --schema DBMedley.sql [--log]
+//   dotnet SqlServerStandIn.dll --port 0 --db DBMedley.sqlite --schema DBMedley.sql
 // Prints "listening on 127.0.0.1:<port>" once it accepts connections (port 0 = a free port).
 using System;
 using System.Net;
@@ -13,13 +13,6 @@ namespace SqlServerStandIn
 {
     public static class Program
     {
-        static bool _log;
-
-        public static void Log(string s)
-        {
-            if (_log) Console.Error.WriteLine(DateTime.Now.ToString("HH:mm:ss.fff ") + s);
-        }
-
         public static int Main(string[] args)
         {
             Encoding.RegisterProvider(CodePagesEncodingProvider.Instance);
@@ -32,8 +25,7 @@ namespace SqlServerStandIn
                     case "--port": port = int.Parse(args[++i]); break;
                     case "--db": db = args[++i]; break;
                     case "--schema": schema = args[++i]; break;
-                    case "--log": _log = true; break;
-                    default: Console.Error.WriteLine("usage: SqlServerStandIn --port N --db FILE --schema FILE [--log]"); return 2;
+                    default: Console.Error.WriteLine("usage: SqlServerStandIn --port N --db FILE --schema FILE"); return 2;
                 }
             }
             Schema s = Schema.Open(db, schema);

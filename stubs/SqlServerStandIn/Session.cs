@@ -53,7 +53,6 @@ namespace SqlServerStandIn
                     catch (Exception ex) when (!(ex is System.IO.IOException || ex is SocketException))
                     {
                         // Anything unforeseen fails this request only, as an error the client raises.
-                        Program.Log("failed: " + ex);
                         w = new TokenWriter();
                         w.Error(50000, 16, ex.Message);
                         w.Done(0xFD, 0x02, 0);
@@ -124,7 +123,6 @@ namespace SqlServerStandIn
             var r = new TdsReader(msg);
             r.AllHeaders();
             string sql = r.Unicode((r.Length - r.Pos) / 2);
-            Program.Log("batch: " + OneLine(sql));
             try
             {
                 if (BulkCopyBatch(sql, w)) return;
@@ -165,7 +163,6 @@ namespace SqlServerStandIn
                     }
                     index++;
                 }
-                Program.Log("rpc: " + OneLine(stmt ?? "") + (tvps.Count > 0 ? " [" + string.Join(",", tvps.Select(t => t.Name + ":" + t.Rows.Count)) + "]" : ""));
                 _db.Execute(stmt ?? "", new Params(scalars, tvps), w, 0xFF);
                 w.B(0x79); w.I32(0);                 // RETURNSTATUS
                 w.Done(0xFE, 0, 0);
@@ -238,7 +235,6 @@ namespace SqlServerStandIn
                     default:
                         throw new SqlError(4002, "Transaction manager request " + request + " is not supported.");
                 }
-                Program.Log("tm: " + request);
                 w.Done(0xFD, 0, 0);
             }
             catch (SqlError e)
@@ -316,7 +312,6 @@ namespace SqlServerStandIn
                     for (int i = 0; i < count; i++) row[i] = r.Value(types[i]);
                     rows.Add(row);
                 }
-                Program.Log("bulk load: " + _bulkTable + " rows " + rows.Count);
                 _db.BulkInsert(_bulkTable, names, rows);
                 w.Done(0xFD, 0x10, rows.Count);
             }
@@ -336,12 +331,6 @@ namespace SqlServerStandIn
             else if (!name.StartsWith("[") && name.Contains('.')) name = name.Substring(name.LastIndexOf('.') + 1);
             if (name.StartsWith("[") && name.EndsWith("]")) name = name.Substring(1, name.Length - 2).Replace("]]", "]");
             return name;
-        }
-
-        static string OneLine(string s)
-        {
-            s = Regex.Replace(s, @"\s+", " ").Trim();
-            return s.Length > 160 ? s.Substring(0, 160) + "…" : s;
         }
     }
 

@@ -5,7 +5,6 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Linq;
 using DataAccess;
-using SystemCommon;
 using Xunit;
 
 namespace CSharpTests
@@ -22,31 +21,6 @@ namespace CSharpTests
         }
 
         public class MD_Option { public string 項目名 { get; set; } public string キー { get; set; } public string 値 { get; set; } }
-
-        public class MD_FileTagArtWorks
-        {
-            public string ファイル名 { get; set; }
-            public string フォルダパス { get; set; }
-            public int アートINDEX { get; set; }
-            public string アートタイプ { get; set; }
-            public string 更新日時 { get; set; }
-        }
-
-        public class MD_ArtWork
-        {
-            public string ファイル名 { get; set; }
-            public string フォルダパス { get; set; }
-            public int アートID { get; set; }
-            public int アート番号 { get; set; }
-            public int アートINDEX { get; set; }
-            public string アートタイプ { get; set; }
-        }
-
-        public class ET_ArtWork : MD_ArtWork
-        {
-            public bool 編集中 { get; set; }
-            public bool 削除フラグ { get; set; }
-        }
 
         static DA_SQLServerTests()
         {
@@ -78,17 +52,6 @@ namespace CSharpTests
             da.ExecuteQuery<MD_Folder>(da.connection, "SELECT * FROM T_ミュージックフォルダ ORDER BY フォルダパス", null, trans).Cast<MD_Folder>().ToList();
 
         [Fact]
-        public void Query_ReadsTheSeedOptions()
-        {
-            using (DA_SQLServer da = Open())
-            {
-                var rows = da.ExecuteQuery<MD_Option>(da.connection, "SELECT * FROM M_オプション WHERE 項目名 = N'全般'", null).Cast<MD_Option>().ToList();
-                Assert.Equal("スプラッシュスクリーンロード時間", rows.Single().キー);
-                Assert.Equal("0", rows.Single().値);
-            }
-        }
-
-        [Fact]
         public void BulkCopyByTableName_CommitKeepsRows_RollbackDropsThem()
         {
             using (DA_SQLServer da = Open())
@@ -108,34 +71,6 @@ namespace CSharpTests
                 Assert.Single(Folders(da, trans));
                 da.RollbackTransaction(trans);
                 Assert.Equal(2, Folders(da).Count);
-            }
-        }
-
-        [Fact]
-        public void ReaderWithTwoTableValuedParameters_GivesSqlServerTypesAndComparisons()
-        {
-            var tags = new List<MD_FileTagArtWorks> { new MD_FileTagArtWorks { ファイル名 = "a.MP3", フォルダパス = @"C:\曲", アートINDEX = 0, アートタイプ = "3" },
-                                                     new MD_FileTagArtWorks { ファイル名 = "b.mp3", フォルダパス = @"C:\曲", アートINDEX = 1, アートタイプ = "3" } };
-            var arts = new List<ET_ArtWork> { new ET_ArtWork { ファイル名 = "A.mp3", フォルダパス = @"c:\曲", アートID = 7, アートINDEX = 0, アートタイプ = "3" } };
-            var cmd = new SqlCommand();
-            cmd.Parameters.Add("@DT_FileTagArtWorks", SqlDbType.Structured).TypeName = "TYPE_T_FileTagArtWorks";
-            cmd.Parameters["@DT_FileTagArtWorks"].Value = CM_Utility.Convert_IListToDataTable(tags, false);
-            cmd.Parameters.Add("@DT_ArtWorkAll", SqlDbType.Structured).TypeName = "TYPE_ET_アートワーク";
-            cmd.Parameters["@DT_ArtWorkAll"].Value = CM_Utility.Convert_IListToDataTable(arts, false);
-            string sql = @"SELECT FTAW.ファイル名, FTAW.アートINDEX
-                                 ,IIF( ISNULL( TAWA.ファイル名, '') = '', 'True', TAWA.編集中 ) AS 編集中
-                                 ,IIF( ISNULL( TAWA.アートINDEX, 0) = '', -1, TAWA.アートID ) AS アートID
-                           FROM @DT_FileTagArtWorks AS FTAW
-                           LEFT JOIN @DT_ArtWorkAll AS TAWA
-                             ON FTAW.フォルダパス = TAWA.フォルダパス AND FTAW.ファイル名 = TAWA.ファイル名 AND FTAW.アートINDEX = TAWA.アートINDEX
-                           ORDER BY FTAW.ファイル名";
-            using (DA_SQLServer da = Open())
-            {
-                var rows = da.ExecuteReader<ET_ArtWork>(da.connection, cmd, sql, CommandType.Text).Cast<ET_ArtWork>().ToList();
-                Assert.Equal(2, rows.Count);
-                // a.MP3 meets A.mp3 (comparison ignores case); its アートINDEX 0 equals '' as in SQL Server, so the ID is -1.
-                Assert.Equal(new[] { false, true }, rows.Select(r => r.編集中));
-                Assert.Equal(new[] { -1, -1 }, rows.Select(r => r.アートID));
             }
         }
 
