@@ -563,6 +563,11 @@ Partial Class F0004ミュージックプレイヤー
         Me.gtbシークバー.ValueDivisor = gTrackBar.gTrackBar.eValueDivisor.e1
         Me.gtbシークバー.ValueStrFormat = "00:00"
         '
+        'ToolTip1
+        '
+        ' The buttons sit on a docked window, which is never the active form itself.
+        Me.ToolTip1.ShowAlways = True
+        '
         'F0004ミュージックプレイヤー
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
