@@ -209,6 +209,7 @@ Public Class F0001ミュージックメイン
         End Using
         dic結果(F0003ミュージックリスト.Title) = Me.frmDockミュージックリスト.Export_ミュージックリスト(CM_Const.PATH.CSVDATA.T_ミュージックリスト.フォルダ名, CM_Const.PATH.CSVDATA.T_ミュージックリスト.ファイル名)
         dic結果(F0005ミュージックメドレー設定.Title) = Me.frmDockミュージックメドレー設定.Export_ミュージックメドレー設定(CM_Const.PATH.CSVDATA.T_ミュージックメドレー設定.フォルダ名, CM_Const.PATH.CSVDATA.T_ミュージックメドレー設定.ファイル名)
+        dic結果(F0006プレイリスト.Title) = Me.frmDockプレイリスト.Export_AutoComplete_プレイリスト(CM_Const.PATH.CSVDATA.T_AutoComplete.フォルダ名, CM_Const.PATH.CSVDATA.T_AutoComplete.プレイリスト.ファイル名)
         dic結果(F0007アートワーク.Title) = Me.frmDockアートワーク.Export_アートワーク(CM_Const.PATH.CSVDATA.T_アートメドレー設定.フォルダ名, C_アートワーク_ファイル名)
         dic結果(F0008アートメドレー設定.Title) = Me.frmDockアートメドレー設定.Export_アートメドレー設定(CM_Const.PATH.CSVDATA.T_アートメドレー設定.フォルダ名, CM_Const.PATH.CSVDATA.T_アートメドレー設定.ファイル名)
         dic結果("グリッド列設定") = Me.M_グリッド列設定.Export_M_グリッド列設定(CM_Const.PATH.CSVDATA.M_グリッド列設定.フォルダ名, CM_Const.PATH.CSVDATA.M_グリッド列設定.ファイル名)

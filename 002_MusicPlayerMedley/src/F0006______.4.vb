@@ -10,6 +10,41 @@ Partial Public Class F0006プレイリスト
 
 #Region " ◆ データ入力（今のリファクタリングに含めるべきか保留） "
     ''' <summary>
+    ''' プレイリスト編集情報（プレイリスト名の入力履歴）をCSVファイルへエクスポートします。
+    ''' 列は Import_AutoComplete_プレイリスト が読むヘッダー名です。
+    ''' </summary>
+    ''' <param name="出力フォルダ名">出力先フォルダへの物理パス（末尾に区切り文字）</param>
+    ''' <param name="出力ファイル名">出力するCSVファイル</param>
+    Public Function Export_AutoComplete_プレイリスト(ByVal 出力フォルダ名 As String, ByVal 出力ファイル名 As String) As Boolean
+        Try
+            Dim sbCsvString As New System.Text.StringBuilder()
+            'CSVヘッダー
+            sbCsvString.AppendLine(String.Join(vbTab, {"コントロールID", "リストID", "内容", "順序", "選択回数"}))
+            'CSVデータ
+            For Each md In AutoCompleteプレイリスト名.lstAutoComplete
+                sbCsvString.AppendLine(String.Join(vbTab, {md.コントロールID, md.リストID.ToString, md.内容, md.順序.ToString, md.選択回数.ToString}))
+            Next
+
+            'フォルダがなければ、フォルダを作成
+            If Not Directory.Exists(出力フォルダ名) Then
+                Directory.CreateDirectory(出力フォルダ名)
+            End If
+
+            'ファイル書込み
+            Using sw As New StreamWriter(出力フォルダ名 & 出力ファイル名, False, System.Text.Encoding.UTF8)
+                sw.WriteLine(sbCsvString.ToString())
+            End Using
+
+            Return True
+
+        Catch ex As Exception
+            CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number.ToString & "]" & ex.Message & ex.StackTrace)
+            MsgBox("[" & Err.Number.ToString & "]" & ex.Message & vbNewLine & ex.StackTrace)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
     ''' プレイリスト編集情報をCSVファイルからインポートします。
     ''' </summary>
     ''' <param name="入力フォルダ名">ストアするCSVファイルのデータへの物理パス</param>

@@ -66,6 +66,7 @@ Public Class BackupJobsTests
             Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(Main, "tsmiエクスポート"), "OnClick", EventArgs.Empty))
             Assert.True(File.Exists(backup & "/CsvData/" & CM_Const.PATH.CSVDATA.T_ミュージックリスト.ファイル名))
             Assert.True(File.Exists(backup & "/CsvData/" & CM_Const.PATH.CSVDATA.M_グリッド列設定.ファイル名))
+            Assert.True(File.Exists(backup & "/CsvData/" & CM_Const.PATH.CSVDATA.T_AutoComplete.プレイリスト.ファイル名))
             Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(Main, "tsmiインポート_入替"), "OnClick", EventArgs.Empty))
             Assert.Equal(before, tables.Select(AddressOf Rows).ToList)
         Finally
@@ -115,14 +116,17 @@ Public Class BackupJobsTests
         Assert.Equal({"a.mp3 1", "c.mp3 2", "d.mp3 1"}, Query(Of MD_T_ミュージックメドレー)("SELECT * FROM T_ミュージックメドレー").Select(Function(r) r.ファイル名 & " " & r.メドレー番号).OrderBy(Function(x) x))
     End Sub
 
-    ' No export: the playlist names' input history is only imported, replacing the pane's own entries.
+    ' The playlist names' input history: the import replaces the pane's own entries; the export writes the pane's list.
     <Fact>
-    Sub PlaylistNames_Import()
+    Sub PlaylistNames_ExportImport()
         Const H As String = "コントロールID	リストID	内容	順序	選択回数", ID As String = "プレイリスト.txtプレイリスト名"
-        Dim imp = Function(n As String) Main.frmDockプレイリスト.Import_AutoComplete_プレイリスト(Dir, n)
+        Dim P = Main.frmDockプレイリスト
+        Dim imp = Function(n As String) P.Import_AutoComplete_プレイリスト(Dir, n)
         Assert.True(Run(imp, Write("ac1.csv", H, T(ID, "1", "bk名A", "1", "0"), T(ID, "2", "bk名B", "2", "3")))("更新結果"))
         Assert.Equal({"bk名A|1|0", "bk名B|2|3"}, Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete WHERE コントロールID = '" & ID & "'").Select(Function(a) a.内容 & "|" & a.順序 & "|" & a.選択回数).OrderBy(Function(s) s))
-        Refused("T_AutoComplete", imp, Write("ac2.csv", H, T(ID, "1", "bk名C", "1", "0"), T(ID, "2", "bk名D", "X", "0")))
+        P.SetData_AutoComplete()
+        RoundTrip("T_AutoComplete", Function(n) P.Export_AutoComplete_プレイリスト(Dir, n), imp, Write("ac2.csv", H, T(ID, "1", "bk名C", "1", "0")))
+        Refused("T_AutoComplete", imp, Write("ac3.csv", H, T(ID, "1", "bk名C", "1", "0"), T(ID, "2", "bk名D", "X", "0")))
         Assert.False(Run(imp, "none.csv")("ファイル存在チェック"))
     End Sub
 
