@@ -27,7 +27,7 @@ Public NotInheritable Class F0000スプラッシュスクリーン
                     If md.キー = "スプラッシュスクリーンロード時間" Then
                         ' The working set in bytes becomes the reference for the next start's
                         ' percentage.
-                        md.値 = Environment.WorkingSet
+                        md.値 = Process.GetCurrentProcess.WorkingSet64
                     End If
                 End Sub)
 
@@ -89,7 +89,7 @@ Public NotInheritable Class F0000スプラッシュスクリーン
                 For iLoadtime = 0 To lngロード時間     '秒数
 
                     'メモリ使用量で計算
-                    If Environment.WorkingSet > lngロード時間 Then
+                    If Process.GetCurrentProcess.WorkingSet64 > lngロード時間 Then
                         Exit For
                     End If
 
@@ -97,12 +97,12 @@ Public NotInheritable Class F0000スプラッシュスクリーン
                     System.Threading.Thread.Sleep(100)
 
                     '値が上がっている場合のみ更新
-                    If i < Math.Truncate(CDbl(Environment.WorkingSet) / CDbl(lngロード時間) * 100) Then
+                    If i < Math.Truncate(CDbl(Process.GetCurrentProcess.WorkingSet64) / CDbl(lngロード時間) * 100) Then
 
                         ' The percentage is the current working set over last run's: 50,000,000 /
                         ' 100,000,000 gives 50. Only rises are kept, and the value is capped at
                         ' 100.
-                        i = CInt(Math.Truncate(CDbl(Environment.WorkingSet) / CDbl(lngロード時間) * 100))
+                        i = CInt(Math.Truncate(CDbl(Process.GetCurrentProcess.WorkingSet64) / CDbl(lngロード時間) * 100))
 
                         If i > 100 Then
                             i = 100
@@ -111,7 +111,9 @@ Public NotInheritable Class F0000スプラッシュスクリーン
                     End If
 
                     ' This loop runs on a pool thread, so the label is updated through Invoke on
-                    ' the UI thread.
+                    ' the UI thread. Once the application framework has closed the splash (the main
+                    ' form is up), there is no label left to update: the loop ends.
+                    If Not Me.IsHandleCreated Then Exit For
                     Me.Invoke(New lblMessage(AddressOf SetMessage), i.ToString)
                 Next
             End Sub)

@@ -23,25 +23,34 @@ Public Class StartTests
     End Sub
 
     ' J01: the splash's Load (as the framework shows it) steps its gauge against the stored working set, then stores
-    ' the current one (0 under Mono).
+    ' the current one (the process's, which Mono gives; its Environment.WorkingSet is 0). Below the working set the loop
+    ' ends at once; above it, it steps until the framework closes the splash, and then ends quietly.
     <Fact>
     Sub Splash_StoresItsLoadGauge()
         Assert.NotNull(Main) ' the fixture points DataAccess at the database stand-in
         Dim Stored = Function() Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'スプラッシュスクリーンロード時間'").Single.値.ToString
         Dim rp As New RP_M_オプション With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
         rp.DA_SQLServer.DBConnectionOpen()
-        Dim lst = rp.Find(Nothing)
-        lst.Single(Function(o) o.キー = "スプラッシュスクリーンロード時間").値 = "2"
-        Dim tr = rp.DA_SQLServer.BeginTransaction
-        rp.Delete_M_オプション(tr) : rp.Insert_BulkCopy_M_オプション(lst, tr) : tr.Commit()
-        Using splash As New F0000スプラッシュスクリーン
+        For Each start In {"2", "999999999999"}
+            Dim lst = rp.Find(Nothing)
+            lst.Single(Function(o) o.キー = "スプラッシュスクリーンロード時間").値 = start
+            Dim tr = rp.DA_SQLServer.BeginTransaction
+            rp.Delete_M_オプション(tr) : rp.Insert_BulkCopy_M_オプション(lst, tr) : tr.Commit()
+            Dim splash As New F0000スプラッシュスクリーン
             splash.Show()
-            Dim limit = Date.Now.AddSeconds(10)
-            Do While Stored() = "2" AndAlso Date.Now < limit
-                Application.DoEvents() : Threading.Thread.Sleep(50)
-            Loop
-        End Using
-        Assert.Equal(Environment.WorkingSet.ToString, Stored())
+            Answer(DialogResult.OK,
+                Sub()
+                    Dim limit = Date.Now.AddSeconds(10)
+                    Do While start <> "2" AndAlso Not C(Of Label)(splash, "Message").Text.StartsWith("0%") AndAlso Date.Now < limit
+                        Application.DoEvents() : Threading.Thread.Sleep(50)
+                    Loop
+                    splash.Dispose() ' as the framework closes it once the main form is shown
+                    Do While Stored() = start AndAlso Date.Now < limit
+                        Application.DoEvents() : Threading.Thread.Sleep(50)
+                    Loop
+                End Sub)
+            Assert.InRange(CLng(Stored()), 3L, 999999999998L)
+        Next
     End Sub
 
 End Class
