@@ -7,12 +7,16 @@ cd "$(dirname "$0")/.."
 dotnet build MusicPlayerMedley.slnx -nologo -v q
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48)/xunit.console.exe
 export MONO_IOMAP=all
+# --- browser stand-in (stubs/Browser), put in place as start.sh does; tests read what it opened from BROWSER_LOG ---
+browser=$(mktemp -d)
+stubs/Browser/xdg-open --install "$browser"
+export PATH="$browser:$PATH" BROWSER_LOG="$browser/opened.log"
 # --- database stand-in (stubs/SqlServerStandIn) ---
 # A fresh database from 001_DataAccess/src/DBMedley.sql on a free loopback port; tests read its connection string from MEDLEY_DB.
 dotnet build stubs/SqlServerStandIn/SqlServerStandIn.csproj -nologo -v q
 dbdir=$(mktemp -d)
 standin=
-trap 'kill $standin 2>/dev/null; rm -rf "$dbdir"' EXIT
+trap 'kill $standin 2>/dev/null; rm -rf "$dbdir" "$browser"' EXIT
 new_database() {
   [ -z "$standin" ] || { kill $standin; wait $standin 2>/dev/null || true; }
   rm -f "$dbdir"/*

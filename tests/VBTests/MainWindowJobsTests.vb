@@ -133,17 +133,35 @@ Public Class MainWindowJobsTests
         Assert.Equal(before, Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値)
     End Sub
 
-    ' J82: ヘルプ → 情報 shows the version and closes with OK.
+    ' J82: ヘルプ → 情報 shows the version, opens its two sites and the ReadMe beside the program (run from there) through
+    ' the browser stand-in that tests/run.sh puts on PATH (it records them in BROWSER_LOG), and closes with OK.
     <Fact>
-    Sub Info_ShowsVersion()
-        Dim text As String = Nothing
-        Drive(Of F9000情報)(Sub() Raise(Item("tsmi情報"), "OnClick", EventArgs.Empty), {}, Nothing,
-            Sub(f)
-                text = C(Of Label)(f, "Version").Text
-                Raise(C(Of Button)(f, "btnOK"), "OnClick", EventArgs.Empty)
-            End Sub)
+    Sub Info_ShowsVersion_OpensLinksAndReadMe()
+        Dim text As String = Nothing, log = Environment.GetEnvironmentVariable("BROWSER_LOG"), cwd = Environment.CurrentDirectory
+        Dim program = Path.GetDirectoryName(GetType(F9000情報).Assembly.Location)
+        Dim Opened = Function() If(File.Exists(log), File.ReadAllLines(log), {}).ToList
+        Dim before = Opened().Count
+        Environment.CurrentDirectory = program
+        Try
+            Drive(Of F9000情報)(Sub() Raise(Item("tsmi情報"), "OnClick", EventArgs.Empty), {}, Nothing,
+                Sub(f)
+                    text = C(Of Label)(f, "Version").Text
+                    For Each name In {"lnk公式サイト", "lnkベクターサイト", "lnkReadMe"}
+                        Raise(C(Of LinkLabel)(f, name), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+                    Next
+                    Raise(C(Of Button)(f, "btnOK"), "OnClick", EventArgs.Empty)
+                End Sub)
+        Finally
+            Environment.CurrentDirectory = cwd
+        End Try
         Assert.Contains(My.Application.Info.Version.Major.ToString, text)
         Assert.DoesNotContain("{0}", text)
+        Dim limit = Date.Now.AddSeconds(10)
+        Do While Opened().Count < before + 3 AndAlso Date.Now < limit
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Equal({"https://official.example/medley", "https://download.example/soft/medley.html", Path.Combine(program, "ReadMe.txt")}.OrderBy(Function(s) s),
+                     Opened().Skip(before).OrderBy(Function(s) s))
     End Sub
 
     ' J87: 表示 hides and shows a dock window (its VisibleChanged keeps the check) and the status bar.
