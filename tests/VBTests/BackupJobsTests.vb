@@ -77,7 +77,7 @@ Public Class BackupJobsTests
     <Fact>
     Sub MusicFolder_ExportImport()
         Const H As String = "フォルダ状態区分" & vbTab & "フォルダパス"
-        Assert.NotNull(Main) ' the database setting, as the program starts
+        Main.Activate() ' the database setting, as the program starts
         Using f As New F0002ミュージックフォルダ
             Dim imp = Function(n As String) f.Import_ミュージックフォルダ(Dir, n)
             ' A folder saved with its × state is exported too.
@@ -163,7 +163,7 @@ Public Class BackupJobsTests
     <Fact>
     Sub GridColumns_ExportImport()
         Const H As String = "グリッド名	項目名	列順	列幅	表示"
-        Assert.NotNull(Main)
+        Main.Activate() ' the database setting, as the program starts
         Dim da As New DA_SQLServer With {.パラメータ_接続文字列 = Nothing}
         da.DBConnectionOpen()
         Dim rp As New RP_M_グリッド列設定 With {.DA_SQLServer = da}

@@ -192,8 +192,7 @@ Public Class MainWindowJobsTests
         Finally
             Environment.CurrentDirectory = cwd
         End Try
-        Assert.Contains(My.Application.Info.Version.Major.ToString, text)
-        Assert.DoesNotContain("{0}", text)
+        Assert.Equal("Version " & My.Application.Info.Version.ToString, text) ' the running program's version, in all four parts
         Dim limit = Date.Now.AddSeconds(10)
         Do While Opened().Count < before + 3 AndAlso Date.Now < limit
             Threading.Thread.Sleep(100)

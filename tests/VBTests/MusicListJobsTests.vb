@@ -183,13 +183,13 @@ Public Class MusicListJobsTests
         Dim cf = Path.Combine(Dir, "c.mp3")
         Try
             opt.値 = outDir
+            Dim before = LogText().Length
             SelectFiles("a.mp3", "b.mp3", "c.mp3")
             File.Move(cf, cf & ".bak")
             Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(List, "tsmi歌詞データファイル出力"), "OnClick", EventArgs.Empty))
             Assert.Equal("la la", File.ReadAllText(Path.Combine(outDir, "a.mp3.txt")).Trim)
             Assert.Equal({"a.mp3.txt"}, Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)))
-            Dim log = File.ReadAllText(CM_Log.出力フォルダ名 & CM_Log.出力ファイル名)
-            Assert.Contains("出力OK：a.mp3" & Environment.NewLine & "対象外：b.mp3" & Environment.NewLine & "出力NG：c.mp3", log)
+            Assert.Contains("出力OK：a.mp3" & Environment.NewLine & "対象外：b.mp3" & Environment.NewLine & "出力NG：c.mp3", LogText().Substring(before))
         Finally
             opt.値 = keep
             If File.Exists(cf & ".bak") Then File.Move(cf & ".bak", cf)

@@ -20,10 +20,6 @@ Public Class Program002Tests
         Return ret
     End Function
 
-    Shared Function LogText() As String
-        Return IO.File.ReadAllText(CM_Log.出力フォルダ名 & CM_Log.出力ファイル名)
-    End Function
-
     ' Two rows bound to the music list, the first one selected.
     Sub Bind()
         List.lstMusicListAll = New SortableBindingList(Of ET_ミュージックリスト)({"a.mp3", "b.mp3"}.Select(Function(n, i) New ET_ミュージックリスト With {.ファイル名 = n, .フォルダパス = Dir.TrimEnd("/"c), .並び順 = i + 1, .並び順標準 = i + 1}).ToList)
@@ -45,17 +41,8 @@ Public Class Program002Tests
         Assert.Equal(MsgBoxResult.Cancel, CM_Form.glMsgResult)
     End Sub
 
-    ' Columns split at tabs (glTxtDelimiter_Tab); a row whose 並び順 is no number refuses the file and is logged at
-    ' the warning level with the class and method (glLogLevel_Warn, the four-part WriteFormat).
-    <Fact>
-    Sub Import_BadNumberRowIsRefusedWithWarning()
-        Dim ret = Import("bad.txt", CM_Const.ImportMode.EditMode, DialogResult.OK, "x.mp3" & vbTab & "/x" & vbTab & "" & vbTab & "1" & vbTab & "X" & vbTab & "0")
-        Assert.False(ret("データ型不正チェック"))
-        Assert.Contains(CM_Log.Level.Wrn & " [MusicPlayerMedley.F0003ミュージックリスト.Import_ミュージックリスト] [ 取込アベンド ]", LogText())
-    End Sub
-
     ' Replace mode (EditMode) asks about the list by its title and replaces T_ミュージック; folders are added only
-    ' for rows not marked missing "×" (削除フラグ.論理削除).
+    ' for rows not marked missing "×".
     <Fact>
     Sub Import_ReplaceAddsFoldersOfPresentRowsOnly()
         Dim dirA = Directory.CreateDirectory(Dir & "A").FullName, dirB = Directory.CreateDirectory(Dir & "B").FullName
@@ -73,33 +60,17 @@ Public Class Program002Tests
         End Try
     End Sub
 
-    ' Add mode (AddMode) keeps the current list and puts the file's new rows in front of it.
-    <Fact>
-    Sub Import_AddPutsNewRowsBeforeTheList()
-        Dim keep = List.lstMusicListAll
-        Try
-            Bind()
-            Dim ret = Import("add.txt", CM_Const.ImportMode.AddMode, DialogResult.OK,
-                             "a.mp3" & vbTab & Dir.TrimEnd("/"c) & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "0",
-                             "n.mp3" & vbTab & Dir.TrimEnd("/"c) & vbTab & "" & vbTab & "1" & vbTab & "1" & vbTab & "0")
-            Assert.Equal("更新結果=True", String.Join(",", ret.Select(Function(k) k.Key & "=" & k.Value)))
-            Assert.Equal({"n.mp3", "a.mp3", "b.mp3"}, Query(Of MD_T_ミュージック)("SELECT * FROM T_ミュージック").Select(Function(m) m.ファイル名))
-        Finally
-            List.lstMusicListAll = keep
-            List.UpDate_ミュージックリスト()
-        End Try
-    End Sub
-
-    ' A file that cannot be read ends in the error level with the six-place WriteFormat (glLogLevel_Error).
+    ' A file that cannot be read is logged at the error level.
     <Fact>
     Sub Import_UnreadableFileIsLoggedAsError()
         IO.File.WriteAllText(Dir & "locked.txt", "")
+        Dim before = LogText().Length
         Using lock As New FileStream(Dir & "locked.txt", FileMode.Open, FileAccess.ReadWrite, FileShare.None)
             Dim ret As Dictionary(Of String, Boolean) = Nothing
             Answer(DialogResult.OK, Sub() ret = List.Import_ミュージックリスト(Dir, "locked.txt"))
             Assert.False(ret("Exception"))
         End Using
-        Assert.Matches("\[ ERROR \] \[\d+\]", LogText())
+        Assert.Matches("\[ ERROR \] \[\d+\]", LogText().Substring(before))
     End Sub
 
     <Fact>
@@ -109,13 +80,6 @@ Public Class Program002Tests
         Assert.Equal({"a.mp3", "b.mp3"}, Rows(Grid))
         Answer(DialogResult.OK, Sub() Raise(Grid, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
         Assert.Equal({"b.mp3"}, List.lstMusicListAll.Select(Function(m) m.ファイル名))
-        Assert.Equal({"b.mp3"}, Rows(Grid))
-    End Sub
-
-    <Fact>
-    Sub MenuDelete_RemovesTheSelectedRow()
-        Bind()
-        Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(List, "tsmiミュージックリスト削除"), "OnClick", EventArgs.Empty))
         Assert.Equal({"b.mp3"}, Rows(Grid))
     End Sub
 

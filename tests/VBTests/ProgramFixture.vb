@@ -44,6 +44,12 @@ Public Module ProgramFixture
         Loop
     End Sub
 
+    ''' <summary>The program's log file of today ("" before the first line); a test reads what its action appended.</summary>
+    Public Function LogText() As String
+        Dim file = SystemCommon.CM_Log.出力フォルダ名 & SystemCommon.CM_Log.出力ファイル名
+        Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
+    End Function
+
     ''' <summary>Rows of a table, read through DataAccess as the forms read them.</summary>
     Public Function Query(Of T)(sql As String) As List(Of T)
         Dim da As New DA_SQLServer With {.パラメータ_接続文字列 = Nothing}

@@ -27,7 +27,7 @@ Public Class StartTests
     ' ends at once; above it, it steps until the framework closes the splash, and then ends quietly.
     <Fact>
     Sub Splash_StoresItsLoadGauge()
-        Assert.NotNull(Main) ' the fixture points DataAccess at the database stand-in
+        Main.Activate() ' the fixture points DataAccess at the database stand-in
         Dim Stored = Function() Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'スプラッシュスクリーンロード時間'").Single.値.ToString
         Dim rp As New RP_M_オプション With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
         rp.DA_SQLServer.DBConnectionOpen()
