@@ -121,7 +121,11 @@ Public Class UC_DataGridViewNumericUpDownCell
                                           ByVal initialFormattedValue As Object, _
                                           ByVal dataGridViewCellStyle As DataGridViewCellStyle)
 
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' The base only places the editor in the grid's editing panel (Windows); Mono's BeginEdit has placed it
+        ' already, and there the text-box cell's base would put its own text box in the editor's stead.
+        If Me.DataGridView.EditingControl.Parent Is Nothing Then
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        End If
 
         Dim numericUpDownEditingControl As UC_DataGridViewNumericUpDownEditingControl = Nothing
         Dim cptCalendarColumn As UC_DataGridViewNumericUpDownColumn = Nothing
@@ -139,6 +143,8 @@ Public Class UC_DataGridViewNumericUpDownCell
             numericUpDownEditingControl = _
                 CType(Me.DataGridView.EditingControl, _
                 UC_DataGridViewNumericUpDownEditingControl)
+            ' Mono tells a new editor its grid only after this method, and OnValueChanged writes through it.
+            numericUpDownEditingControl.EditingControlDataGridView = Me.DataGridView
 
             '1-4
             numericUpDownEditingControl.Value = System.Convert.ToDecimal(Me.Value)

@@ -216,10 +216,12 @@ Public Class ArtworkJobsTests
         Medley.Dgvアートワーク選択リスト_選択(1)
         Settle()
         Assert.Equal(1, added.アートINDEX)
-        ' J70: a start time typed with 5 ms is kept as "005".
+        ' J70: a start time typed with 5 ms (in the cell's numeric editor) is kept as "005".
         grid.Rows(i).Cells("メドレー開始時間").Value = "00:00:00"
-        grid.Rows(i).Cells("メドレー開始時間ミリ秒").Value = "5"
-        Raise(grid, "OnCellEndEdit", New DataGridViewCellEventArgs(grid.Columns("メドレー開始時間ミリ秒").Index, i))
+        grid.CurrentCell = grid.Rows(i).Cells("メドレー開始時間ミリ秒")
+        grid.BeginEdit(True)
+        CType(grid.EditingControl, NumericUpDown).Value = 5
+        grid.EndEdit()
         Settle()
         Assert.True(Main.frmDockアートメドレー設定.UpDate_アートメドレー設定())
         Medley.SetData_アートメドレーリスト_データベース()
