@@ -178,6 +178,8 @@ Public Class UC_DataGridView
                 Return
             End If
         End If
+        ' A right click on a selected row keeps the selection, as on Windows (Mono's grid would select that row alone).
+        If e.Button = MouseButtons.Right AndAlso hit.RowIndex >= 0 AndAlso Me.Rows(hit.RowIndex).Selected Then Return
         MyBase.OnMouseDown(e)
     End Sub
 

@@ -297,12 +297,12 @@ Public Class ArtworkJobsTests
         Return Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir)
     End Function
 
-    ' The mouse moved over a cell, as the grid's MouseMove reports it.
+    ' The mouse moved over a cell, as the grid's MouseMove reports it; with a button, pressed and clicked there.
     Sub MoveTo(grid As DataGridView, row As Integer, column As String, Optional button As MouseButtons = MouseButtons.None)
         Dim rc = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, False)
         Dim e As New MouseEventArgs(button, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
         Raise(grid, "OnMouseMove", e)
-        If button <> MouseButtons.None Then Raise(grid, "OnMouseClick", e)
+        If button <> MouseButtons.None Then Raise(grid, "OnMouseDown", e) : Raise(grid, "OnMouseClick", e)
     End Sub
 
     ' J59 + J75: over a picture cell the 435x435 pop-up shows that picture and hides off it; a click on the picture
