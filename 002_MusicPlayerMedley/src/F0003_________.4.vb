@@ -54,9 +54,9 @@ Partial Public Class F0003ミュージックリスト
         End With
 
 
-        DgvSettingMusicList.PanelCtrlRowTop1.Controls.Add(lblDgvSettingMusicList_CtrlRowTop1)
         DgvSettingMusicList.PanelCtrlRowTop1.Controls.Add(btnDgvSettingMusicList_CtrlRowTop1_キャンセル)
         DgvSettingMusicList.PanelCtrlRowTop1.Controls.Add(btnDgvSettingMusicList_CtrlRowTop1_設定)
+        DgvSettingMusicList.PanelCtrlRowTop1.Controls.Add(lblDgvSettingMusicList_CtrlRowTop1)
 
         ' Each call to this method adds these handlers again, along with the Sorted and DragDrop
         ' handlers below, so it is meant to run once per popup.

@@ -148,9 +148,9 @@ Partial Public Class F0005ミュージックメドレー設定
         ' The settings button starts right where the cancel button ends: 6 + 100 = 106.
         btnDgvSettingMusicMedley_CtrlRowTop1_設定.Location = New System.Drawing.Size(btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル.Width + 6, 70)
 
-        Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(lblDgvSettingMusicMedley_CtrlRowTop1)
         Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル)
         Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(btnDgvSettingMusicMedley_CtrlRowTop1_設定)
+        Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(lblDgvSettingMusicMedley_CtrlRowTop1)
 
         ' Call this method only once. Each call adds the controls again and attaches another Click
         ' handler.

@@ -246,9 +246,9 @@ Partial Public Class F0006プレイリスト
         ' touch with no gap.
         btnDgvSettingPlayList_CtrlRowTop1_設定.Location = New Size(btnDgvSettingPlayList_CtrlRowTop1_キャンセル.Width + 6, 70)
 
-        DgvSettingPlayList.PanelCtrlRowTop1.Controls.Add(lblDgvSettingPlayList_CtrlRowTop1)
         DgvSettingPlayList.PanelCtrlRowTop1.Controls.Add(btnDgvSettingPlayList_CtrlRowTop1_キャンセル)
         DgvSettingPlayList.PanelCtrlRowTop1.Controls.Add(btnDgvSettingPlayList_CtrlRowTop1_設定)
+        DgvSettingPlayList.PanelCtrlRowTop1.Controls.Add(lblDgvSettingPlayList_CtrlRowTop1)
 
         ' AddHandler stacks. A second call would make each click run its handler twice.
         AddHandler btnDgvSettingPlayList_CtrlRowTop1_キャンセル.Click, AddressOf btnDgvSettingPlayList_CtrlRowTop1_キャンセル_Click

@@ -55,9 +55,9 @@ Partial Public Class F0007アートワーク
             .Location = New Size(Me.btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル.Width + 6, 70)
         End With
 
-        Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.lblDgvSettingMusicMedley_CtrlRowTop1)
         Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル)
         Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.btnDgvSettingMusicMedley_CtrlRowTop1_設定)
+        Me.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.lblDgvSettingMusicMedley_CtrlRowTop1)
 
         AddHandler Me.btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル.Click, AddressOf btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル_Click
         AddHandler Me.btnDgvSettingMusicMedley_CtrlRowTop1_設定.Click, AddressOf btnDgvSettingMusicMedley_CtrlRowTop1_設定_Click

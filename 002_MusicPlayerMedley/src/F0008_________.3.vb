@@ -163,9 +163,9 @@ Partial Public Class F0008アートメドレー設定
         Me.btnDgvSettingMusicMedley_CtrlRowTop1_設定.Location = New Size(Me.btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル.Width + 6, 70)
 
 
-        DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.lblDgvSettingMusicMedley_CtrlRowTop1)
         DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル)
         DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.btnDgvSettingMusicMedley_CtrlRowTop1_設定)
+        DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.Add(Me.lblDgvSettingMusicMedley_CtrlRowTop1)
 
         ' Handlers are added on every call. A second call would make each click run its handler
         ' twice.

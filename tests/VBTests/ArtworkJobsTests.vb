@@ -422,7 +422,9 @@ Public Class ArtworkJobsTests
         Assert.True(Medley.DgvSettingMusicMedley.Visible)
         Dim cols = CType(Medley.DgvSettingMusicMedley.DataGridView.DataSource, IList(Of ET_グリッド設定_表示非表示ソート順))
         cols.Single(Function(o) o.列ID = "メドレー番号").表示 = False
-        Raise(Medley.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.OfType(Of Button).Single(Function(b) b.Name.EndsWith("設定")), "OnClick", EventArgs.Empty)
+        ' 設定 clicked just inside its top edge (where the label hung over it): whatever is on top there takes the click.
+        Dim panel = Medley.DgvSettingMusicMedley.PanelCtrlRowTop1, ok = panel.Controls.OfType(Of Button).Single(Function(b) b.Name.EndsWith("設定"))
+        Raise(panel.GetChildAtPoint(New Point(ok.Left + ok.Width \ 2, ok.Top + 2)), "OnClick", EventArgs.Empty)
         Try
             Assert.False(mgrid.Columns("メドレー番号").Visible)
             Assert.True(mgrid.Columns("ファイル名").Visible)

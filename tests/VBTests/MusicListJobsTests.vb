@@ -154,7 +154,9 @@ Public Class MusicListJobsTests
         Dim width = If(Grid.Columns("アルバム").Width = 123, 124, 123)
         rows.Single(Function(r) r.列ID = "アルバム").列幅 = width
         rows.Single(Function(r) r.列ID = "コメント").表示 = False
-        Raise(List.DgvSettingMusicList.PanelCtrlRowTop1.Controls("btnDgvSettingMusicList_CtrlRowTop1_設定"), "OnClick", EventArgs.Empty)
+        ' 設定 clicked just inside its top edge (where the label hung over it): whatever is on top there takes the click.
+        Dim panel = List.DgvSettingMusicList.PanelCtrlRowTop1, ok = panel.Controls("btnDgvSettingMusicList_CtrlRowTop1_設定")
+        Raise(panel.GetChildAtPoint(New Point(ok.Left + ok.Width \ 2, ok.Top + 2)), "OnClick", EventArgs.Empty)
         Assert.Equal(width, Grid.Columns("アルバム").Width)
         Assert.True(List.UpDate_ミュージックリスト())
         Dim saved = Query(Of MD_M_グリッド列設定)("SELECT * FROM M_グリッド列設定 WHERE グリッド名 = 'dgvMusicList'")
