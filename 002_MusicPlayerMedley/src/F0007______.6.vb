@@ -36,6 +36,14 @@ Partial Public Class F0007アートワーク
     End Sub
 
     ''' <summary>
+    ''' EventHandler dgvArtWork.EditingControlShowing
+    ''' </summary>
+    Private Sub dgvArtWork_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgvArtWork.EditingControlShowing
+        ' Mono's combo cell opens on its first item: the TYPE combo (the only editable cell) shows the cell's type.
+        CType(e.Control, ComboBox).SelectedValue = dgvArtWork.CurrentCell.Value
+    End Sub
+
+    ''' <summary>
     ''' EventHandler dgvMusicMedley.CellEndEdit
     ''' </summary>
     ''' <param name="sender">イベント発生sender</param>
@@ -47,6 +55,8 @@ Partial Public Class F0007アートワーク
                                                     ).ToList
 
         lst本体アートワーク利用確認用DT.ForEach(Sub(s) s.編集中 = False)
+        ' Mono's combo cell stores the chosen caption (for example "4：BackCover"): the text before "：" is the type.
+        lstArtWorkSel(e.RowIndex).アートタイプ = Split(lstArtWorkSel(e.RowIndex).アートタイプ, "：")(0)
         ' After the flags are cleared, the edit is merged into the all-list.
         Merge_アートワーク全曲リスト()
         dgvArtWork.Refresh()

@@ -385,10 +385,12 @@ Partial Public Class F0007アートワーク
 
                         'MIMEタイプ
                         Select Case IO.Path.GetExtension(strアートワークファイルパス).ToLower
-                            ' The MIME type comes from the extension only. Anything other than gif
-                            ' or tif/tiff is written as image/jpeg.
+                            ' The MIME type comes from the extension only. Anything other than gif,
+                            ' tif/tiff or png is written as image/jpeg.
                             Case ".gif"
                                 pic.MimeType = "image/gif"
+                            Case ".png"
+                                pic.MimeType = "image/png"
                             Case ".tif", ".tiff"
                                 pic.MimeType = "image/tiff"
                             Case Else

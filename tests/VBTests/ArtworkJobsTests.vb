@@ -99,12 +99,25 @@ Public Class ArtworkJobsTests
     End Function
 
     ' J62 + J61: "アート追加" adds an empty row after the song's picture; a picture set on it is written into the file's
-    ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2.
-    Sub AddPicture(name As String, color As Color, Optional file As String = Nothing)
+    ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2. J65: a type is first chosen in the row's
+    ' TYPE combo; the first picture's combo then opens on that picture's own type, so left unchanged it keeps it.
+    Sub AddPicture(name As String, color As Color, Optional file As String = Nothing, Optional type As String = Nothing)
         Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
         grid.CurrentCell = grid.Rows(Row(name, ArtRows(name).Max(Function(r) r.アート番号))).Cells("アート番号")
         Raise(grid, "OnCellClick", New DataGridViewCellEventArgs(grid.Columns("アート追加").Index, grid.CurrentRow.Index))
-        Art.SetData_アートワーク画像(If(file, Png("pic.png", color, 12, 10)), Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1))
+        Dim i = Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1)
+        If type IsNot Nothing Then
+            Dim first = Art.lstArtWorkSel(Row(name, 1)), was = first.アートタイプ
+            grid.CurrentCell = grid.Rows(i).Cells("アートタイプ")
+            grid.BeginEdit(True)
+            CType(grid.EditingControl, ComboBox).SelectedValue = type
+            grid.EndEdit()
+            grid.CurrentCell = grid.Rows(Row(name, 1)).Cells("アートタイプ")
+            grid.BeginEdit(True)
+            grid.EndEdit()
+            Assert.Equal({type, was}, {Art.lstArtWorkSel(i).アートタイプ, first.アートタイプ})
+        End If
+        Art.SetData_アートワーク画像(If(file, Png("pic.png", color, 12, 10)), i)
     End Sub
 
     <Fact>
@@ -112,8 +125,10 @@ Public Class ArtworkJobsTests
         Load()
         SelectSong("a.mp3")
         Assert.Equal(0, Assert.Single(ArtRows("a.mp3")).アートINDEX)
-        AddPicture("a.mp3", Color.Blue)
+        AddPicture("a.mp3", Color.Blue, type:="4")
         Assert.Equal(2, Pictures("a.mp3").Length)
+        ' The chosen type and the PNG's MIME type are written with the picture.
+        Assert.Equal({"BackCover", "image/png"}, {Pictures("a.mp3")(1).Type.ToString, Pictures("a.mp3")(1).MimeType})
         Assert.Equal({1, 2}, ArtRows("a.mp3").Select(Function(r) r.アート番号))
         Assert.Equal(Color.Blue.ToArgb, CType(ArtRows("a.mp3").Single(Function(r) r.アート番号 = 2).アートワーク, Bitmap).GetPixel(1, 1).ToArgb)
         Assert.Equal({0, 1}, Saved("a.mp3").Select(Function(r) r.アートINDEX))
