@@ -346,7 +346,7 @@ Public Class UC_Image_GifAnimation
         '初期ファイルPath パスが空の場合はメモリStream
         If _imgPath <> "" Then
             ' The file stays open in ImgGifStream for the life of this object, because
-            ' Paint準備_GifAnimation reads the frames from it.
+            ' Paint準備_GifAnimation counts the frames from it.
             Me.ImgGifStream = File.OpenRead(_imgPath)
         End If
 
@@ -404,7 +404,10 @@ Public Class UC_Image_GifAnimation
         ' The WPF decoder is used only to count frames. The GDI+ Bitmap does the selecting and
         ' drawing.
         Dim bubble_decoder As BitmapDecoder = BitmapDecoder.Create(Me.ImgGifStream, BitmapCreateOptions.PreservePixelFormat, BitmapCacheOption.Default)
-        Me.ImgGifBitmap = New Bitmap(Me.ImgGifStream)
+        ' The frames are taken from a copy of the image itself, not read back from the stream: Mono's GIF encoder
+        ' (libgdiplus) writes each frame's control flags as 3, which marks palette index 0 transparent, so a
+        ' re-encoded GIF read back see-through (Windows' re-encoding hands back the file's own bytes).
+        Me.ImgGifBitmap = CType(Me.ImgGif.Clone(), Bitmap)
         Me.Dimension = New FrameDimension(Me.ImgGifBitmap.FrameDimensionsList(0))
         Me.FrameCountMax = bubble_decoder.Frames.Count
         ReDim FrameDelays(Me.FrameCountMax - 1)
@@ -473,6 +476,9 @@ Public Class UC_Image_GifAnimation
            IsNothing(Me.ImgGifBitmap) Then
             Me.AnimationFlg = False
             Me.Timer.Stop()
+            ' The last frame stays as the box's image, since PicBox_Paint draws nothing once the animation is over:
+            ' Mono paints the box again on every expose, the first time perhaps only after the last tick.
+            If Not IsNothing(Me.ImgGifBitmap) Then Me.PicBox.Image = New Bitmap(Me.ImgGifBitmap)
             Return
         End If
 

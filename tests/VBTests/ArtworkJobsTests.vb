@@ -344,7 +344,19 @@ Public Class ArtworkJobsTests
         AddPicture("f.mp3", Color.Empty, gif)
         MoveTo(grid, Row("f.mp3", ArtRows("f.mp3").Count), F0007アートワーク.Title)
         Assert.True(Art.FormContextMenuStrip_Popupアートワーク.Visible)
-        Assert.Equal(2, Art.FormContextMenuStripContents_Popupアートワーク.ArtWork_GifAnimetion.FrameCountMax)
+        Dim anim = Art.FormContextMenuStripContents_Popupアートワーク.ArtWork_GifAnimetion
+        Assert.Equal(2, anim.FrameCountMax)
+        ' Its frames are drawn in their own colours (red, then blue), not see-through.
+        For Each f In {0, 1}
+            anim.ImgGifBitmap.SelectActiveFrame(anim.Dimension, f)
+            Assert.Equal({Color.Red, Color.Blue}(f).ToArgb, anim.ImgGifBitmap.GetPixel(1, 1).ToArgb)
+        Next
+        ' Once it has played, the box keeps its last frame.
+        Dim t = Date.Now.AddSeconds(3)
+        While anim.AnimationFlg AndAlso Date.Now < t
+            Application.DoEvents()
+        End While
+        Assert.Equal(Color.Blue.ToArgb, CType(Art.FormContextMenuStripContents_Popupアートワーク.picアートワーク.Image, Bitmap).GetPixel(1, 1).ToArgb)
         Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
         Dim j = MedleyRow("f.mp3")
         Dim byArt = C(Of ToolStripMenuItem)(Medley, "tsmiアートワーク拡大表示_アートワークのHover時")
