@@ -99,12 +99,25 @@ Public Class ArtworkJobsTests
     End Function
 
     ' J62 + J61: "アート追加" adds an empty row after the song's picture; a picture set on it is written into the file's
-    ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2.
-    Sub AddPicture(name As String, color As Color, Optional file As String = Nothing)
+    ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2. J65: a type is first chosen in the row's
+    ' TYPE combo; the first picture's combo then opens on that picture's own type, so left unchanged it keeps it.
+    Sub AddPicture(name As String, color As Color, Optional file As String = Nothing, Optional type As String = Nothing)
         Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
         grid.CurrentCell = grid.Rows(Row(name, ArtRows(name).Max(Function(r) r.アート番号))).Cells("アート番号")
         Raise(grid, "OnCellClick", New DataGridViewCellEventArgs(grid.Columns("アート追加").Index, grid.CurrentRow.Index))
-        Art.SetData_アートワーク画像(If(file, Png("pic.png", color, 12, 10)), Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1))
+        Dim i = Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1)
+        If type IsNot Nothing Then
+            Dim first = Art.lstArtWorkSel(Row(name, 1)), was = first.アートタイプ
+            grid.CurrentCell = grid.Rows(i).Cells("アートタイプ")
+            grid.BeginEdit(True)
+            CType(grid.EditingControl, ComboBox).SelectedValue = type
+            grid.EndEdit()
+            grid.CurrentCell = grid.Rows(Row(name, 1)).Cells("アートタイプ")
+            grid.BeginEdit(True)
+            grid.EndEdit()
+            Assert.Equal({type, was}, {Art.lstArtWorkSel(i).アートタイプ, first.アートタイプ})
+        End If
+        Art.SetData_アートワーク画像(If(file, Png("pic.png", color, 12, 10)), i)
     End Sub
 
     <Fact>
@@ -112,8 +125,10 @@ Public Class ArtworkJobsTests
         Load()
         SelectSong("a.mp3")
         Assert.Equal(0, Assert.Single(ArtRows("a.mp3")).アートINDEX)
-        AddPicture("a.mp3", Color.Blue)
+        AddPicture("a.mp3", Color.Blue, type:="4")
         Assert.Equal(2, Pictures("a.mp3").Length)
+        ' The chosen type and the PNG's MIME type are written with the picture.
+        Assert.Equal({"BackCover", "image/png"}, {Pictures("a.mp3")(1).Type.ToString, Pictures("a.mp3")(1).MimeType})
         Assert.Equal({1, 2}, ArtRows("a.mp3").Select(Function(r) r.アート番号))
         Assert.Equal(Color.Blue.ToArgb, CType(ArtRows("a.mp3").Single(Function(r) r.アート番号 = 2).アートワーク, Bitmap).GetPixel(1, 1).ToArgb)
         Assert.Equal({0, 1}, Saved("a.mp3").Select(Function(r) r.アートINDEX))
@@ -217,10 +232,12 @@ Public Class ArtworkJobsTests
         Medley.Dgvアートワーク選択リスト_選択(1)
         Settle()
         Assert.Equal(1, added.アートINDEX)
-        ' J70: a start time typed with 5 ms is kept as "005".
+        ' J70: a start time typed with 5 ms (in the cell's numeric editor) is kept as "005".
         grid.Rows(i).Cells("メドレー開始時間").Value = "00:00:00"
-        grid.Rows(i).Cells("メドレー開始時間ミリ秒").Value = "5"
-        Raise(grid, "OnCellEndEdit", New DataGridViewCellEventArgs(grid.Columns("メドレー開始時間ミリ秒").Index, i))
+        grid.CurrentCell = grid.Rows(i).Cells("メドレー開始時間ミリ秒")
+        grid.BeginEdit(True)
+        CType(grid.EditingControl, NumericUpDown).Value = 5
+        grid.EndEdit()
         Settle()
         Assert.True(Main.frmDockアートメドレー設定.UpDate_アートメドレー設定())
         Medley.SetData_アートメドレーリスト_データベース()
@@ -302,12 +319,12 @@ Public Class ArtworkJobsTests
         Return Medley.lstArtMedleySel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir)
     End Function
 
-    ' The mouse moved over a cell, as the grid's MouseMove reports it.
+    ' The mouse moved over a cell, as the grid's MouseMove reports it; with a button, pressed and clicked there.
     Sub MoveTo(grid As DataGridView, row As Integer, column As String, Optional button As MouseButtons = MouseButtons.None)
         Dim rc = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, False)
         Dim e As New MouseEventArgs(button, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
         Raise(grid, "OnMouseMove", e)
-        If button <> MouseButtons.None Then Raise(grid, "OnMouseClick", e)
+        If button <> MouseButtons.None Then Raise(grid, "OnMouseDown", e) : Raise(grid, "OnMouseClick", e)
     End Sub
 
     ' J59 + J75: over a picture cell the 435x435 pop-up shows that picture and hides off it; a click on the picture
@@ -334,7 +351,19 @@ Public Class ArtworkJobsTests
         AddPicture("f.mp3", Color.Empty, gif)
         MoveTo(grid, Row("f.mp3", ArtRows("f.mp3").Count), F0007アートワーク.Title)
         Assert.True(Art.FormContextMenuStrip_Popupアートワーク.Visible)
-        Assert.Equal(2, Art.FormContextMenuStripContents_Popupアートワーク.ArtWork_GifAnimetion.FrameCountMax)
+        Dim anim = Art.FormContextMenuStripContents_Popupアートワーク.ArtWork_GifAnimetion
+        Assert.Equal(2, anim.FrameCountMax)
+        ' Its frames are drawn in their own colours (red, then blue), not see-through.
+        For Each f In {0, 1}
+            anim.ImgGifBitmap.SelectActiveFrame(anim.Dimension, f)
+            Assert.Equal({Color.Red, Color.Blue}(f).ToArgb, anim.ImgGifBitmap.GetPixel(1, 1).ToArgb)
+        Next
+        ' Once it has played, the box keeps its last frame.
+        Dim t = Date.Now.AddSeconds(3)
+        While anim.AnimationFlg AndAlso Date.Now < t
+            Application.DoEvents()
+        End While
+        Assert.Equal(Color.Blue.ToArgb, CType(Art.FormContextMenuStripContents_Popupアートワーク.picアートワーク.Image, Bitmap).GetPixel(1, 1).ToArgb)
         Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
         Dim j = MedleyRow("f.mp3")
         Dim byArt = C(Of ToolStripMenuItem)(Medley, "tsmiアートワーク拡大表示_アートワークのHover時")
@@ -427,7 +456,9 @@ Public Class ArtworkJobsTests
         Assert.True(Medley.DgvSettingMusicMedley.Visible)
         Dim cols = CType(Medley.DgvSettingMusicMedley.DataGridView.DataSource, IList(Of ET_グリッド設定_表示非表示ソート順))
         cols.Single(Function(o) o.列ID = "メドレー番号").表示 = False
-        Raise(Medley.DgvSettingMusicMedley.PanelCtrlRowTop1.Controls.OfType(Of Button).Single(Function(b) b.Name.EndsWith("設定")), "OnClick", EventArgs.Empty)
+        ' 設定 clicked just inside its top edge (where the label hung over it): whatever is on top there takes the click.
+        Dim panel = Medley.DgvSettingMusicMedley.PanelCtrlRowTop1, ok = panel.Controls.OfType(Of Button).Single(Function(b) b.Name.EndsWith("設定"))
+        Raise(panel.GetChildAtPoint(New Point(ok.Left + ok.Width \ 2, ok.Top + 2)), "OnClick", EventArgs.Empty)
         Try
             Assert.False(mgrid.Columns("メドレー番号").Visible)
             Assert.True(mgrid.Columns("ファイル名").Visible)
