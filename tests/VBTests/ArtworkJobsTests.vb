@@ -25,18 +25,6 @@ Public Class ArtworkJobsTests
         Return p
     End Function
 
-    ' 40 silent MPEG-1 layer III frames with an ID3v2 tag holding one red picture.
-    Shared Sub Mp3(name As String)
-        Dim frame(416) As Byte
-        frame(0) = &HFF : frame(1) = &HFB : frame(2) = &H90 : frame(3) = &H64
-        File.WriteAllBytes(Path.Combine(Dir, name), Enumerable.Repeat(frame, 40).SelectMany(Function(f) f).ToArray)
-        Using t = TagLib.File.Create(Path.Combine(Dir, name))
-            t.Tag.Title = "t_" & name
-            t.Tag.Pictures = {New TagLib.Picture(Png("red.png", Color.Red))}
-            t.Save()
-        End Using
-    End Sub
-
     Shared Function Px(p As TagLib.IPicture) As Integer
         Return New Bitmap(New MemoryStream(p.Data.Data)).GetPixel(1, 1).ToArgb
     End Function
@@ -50,12 +38,10 @@ Public Class ArtworkJobsTests
     ' Registers the folder and re-reads the music list once; sets アートワーク登録機能 as the settings screen saves it.
     Sub Load(Optional value As String = "使用する")
         If Not Loaded Then
-            Mp3("a.mp3") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3") : Mp3("e.mp3") : Mp3("f.mp3")
-            Dim rp As New RP_T_ミュージックフォルダ With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
-            rp.DA_SQLServer.DBConnectionOpen()
-            Dim tr = rp.DA_SQLServer.BeginTransaction
-            rp.Insert_BulkCopy_T_ミュージックフォルダ({New MD_T_ミュージックフォルダ With {.フォルダパス = Dir, .フォルダ状態区分 = ""}}, tr)
-            tr.Commit()
+            For Each name In {"a.mp3", "b.mp3", "c.mp3", "d.mp3", "e.mp3", "f.mp3"}
+                Mp3(Dir, name, picture:=Png("red.png", Color.Red))
+            Next
+            RegisterFolder(Dir)
             Main.frmDockミュージックリスト.Reflesh_ミュージックリストの読込フォルダを再読込み()
             Loaded = True
         End If

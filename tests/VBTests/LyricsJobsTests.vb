@@ -2,7 +2,7 @@ Imports MusicPlayerMedley
 Imports Xunit
 
 ' The lyrics view's jobs (J78-J80) through the lyrics window the start creates, on small MP3 files with lyrics
-' made by PlayerJobsTests.Mp3. Saving is switched on as the settings screen saves it (歌詞ビュー / 歌詞登録機能).
+' made by ProgramFixture.Mp3. Saving is switched on as the settings screen saves it (歌詞ビュー / 歌詞登録機能).
 Public Class LyricsJobsTests
 
     ReadOnly V As F0009歌詞ビュー = Main.frmDock歌詞ビュー
@@ -17,12 +17,12 @@ Public Class LyricsJobsTests
     ' With 再生中曲の歌詞表示 off, the selected music-list song's title and lyrics are shown, read-only while saving is off.
     <Fact>
     Sub SelectedSong_ShowsItsLyrics()
-        PlayerJobsTests.Mp3("y1.mp3", "first line")
+        Mp3(PlayerJobsTests.Dir, "y1.mp3", 80, "first line")
         PlayerJobsTests.Bind(0, "y1.mp3")
         Try
             V.chk再生中曲の歌詞表示.Checked = False
             Assert.Equal("first line", V.txt歌詞.Text)
-            Assert.Equal("y1.mp3", V.txtファイル名.Text)
+            Assert.Equal("t_y1.mp3", V.txtファイル名.Text)
             Assert.True(V.txt歌詞.ReadOnly)
         Finally
             V.chk再生中曲の歌詞表示.Checked = True
@@ -31,7 +31,7 @@ Public Class LyricsJobsTests
 
     <Fact>
     Sub SaveButton_WritesEditedLyricsIntoTheFile()
-        Dim file = PlayerJobsTests.Mp3("y2.mp3", "old")
+        Dim file = Mp3(PlayerJobsTests.Dir, "y2.mp3", 80, "old")
         PlayerJobsTests.Bind(0, "y2.mp3")
         Try
             SaveOption(True)
@@ -52,7 +52,7 @@ Public Class LyricsJobsTests
     ' only while saving is switched on.
     <Fact>
     Sub SaveButton_HidesWhileThePlayerHoldsTheFile()
-        PlayerJobsTests.Mp3("y3.mp3")
+        Mp3(PlayerJobsTests.Dir, "y3.mp3", 80)
         Dim l = PlayerJobsTests.Bind(0, "y3.mp3")
         Dim p = Main.frmDockミュージックプレイヤー
         V.Activate()

@@ -14,46 +14,26 @@ Public Class MainWindowJobsTests
         Return C(Of ToolStripMenuItem)(Main, name)
     End Function
 
-    ' Opens a modal window with act. One timer on this thread runs the steps on that window one at a time; another
-    ' (a timer's tick doesn't re-enter while a step waits in a nested dialog) answers each message box with the next
-    ' answer (Cancel when none is left) and picks pick in a folder picker.
+    ' Opens a modal window with act and runs the steps on that window one at a time, from a timer on this thread (a
+    ' timer's tick doesn't re-enter while a step waits in a nested dialog); Answer answers its message boxes with
+    ' answers (Cancel when none are given) and picks pick in a folder picker.
     Shared Sub Drive(Of T As Form)(act As Action, answers As DialogResult(), pick As String, ParamArray steps As Action(Of T)())
-        Dim a As New Queue(Of DialogResult)(answers), s As New Queue(Of Action(Of T))(steps), busy = False, seen = False
-        Dim known = Application.OpenForms.Cast(Of Form).ToList
-        Using answer As New Timer With {.Interval = 100}, stepper As New Timer With {.Interval = 100}
-            AddHandler answer.Tick,
-                Sub()
-                    For Each f In Application.OpenForms.Cast(Of Form).Except(known).ToList
-                        If f.GetType.DeclaringType Is GetType(MessageBox) Then
-                            known.Add(f) : f.DialogResult = If(a.Count > 0, a.Dequeue, DialogResult.Cancel)
-                        ElseIf f.GetType.DeclaringType Is GetType(CommonDialog) Then
-                            known.Add(f)
-                            CType(f.GetType.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), FolderBrowserDialog).SelectedPath = pick
-                            f.DialogResult = DialogResult.OK
-                        End If
-                    Next
-                End Sub
+        Dim s As New Queue(Of Action(Of T))(steps), busy = False, seen = False
+        Using stepper As New Timer With {.Interval = 100}
             AddHandler stepper.Tick,
                 Sub()
                     Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(w) w.Visible)
                     If f Is Nothing OrElse busy OrElse s.Count = 0 Then Return
                     If seen Then busy = True : s.Dequeue()(f) : busy = False Else seen = True
                 End Sub
-            answer.Start() : stepper.Start()
-            act()
+            stepper.Start()
+            Answer(answers, act, pick)
         End Using
     End Sub
 
     Shared Function Folders() As List(Of String)
         Return Query(Of MD_T_ミュージックフォルダ)("SELECT * FROM T_ミュージックフォルダ").Select(Function(m) m.フォルダパス).ToList
     End Function
-
-    ' Silent MPEG-1 layer III frames, enough for TagLib to read a length.
-    Shared Sub Mp3(name As String)
-        Dim frame(416) As Byte
-        frame(0) = &HFF : frame(1) = &HFB : frame(2) = &H90 : frame(3) = &H64
-        File.WriteAllBytes(Path.Combine(Dir, name), Enumerable.Repeat(frame, 40).SelectMany(Function(f) f).ToArray)
-    End Sub
 
     Function MyRows() As List(Of ET_ミュージックリスト)
         Return List.lstMusicListAll.Where(Function(m) m.フォルダパス = Dir).ToList
@@ -63,7 +43,7 @@ Public Class MainWindowJobsTests
     ' On the fresh database (the start found no list) the re-read hands its list to the player (J25).
     Sub AddFolder()
         If Folders.Contains(Dir) Then Return
-        Mp3("x1.mp3") : Mp3("x2.mp3") : File.WriteAllText(Path.Combine(Dir, "note.txt"), "no music")
+        Mp3(Dir, "x1.mp3") : Mp3(Dir, "x2.mp3") : File.WriteAllText(Path.Combine(Dir, "note.txt"), "no music")
         Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
             {DialogResult.Yes}, Dir,
             Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),

@@ -35,7 +35,7 @@ Public Class MedleyPlaylistJobsTests
 
     ' J50: 保存 as a user clicks it; returns the number of message boxes it showed.
     Function Save() As Integer
-        Return Boxes(Sub() Raise(C(Of Control)(PL, "btn保存"), "OnClick", EventArgs.Empty))
+        Return Answer(DialogResult.OK, Sub() Raise(C(Of Control)(PL, "btn保存"), "OnClick", EventArgs.Empty))
     End Function
 
     ' J51: drops music-list rows below the playlist's rows, as WinForms calls the grids: the rows are selected and
@@ -71,22 +71,6 @@ Public Class MedleyPlaylistJobsTests
         End While
         For i = 1 To 5 : Application.DoEvents() : Threading.Thread.Sleep(10) : Next
     End Sub
-
-    ' Answers each message box (modal under Xvfb) with OK and counts them.
-    Function Boxes(act As Action) As Integer
-        Dim n = 0
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
-                                       n += 1
-                                       f.DialogResult = DialogResult.OK
-                                   Next
-                               End Sub
-            t.Start()
-            act()
-        End Using
-        Return n
-    End Function
 
     Sub Click(col As String, row As Integer)
         MGrid.CurrentCell = MGrid.Rows(row).Cells(col)
@@ -136,7 +120,7 @@ Public Class MedleyPlaylistJobsTests
     <InlineData("メドレー開始時間", "1:xx", 1)>
     Sub TimeCheck_RefusesBadInput(col As String, value As String, errorBoxes As Integer)
         Songs("chk.mp3")
-        Dim shown = Boxes(Sub() Type(col, 0, value))
+        Dim shown = Answer(DialogResult.OK, Sub() Type(col, 0, value))
         Assert.Equal(errorBoxes, shown)
         Assert.Equal("00:00:00-00:03:20", Segs.Select(AddressOf Span).Single)
     End Sub

@@ -14,28 +14,12 @@ Public Class MusicListJobsTests
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
     ReadOnly Grid As DataGridView = C(Of DataGridView)(List, "dgvMusicList")
 
-    ' 40 silent MPEG-1 layer III frames (128 kbps, 44.1 kHz), with an ID3v2 title and lyrics when given.
-    Shared Sub Mp3(name As String, Optional lyrics As String = Nothing)
-        Dim frame(416) As Byte
-        frame(0) = &HFF : frame(1) = &HFB : frame(2) = &H90 : frame(3) = &H64
-        File.WriteAllBytes(Path.Combine(Dir, name), Enumerable.Repeat(frame, 40).SelectMany(Function(f) f).ToArray)
-        Using t = TagLib.File.Create(Path.Combine(Dir, name))
-            t.Tag.Title = "t_" & name
-            t.Tag.Lyrics = lyrics
-            t.Save()
-        End Using
-    End Sub
-
     ' Registers the folder once (as the folder dialog saves it); every test re-reads the folders (J09), which puts
     ' its files back in the list whatever other tests left there.
     Sub Load()
         If Not Loaded Then
-            Mp3("a.mp3", "la la") : Mp3("b.mp3") : Mp3("c.mp3") : Mp3("d.mp3") : Mp3("e.mp3")
-            Dim rp As New RP_T_ミュージックフォルダ With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
-            rp.DA_SQLServer.DBConnectionOpen()
-            Dim tr = rp.DA_SQLServer.BeginTransaction
-            rp.Insert_BulkCopy_T_ミュージックフォルダ({New MD_T_ミュージックフォルダ With {.フォルダパス = Dir, .フォルダ状態区分 = ""}}, tr)
-            tr.Commit()
+            Mp3(Dir, "a.mp3", lyrics:="la la") : Mp3(Dir, "b.mp3") : Mp3(Dir, "c.mp3") : Mp3(Dir, "d.mp3") : Mp3(Dir, "e.mp3")
+            RegisterFolder(Dir)
             Loaded = True
         End If
         List.Reflesh_ミュージックリストの読込フォルダを再読込み()
@@ -247,7 +231,7 @@ Public Class MusicListJobsTests
     Sub ReRead_CancelSavesNothing()
         Load()
         Dim news = Enumerable.Range(0, 30).Select(Function(i) $"g{i}.mp3").ToList
-        news.ForEach(Sub(n) Mp3(n))
+        news.ForEach(Sub(n) Mp3(Dir, n))
         Try
             Dim known = Application.OpenForms.Cast(Of Form).ToList
             Using timer As New Timer With {.Interval = 1}

@@ -10,19 +10,6 @@ Public Class PlayerJobsTests
 
     Friend Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "p10_" & Guid.NewGuid.ToString("N"))).FullName
 
-    ' A small MPEG-1 Layer III file (80 silent frames, about 2 s) with a title and lyrics, as TagLibSharp reads it.
-    Friend Shared Function Mp3(name As String, Optional lyrics As String = "") As String
-        Dim file = Path.Combine(Dir, name), frame(416) As Byte
-        frame(0) = &HFF : frame(1) = &HFB : frame(2) = &H90
-        Using fs = IO.File.Create(file)
-            For i = 1 To 80 : fs.Write(frame, 0, frame.Length) : Next
-        End Using
-        Using f = TagLib.File.Create(file)
-            f.Tag.Title = name : f.Tag.Lyrics = lyrics : f.Save()
-        End Using
-        Return file
-    End Function
-
     Shared ReadOnly Property Grid As DataGridView
         Get
             Return C(Of DataGridView)(Main.frmDockミュージックリスト, "dgvMusicList")
@@ -44,7 +31,7 @@ Public Class PlayerJobsTests
     ' The music list becomes the player's active list at the row, as a double-click on it does.
     Function Active(row As Integer, ParamArray names As String()) As SortableBindingList(Of ET_ミュージックリスト)
         For Each n In names.Where(Function(s) Not s.StartsWith("×"))
-            Mp3(n, "lyrics of " & n)
+            Mp3(Dir, n, 80, "lyrics of " & n)
         Next
         Dim l = Bind(row, names)
         P.SetData_アクティブリスト(F0003ミュージックリスト.Title, l, row)
@@ -85,7 +72,7 @@ Public Class PlayerJobsTests
     <Fact>
     Sub Play_FromStopWithAnApngArtwork()
         Click("btn停止")
-        Mp3("apng.mp3")
+        Mp3(Dir, "apng.mp3", 80)
         Using f = TagLib.File.Create(Path.Combine(Dir, "apng.mp3"))
             f.Tag.Pictures = {New TagLib.Picture(New TagLib.ByteVector(UserControlTests.MakeApng()))}
             f.Save()
