@@ -56,7 +56,7 @@ Public Class ArtworkJobsTests
         MusicGrid.CurrentCell = MusicGrid.Rows(idx(0)).Cells("タイトル")
         MusicGrid.ClearSelection()
         idx.ForEach(Sub(i) MusicGrid.Rows(i).Selected = True)
-        Raise(C(Of Button)(Art, "btn標準値"), "OnClick", EventArgs.Empty)
+        Raise(Art.btn標準値, "OnClick", EventArgs.Empty)
         Art.SetData_アートワークリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
         Medley.SetData_アートメドレーリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
         Settle()
@@ -88,7 +88,7 @@ Public Class ArtworkJobsTests
     ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2. J65: a type is first chosen in the row's
     ' TYPE combo; the first picture's combo then opens on that picture's own type, so left unchanged it keeps it.
     Sub AddPicture(name As String, color As Color, Optional file As String = Nothing, Optional type As String = Nothing)
-        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        Dim grid = Art.dgvArtWork
         grid.CurrentCell = grid.Rows(Row(name, ArtRows(name).Max(Function(r) r.アート番号))).Cells("アート番号")
         Raise(grid, "OnCellClick", New DataGridViewCellEventArgs(grid.Columns("アート追加").Index, grid.CurrentRow.Index))
         Dim i = Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アートINDEX = -1)
@@ -130,15 +130,15 @@ Public Class ArtworkJobsTests
         Load()
         SelectSong("b.mp3")
         AddPicture("b.mp3", Color.Green)
-        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        Dim grid = Art.dgvArtWork
         grid.ClearSelection()
         ArtRows("b.mp3").ForEach(Sub(r) grid.Rows(Art.lstArtWorkSel.IndexOf(r)).Selected = True)
-        Dim box = C(Of TextBox)(Art, "txtアート画像出力フォルダ")
+        Dim box = Art.txtアート画像出力フォルダ
         box.Text = "relative\out"
-        Raise(C(Of Button)(Art, "btn一括出力_アート画像出力フォルダ"), "OnClick", EventArgs.Empty)
+        Raise(Art.btn一括出力_アート画像出力フォルダ, "OnClick", EventArgs.Empty)
         Assert.False(Directory.Exists("relative"))
         box.Text = Path.Combine(Dir, "out")
-        Raise(C(Of Button)(Art, "btn一括出力_アート画像出力フォルダ"), "OnClick", EventArgs.Empty)
+        Raise(Art.btn一括出力_アート画像出力フォルダ, "OnClick", EventArgs.Empty)
         Assert.Equal({"b(1).png", "b.png"}, Directory.GetFiles(Path.Combine(Dir, "out")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
         Using img = Image.FromFile(Path.Combine(Dir, "out", "b(1).png"))
             Assert.Equal(New Size(12, 10), img.Size)
@@ -155,7 +155,7 @@ Public Class ArtworkJobsTests
         Dim ids = ArtRows("c.mp3").Select(Function(r) r.アートID).ToList
         ' Row 2 dragged and dropped on row 1.
         Art.Activate() : Application.DoEvents()
-        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        Dim grid = Art.dgvArtWork
         Dim rc = grid.GetCellDisplayRectangle(grid.Columns("アート番号").Index, Row("c.mp3", 1), False)
         Dim p = grid.PointToScreen(New Point(rc.X + 2, rc.Y + rc.Height \ 2))
         Raise(grid, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, grid.Rows(Row("c.mp3", 2))), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
@@ -176,7 +176,7 @@ Public Class ArtworkJobsTests
     Sub NoteCell_TakesThePlayersPosition()
         Load()
         SelectSong("b.mp3")
-        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim grid = Medley.dgvArtMedley
         Dim j = MedleyRow("b.mp3")
         Raise(MusicGrid, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, MusicGrid.CurrentRow.Index))
         Raise(Main.frmDockミュージックプレイヤー.btn一時停止, "OnClick", EventArgs.Empty)
@@ -202,7 +202,7 @@ Public Class ArtworkJobsTests
         SelectSong("d.mp3")
         AddPicture("d.mp3", Color.Blue)
         SelectSong("a.mp3") : SelectSong("d.mp3")
-        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim grid = Medley.dgvArtMedley
         Dim mine = Function() Medley.lstArtMedleySel.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "d.mp3").ToList
         Assert.Equal("00:00:01", Assert.Single(mine()).メドレー終了時間)
         grid.CurrentCell = grid.Rows(Medley.lstArtMedleySel.IndexOf(mine()(0))).Cells("ファイル名")
@@ -244,7 +244,7 @@ Public Class ArtworkJobsTests
         Load("使用しない")
         Try
             SelectSong("e.mp3")
-            Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+            Dim grid = Art.dgvArtWork
             Assert.False(grid.Columns("アート追加").Visible Or grid.Columns("ドラッグアンドドロップ").Visible)
             Assert.True(grid.Columns("アートタイプ").ReadOnly)
             grid.ClearSelection()
@@ -255,7 +255,7 @@ Public Class ArtworkJobsTests
         Finally
             Load()
         End Try
-        Assert.True(C(Of DataGridView)(Art, "dgvArtWork").Columns("アート追加").Visible)
+        Assert.True(Art.dgvArtWork.Columns("アート追加").Visible)
     End Sub
 
     ' J61: a song loaded in the player keeps its pictures (the notice is shown instead).
@@ -264,7 +264,7 @@ Public Class ArtworkJobsTests
         Load()
         SelectSong("e.mp3")
         Raise(MusicGrid, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, MusicGrid.CurrentRow.Index))
-        Raise(C(Of DataGridView)(Art, "dgvArtWork"), "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0))
+        Raise(Art.dgvArtWork, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0))
         Art.SetData_アートワーク画像(Png("pic.png", Color.Blue), Row("e.mp3", 1))
         Assert.Equal(Color.Red.ToArgb, Px(Assert.Single(Pictures("e.mp3"))))
     End Sub
@@ -275,7 +275,7 @@ Public Class ArtworkJobsTests
         Load()
         SelectSong("a.mp3", "b.mp3")
         Assert.NotEmpty(ArtRows("b.mp3"))
-        C(Of Control)(Art, "txtアートワーク表示上限数").Text = "1"
+        Art.txtアートワーク表示上限数.Text = "1"
         Art.SetData_アートワークリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
         Dim first = CType(MusicGrid.DataSource, IList(Of ET_ミュージックリスト)).First(Function(m) m.フォルダパス = Dir AndAlso {"a.mp3", "b.mp3"}.Contains(m.ファイル名)).ファイル名
         Assert.Equal({first}, Art.lstArtWorkSel.Select(Function(r) r.ファイル名).Distinct)
@@ -286,15 +286,15 @@ Public Class ArtworkJobsTests
     Sub BulkProcessing_RenumbersMedleyNumbers()
         Load()
         SelectSong("a.mp3", "b.mp3")
-        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
-        Dim combo = C(Of ComboBox)(Medley, "cmbアートメドレー一括処理")
+        Dim grid = Medley.dgvArtMedley
+        Dim combo = Medley.cmbアートメドレー一括処理
         Medley.lstArtMedleySel.ToList.ForEach(Sub(r) r.メドレー番号 = 7)
         grid.SelectAll()
         combo.SelectedIndex = 0
-        Raise(C(Of Button)(Medley, "btnアートメドレー一括処理"), "OnClick", EventArgs.Empty)
+        Raise(Medley.btnアートメドレー一括処理, "OnClick", EventArgs.Empty)
         Assert.All(Medley.lstArtMedleySel, Sub(r) Assert.Equal(7, r.メドレー番号))
         combo.SelectedIndex = 1
-        Raise(C(Of Button)(Medley, "btnアートメドレー一括処理"), "OnClick", EventArgs.Empty)
+        Raise(Medley.btnアートメドレー一括処理, "OnClick", EventArgs.Empty)
         Settle()
         Assert.Equal(Enumerable.Range(1, Medley.lstArtMedleySel.Count), Medley.lstArtMedleySel.OrderBy(Function(r) r.メドレー番号).Select(Function(r) r.メドレー番号))
     End Sub
@@ -320,7 +320,7 @@ Public Class ArtworkJobsTests
         Load()
         SelectSong("f.mp3")
         Art.Activate() : Application.DoEvents()
-        Dim grid = C(Of DataGridView)(Art, "dgvArtWork")
+        Dim grid = Art.dgvArtWork
         Dim i = Row("f.mp3", 1)
         MoveTo(grid, i, F0007アートワーク.Title)
         Dim pic = Art.FormContextMenuStripContents_Popupアートワーク.picアートワーク
@@ -350,9 +350,9 @@ Public Class ArtworkJobsTests
             Application.DoEvents()
         End While
         Assert.Equal(Color.Blue.ToArgb, CType(Art.FormContextMenuStripContents_Popupアートワーク.picアートワーク.Image, Bitmap).GetPixel(1, 1).ToArgb)
-        Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim mgrid = Medley.dgvArtMedley
         Dim j = MedleyRow("f.mp3")
-        Dim byArt = C(Of ToolStripMenuItem)(Medley, "tsmiアートワーク拡大表示_アートワークのHover時")
+        Dim byArt = Medley.tsmiアートワーク拡大表示_アートワークのHover時
         byArt.Checked = False
         MoveTo(mgrid, j, "アートワーク")
         Assert.False(Medley.FormContextMenuStrip_Popupアートワーク.Visible)
@@ -371,7 +371,7 @@ Public Class ArtworkJobsTests
     Sub UseToggle_ClickAndBulk()
         Load()
         SelectSong("b.mp3", "c.mp3")
-        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim grid = Medley.dgvArtMedley
         Dim all = Function() Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso {"b.mp3", "c.mp3"}.Contains(r.ファイル名)).Select(Function(r) r.使用可否).ToList
         Dim j = MedleyRow("b.mp3")
         Dim was = CBool(Medley.lstArtMedleySel(j).使用可否)
@@ -397,7 +397,7 @@ Public Class ArtworkJobsTests
     Sub DeleteKey_RemovesRowsAfterOk()
         Load()
         SelectSong("e.mp3")
-        Dim grid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Dim grid = Medley.dgvArtMedley
         Dim mine = Function(l As IEnumerable(Of ET_アートメドレー設定)) l.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "e.mp3").Count
         Dim j = MedleyRow("e.mp3")
         grid.CurrentCell = grid.Rows(j).Cells("メドレー追加")
@@ -420,24 +420,22 @@ Public Class ArtworkJobsTests
     Sub PanelsAndLayout()
         Load()
         SelectSong("a.mp3", "b.mp3")
-        Dim rows = Function(f As Form) C(Of TableLayoutPanel)(f, "TableLayoutPanelBase").RowStyles
-        For Each f As Form In {Art, Medley}
-            f.Activate() : Application.DoEvents()
-            Dim bulk = C(Of ToolStripMenuItem)(f, "tsmiアートワーク一括設定")
-            bulk.Checked = True
-            Assert.True(rows(f)(1).Height >= 30)
-            bulk.Checked = False
-            Assert.Equal(0, rows(f)(1).Height)
-            Dim grid = C(Of DataGridView)(f, If(f Is Art, "dgvArtWork", "dgvArtMedley"))
-            grid.ClearSelection()
-            C(Of ToolStripMenuItem)(f, "tsmiすべて選択").PerformClick()
-            Assert.Equal(grid.Rows.Count, grid.SelectedRows.Count)
+        For Each f In {New With {.Form = CType(Art, Form), .Rows = Art.TableLayoutPanelBase.RowStyles, .Bulk = Art.tsmiアートワーク一括設定, .All = Art.tsmiすべて選択, .Grid = CType(Art.dgvArtWork, DataGridView)},
+                       New With {.Form = CType(Medley, Form), .Rows = Medley.TableLayoutPanelBase.RowStyles, .Bulk = Medley.tsmiアートワーク一括設定, .All = Medley.tsmiすべて選択, .Grid = CType(Medley.dgvArtMedley, DataGridView)}}
+            f.Form.Activate() : Application.DoEvents()
+            f.Bulk.Checked = True
+            Assert.True(f.Rows(1).Height >= 30)
+            f.Bulk.Checked = False
+            Assert.Equal(0, f.Rows(1).Height)
+            f.Grid.ClearSelection()
+            f.All.PerformClick()
+            Assert.Equal(f.Grid.Rows.Count, f.Grid.SelectedRows.Count)
         Next
-        C(Of ToolStripMenuItem)(Art, "tsmi表示_アートワーク表示上限数").PerformClick()
-        Assert.Equal(0, rows(Art)(2).Height)
-        C(Of ToolStripMenuItem)(Art, "tsmi表示_アートワーク表示上限数").PerformClick()
-        Assert.True(rows(Art)(2).Height >= 36)
-        Dim mgrid = C(Of DataGridView)(Medley, "dgvArtMedley")
+        Art.tsmi表示_アートワーク表示上限数.PerformClick()
+        Assert.Equal(0, Art.TableLayoutPanelBase.RowStyles(2).Height)
+        Art.tsmi表示_アートワーク表示上限数.PerformClick()
+        Assert.True(Art.TableLayoutPanelBase.RowStyles(2).Height >= 36)
+        Dim mgrid = Medley.dgvArtMedley
         MoveTo(mgrid, -1, "ファイル名", MouseButtons.Right)
         Assert.True(Medley.DgvSettingMusicMedley.Visible)
         Dim cols = CType(Medley.DgvSettingMusicMedley.DataGridView.DataSource, IList(Of ET_グリッド設定_表示非表示ソート順))

@@ -63,11 +63,11 @@ Public Class BackupJobsTests
                                 End Sub)
         Dim before = tables.Select(AddressOf Rows).ToList
         Try
-            Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(Main, "tsmiエクスポート"), "OnClick", EventArgs.Empty))
+            Answer(DialogResult.OK, Sub() Raise(Main.tsmiエクスポート, "OnClick", EventArgs.Empty))
             Assert.True(File.Exists(backup & "/CsvData/" & CM_Const.PATH.CSVDATA.T_ミュージックリスト.ファイル名))
             Assert.True(File.Exists(backup & "/CsvData/" & CM_Const.PATH.CSVDATA.M_グリッド列設定.ファイル名))
             Assert.True(File.Exists(backup & "/CsvData/" & CM_Const.PATH.CSVDATA.T_AutoComplete.プレイリスト.ファイル名))
-            Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(Main, "tsmiインポート_入替"), "OnClick", EventArgs.Empty))
+            Answer(DialogResult.OK, Sub() Raise(Main.tsmiインポート_入替, "OnClick", EventArgs.Empty))
             Assert.Equal(before, tables.Select(AddressOf Rows).ToList)
         Finally
             If Not existed Then Directory.Delete(backup, True)

@@ -10,10 +10,6 @@ Public Class MainWindowJobsTests
     Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mwj_" & Guid.NewGuid.ToString("N"))).FullName
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
 
-    Shared Function Item(name As String) As ToolStripMenuItem
-        Return C(Of ToolStripMenuItem)(Main, name)
-    End Function
-
     ' Opens a modal window with act and runs the steps on that window one at a time, from a timer on this thread (a
     ' timer's tick doesn't re-enter while a step waits in a nested dialog); Answer answers its message boxes with
     ' answers (Cancel when none are given) and picks pick in a folder picker.
@@ -44,10 +40,10 @@ Public Class MainWindowJobsTests
     Sub AddFolder()
         If Folders.Contains(Dir) Then Return
         Mp3(Dir, "x1.mp3") : Mp3(Dir, "x2.mp3") : File.WriteAllText(Path.Combine(Dir, "note.txt"), "no music")
-        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Main.tsmiミュージックフォルダ, "OnClick", EventArgs.Empty),
             {DialogResult.Yes}, Dir,
-            Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),
-            Sub(f) Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty))
+            Sub(f) Raise(f.btn追加, "OnClick", EventArgs.Empty),
+            Sub(f) Raise(f.btn保存, "OnClick", EventArgs.Empty))
         Assert.NotNull(Main.frmDockミュージックプレイヤー.再生リスト)
     End Sub
 
@@ -63,19 +59,19 @@ Public Class MainWindowJobsTests
         Raise(P.btn停止, "OnClick", EventArgs.Empty)
         ' J03 + J06: a folder saved while missing (× after the Yes answer) is listed again, and the next save keeps it.
         Dim gone = Directory.CreateDirectory(Path.Combine(Dir, "gone")).FullName, shown As String = Nothing
-        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Main.tsmiミュージックフォルダ, "OnClick", EventArgs.Empty),
             {DialogResult.Yes}, gone,
-            Sub(f) Raise(C(Of Button)(f, "btn追加"), "OnClick", EventArgs.Empty),
+            Sub(f) Raise(f.btn追加, "OnClick", EventArgs.Empty),
             Sub(f)
                 Directory.Delete(gone)
-                Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty)
+                Raise(f.btn保存, "OnClick", EventArgs.Empty)
             End Sub)
         Assert.Contains(gone, Folders)
-        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty),
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Main.tsmiミュージックフォルダ, "OnClick", EventArgs.Empty),
             {DialogResult.Yes}, Nothing,
             Sub(f)
-                shown = CType(C(Of DataGridView)(f, "dgvMusicFolder").DataSource, IList(Of ET_ミュージックフォルダ)).SingleOrDefault(Function(m) m.フォルダパス = gone)?.フォルダ状態区分
-                Raise(C(Of Button)(f, "btn保存"), "OnClick", EventArgs.Empty)
+                shown = CType(f.dgvMusicFolder.DataSource, IList(Of ET_ミュージックフォルダ)).SingleOrDefault(Function(m) m.フォルダパス = gone)?.フォルダ状態区分
+                Raise(f.btn保存, "OnClick", EventArgs.Empty)
             End Sub)
         Assert.Equal("×", shown)
         Assert.Contains(gone, Folders)
@@ -87,25 +83,25 @@ Public Class MainWindowJobsTests
     Sub MusicFolderDialog_DeleteThenCancel_SavesNothing()
         AddFolder()
         Dim listed As Boolean = True, left As String() = Nothing, counted As String = Nothing
-        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Item("tsmiミュージックフォルダ"), "OnClick", EventArgs.Empty), {}, Nothing,
+        Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Main.tsmiミュージックフォルダ, "OnClick", EventArgs.Empty), {}, Nothing,
             Sub(f)
-                Dim grid = C(Of DataGridView)(f, "dgvMusicFolder")
+                Dim grid = f.dgvMusicFolder
                 Dim folders = CType(grid.DataSource, IList(Of ET_ミュージックフォルダ))
                 folders.Add(New ET_ミュージックフォルダ With {.フォルダパス = Dir & "/a"})
                 folders.Add(New ET_ミュージックフォルダ With {.フォルダパス = Dir & "/b"})
                 grid.CurrentCell = grid.Rows(grid.RowCount - 1).Cells("フォルダパス")
                 Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Delete))
                 left = folders.Select(Function(m) m.フォルダパス).ToArray
-                counted = C(Of Label)(f, "lbl件数_MusicList").Text
+                counted = f.lbl件数_MusicList.Text
             End Sub,
             Sub(f)
-                Dim grid = C(Of DataGridView)(f, "dgvMusicFolder")
+                Dim grid = f.dgvMusicFolder
                 Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, ET_ミュージックフォルダ).フォルダパス = Dir)
                 grid.CurrentCell = row.Cells(0)
-                Raise(C(Of Button)(f, "btn削除"), "OnClick", EventArgs.Empty)
+                Raise(f.btn削除, "OnClick", EventArgs.Empty)
                 listed = CType(grid.DataSource, IList(Of ET_ミュージックフォルダ)).Any(Function(m) m.フォルダパス = Dir)
             End Sub,
-            Sub(f) Raise(C(Of Button)(f, "btnキャンセル"), "OnClick", EventArgs.Empty))
+            Sub(f) Raise(f.btnキャンセル, "OnClick", EventArgs.Empty))
         Assert.Equal(Folders.Append(Dir & "/a").OrderBy(Function(s) s), left.OrderBy(Function(s) s))
         Assert.Equal("フォルダ数：" & left.Length.ToString.PadLeft(2), counted)
         Assert.False(listed)
@@ -120,7 +116,7 @@ Public Class MainWindowJobsTests
         Dim Stored = Function() Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値
         Dim shownOpen = False
         Try
-            Drive(Of F9001設定)(Sub() Raise(Item("tsmi設定"), "OnClick", EventArgs.Empty),
+            Drive(Of F9001設定)(Sub() Raise(Main.tsmi設定, "OnClick", EventArgs.Empty),
                 {DialogResult.Yes, DialogResult.OK, DialogResult.Yes}, Dir,
                 Sub(f)
                     f.txt歌詞データフォルダ.Text = Path.Combine(Dir, "missing")
@@ -142,10 +138,10 @@ Public Class MainWindowJobsTests
     <Fact>
     Sub Settings_Cancel_SavesNothing()
         Dim before = Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値
-        Drive(Of F9001設定)(Sub() Raise(Item("tsmi設定"), "OnClick", EventArgs.Empty), {}, Nothing,
+        Drive(Of F9001設定)(Sub() Raise(Main.tsmi設定, "OnClick", EventArgs.Empty), {}, Nothing,
             Sub(f)
                 f.txt歌詞データフォルダ.Text = Dir
-                Raise(C(Of Button)(f, "btnキャンセル"), "OnClick", EventArgs.Empty)
+                Raise(f.btnキャンセル, "OnClick", EventArgs.Empty)
             End Sub)
         Assert.Equal(DialogResult.Cancel, Main.frm設定.DialogResult)
         Assert.Equal(before, Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値)
@@ -161,13 +157,13 @@ Public Class MainWindowJobsTests
         Dim before = Opened().Count
         Environment.CurrentDirectory = program
         Try
-            Drive(Of F9000情報)(Sub() Raise(Item("tsmi情報"), "OnClick", EventArgs.Empty), {}, Nothing,
+            Drive(Of F9000情報)(Sub() Raise(Main.tsmi情報, "OnClick", EventArgs.Empty), {}, Nothing,
                 Sub(f)
-                    text = C(Of Label)(f, "Version").Text
-                    For Each name In {"lnk公式サイト", "lnkベクターサイト", "lnkReadMe"}
-                        Raise(C(Of LinkLabel)(f, name), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+                    text = f.Version.Text
+                    For Each link In {f.lnk公式サイト, f.lnkベクターサイト, f.lnkReadMe}
+                        Raise(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
                     Next
-                    Raise(C(Of Button)(f, "btnOK"), "OnClick", EventArgs.Empty)
+                    Raise(f.btnOK, "OnClick", EventArgs.Empty)
                 End Sub)
         Finally
             Environment.CurrentDirectory = cwd
@@ -184,22 +180,22 @@ Public Class MainWindowJobsTests
     ' J87: 表示 hides and shows a dock window (its VisibleChanged keeps the check) and the status bar.
     <Fact>
     Sub ViewMenu_HidesAndShowsWindowAndStatusBar()
-        Dim frm = Main.frmDockミュージックメドレー設定, tsmi = Item("tsmi表示_ミュージックメドレー設定")
+        Dim frm = Main.frmDockミュージックメドレー設定, tsmi = Main.tsmi表示_ミュージックメドレー設定
         If frm.IsHidden Then Raise(tsmi, "OnClick", EventArgs.Empty)
         Raise(tsmi, "OnClick", EventArgs.Empty)
         Assert.True(frm.IsHidden) : Assert.False(tsmi.Checked)
         Raise(tsmi, "OnClick", EventArgs.Empty)
         Assert.False(frm.IsHidden) : Assert.True(tsmi.Checked)
         ' アートワーク is shared by the artwork and art medley windows: it hides both, then shows both.
-        If Main.frmDockアートワーク.IsHidden Then Raise(Item("tsmi表示_アートワーク"), "OnClick", EventArgs.Empty)
-        Raise(Item("tsmi表示_アートワーク"), "OnClick", EventArgs.Empty)
+        If Main.frmDockアートワーク.IsHidden Then Raise(Main.tsmi表示_アートワーク, "OnClick", EventArgs.Empty)
+        Raise(Main.tsmi表示_アートワーク, "OnClick", EventArgs.Empty)
         Assert.True(Main.frmDockアートワーク.IsHidden AndAlso Main.frmDockアートメドレー設定.IsHidden)
-        Raise(Item("tsmi表示_アートワーク"), "OnClick", EventArgs.Empty)
+        Raise(Main.tsmi表示_アートワーク, "OnClick", EventArgs.Empty)
         Assert.False(Main.frmDockアートワーク.IsHidden OrElse Main.frmDockアートメドレー設定.IsHidden)
-        Dim bar = C(Of StatusStrip)(Main, "StatusStripMain")
-        Raise(Item("tsmi表示_ステータスバー"), "OnClick", EventArgs.Empty)
+        Dim bar = Main.StatusStripMain
+        Raise(Main.tsmi表示_ステータスバー, "OnClick", EventArgs.Empty)
         Assert.False(bar.Visible)
-        Raise(Item("tsmi表示_ステータスバー"), "OnClick", EventArgs.Empty)
+        Raise(Main.tsmi表示_ステータスバー, "OnClick", EventArgs.Empty)
         Assert.True(bar.Visible)
     End Sub
 
@@ -207,9 +203,9 @@ Public Class MainWindowJobsTests
     <Fact>
     Sub HelpMenu_SwitchesTooltips()
         Dim col = List.dgvMusicList.Columns("ドラッグアンドドロップ")
-        Item("tsmiヘルプ_ツールチップ表示").Checked = True
+        Main.tsmiヘルプ_ツールチップ表示.Checked = True
         Assert.NotEqual("", col.ToolTipText)
-        Item("tsmiヘルプ_ツールチップ表示").Checked = False
+        Main.tsmiヘルプ_ツールチップ表示.Checked = False
         Assert.Equal("", col.ToolTipText)
     End Sub
 
@@ -217,13 +213,13 @@ Public Class MainWindowJobsTests
     <Fact>
     Sub StatusBar_And_SplitButton()
         Main.SetData_ステータスバー()
-        Assert.Equal("ミュージックリスト：" & Main.frmDockミュージックリスト.dgvMusicList.RowCount & "曲", C(Of ToolStripStatusLabel)(Main, "tsslblミュージックリスト").Text)
+        Assert.Equal("ミュージックリスト：" & Main.frmDockミュージックリスト.dgvMusicList.RowCount & "曲", Main.tsslblミュージックリスト.Text)
         Main.frmDockプレイリスト.Activate()
         Main.SetSplitButton_tsSplitBtn検索対象(False)
-        Assert.Equal("プレイリスト", C(Of ToolStripSplitButton)(Main, "tsSplitBtn検索対象").Text)
+        Assert.Equal("プレイリスト", Main.tsSplitBtn検索対象.Text)
         Main.frmDockミュージックリスト.Activate()
         Main.SetSplitButton_tsSplitBtn検索対象(False)
-        Assert.Equal("ミュージックリスト", C(Of ToolStripSplitButton)(Main, "tsSplitBtn検索対象").Text)
+        Assert.Equal("ミュージックリスト", Main.tsSplitBtn検索対象.Text)
     End Sub
 
     ' J93: closing saves the music list's play order. The shared window is not closed: its FormClosing is raised as

@@ -12,9 +12,9 @@ Public Class MedleyPlaylistJobsTests
     Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "mpj_" & Guid.NewGuid.ToString("N"))
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
     ReadOnly Medley As F0005ミュージックメドレー設定 = Main.frmDockミュージックメドレー設定
-    ReadOnly MGrid As DataGridView = C(Of DataGridView)(Medley, "dgvMusicMedley")
+    ReadOnly MGrid As DataGridView = Medley.dgvMusicMedley
     ReadOnly PL As F0006プレイリスト = Main.frmDockプレイリスト
-    ReadOnly PName As Control = C(Of Control)(PL, "txtプレイリスト名")
+    ReadOnly PName As Control = PL.txtプレイリスト名
 
     ' Songs: the music list shows these songs (3:20), all selected, and the medley pane follows (J40). Dispose restores it.
     ReadOnly KeepAll = List.lstMusicListAll, KeepDs = List.dgvMusicList.DataSource
@@ -35,7 +35,7 @@ Public Class MedleyPlaylistJobsTests
 
     ' J50: 保存 as a user clicks it; returns the number of message boxes it showed.
     Function Save() As Integer
-        Return Answer(DialogResult.OK, Sub() Raise(C(Of Control)(PL, "btn保存"), "OnClick", EventArgs.Empty))
+        Return Answer(DialogResult.OK, Sub() Raise(PL.btn保存, "OnClick", EventArgs.Empty))
     End Function
 
     ' J51: drops music-list rows below the playlist's rows, as WinForms calls the grids: the rows are selected and
@@ -131,8 +131,8 @@ Public Class MedleyPlaylistJobsTests
     Sub BulkSettings_ReachEverySelectedRow()
         Songs("b1.mp3", "b2.mp3")
         MGrid.SelectAll()
-        C(Of ComboBox)(Medley, "cmbメドレー時間範囲").SelectedValue = "メドレー設定1番"
-        Raise(C(Of Control)(Medley, "btn一括設定"), "OnClick", EventArgs.Empty) : WaitMerge()
+        Medley.cmbメドレー時間範囲.SelectedValue = "メドレー設定1番"
+        Raise(Medley.btn一括設定, "OnClick", EventArgs.Empty) : WaitMerge()
         Medley.FormContextMenuStripContentsチェックボックス設定.SetData_チェックボックス設定(UC_FormContextMenuStripContents.表示モード_チェックボックス設定種類.ミュージックメドレー設定_使用可否)
         Medley.FormContextMenuStripContentsチェックボックス設定.chkチェックボックス設定.Checked = False
         Raise(Medley.FormContextMenuStripContentsチェックボックス設定.btnチェックボックス設定, "OnClick", EventArgs.Empty) : WaitMerge()
@@ -255,7 +255,7 @@ Public Class MedleyPlaylistJobsTests
         PL.dgvPlayList.CurrentCell = PL.dgvPlayList.Rows(2).Cells("タイトル")
         PL.dgvPlayList.ClearSelection()
         PL.dgvPlayList.Rows(2).Selected = True
-        Raise(C(Of ToolStripItem)(PL, "tsmi行移動"), "OnClick", EventArgs.Empty)
+        Raise(PL.tsmi行移動, "OnClick", EventArgs.Empty)
         PL.FormContextMenuStripContents行移動設定.txt行移動設定.Value = 1
         Raise(PL.FormContextMenuStripContents行移動設定.btn行移動設定, "OnClick", EventArgs.Empty)
         Assert.Equal({"m3.mp3(1)", "m1.mp3(1)", "m2.mp3(1)"}, PRows)

@@ -12,7 +12,7 @@ Public Class MusicListJobsTests
     Shared Loaded As Boolean
 
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
-    ReadOnly Grid As DataGridView = C(Of DataGridView)(List, "dgvMusicList")
+    ReadOnly Grid As DataGridView = List.dgvMusicList
 
     ' Registers the folder once (as the folder dialog saves it); every test re-reads the folders (J09), which puts
     ' its files back in the list whatever other tests left there.
@@ -46,9 +46,9 @@ Public Class MusicListJobsTests
     Sub Copy_TitleAndRowNumber()
         Load()
         SelectFiles("b.mp3")
-        Raise(C(Of ToolStripItem)(List, "tsmiタイトル名コピー"), "OnClick", EventArgs.Empty)
+        Raise(List.tsmiタイトル名コピー, "OnClick", EventArgs.Empty)
         Assert.Equal("t_b.mp3", Clipboard.GetText())
-        Raise(C(Of ToolStripItem)(List, "tsmi行Noコピー"), "OnClick", EventArgs.Empty)
+        Raise(List.tsmi行Noコピー, "OnClick", EventArgs.Empty)
         Assert.Equal(CStr(Mine.Single(Function(m) m.ファイル名 = "b.mp3").並び順), Clipboard.GetText())
     End Sub
 
@@ -95,7 +95,7 @@ Public Class MusicListJobsTests
         Dim first = Rows(0).フォルダファイル名
         Grid.CurrentCell = Grid.Rows(0).Cells("タイトル")
         Grid.ClearSelection() : Grid.Rows(0).Selected = True
-        Raise(C(Of ToolStripItem)(List, "tsmi行移動"), "OnClick", EventArgs.Empty)
+        Raise(List.tsmi行移動, "OnClick", EventArgs.Empty)
         Dim box = List.FormContextMenuStripContents行移動設定.txt行移動設定
         Assert.Equal(1D, box.Value)
         Assert.False(List.選択行移動(1))
@@ -112,7 +112,7 @@ Public Class MusicListJobsTests
     <Fact>
     Sub RandomView_AndBack()
         Load()
-        Dim menu = C(Of ToolStripMenuItem)(List, "tsmiランダムリスト表示")
+        Dim menu = List.tsmiランダムリスト表示
         Try
             menu.Checked = False
             Assert.Equal(Rows.OrderBy(Function(m) m.並び順標準).Select(Function(m) m.フォルダファイル名), Rows.Select(Function(m) m.フォルダファイル名))
@@ -153,7 +153,7 @@ Public Class MusicListJobsTests
     Sub FileNameToTitle_WritesTheTag()
         Load()
         SelectFiles("b.mp3")
-        Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(List, "tsmiファイル名をタイトルへ設定"), "OnClick", EventArgs.Empty))
+        Answer(DialogResult.OK, Sub() Raise(List.tsmiファイル名をタイトルへ設定, "OnClick", EventArgs.Empty))
         Using t = TagLib.File.Create(Path.Combine(Dir, "b.mp3"))
             Assert.Equal("b", t.Tag.Title)
         End Using
@@ -172,7 +172,7 @@ Public Class MusicListJobsTests
             Dim before = LogText().Length
             SelectFiles("a.mp3", "b.mp3", "c.mp3")
             File.Move(cf, cf & ".bak")
-            Answer(DialogResult.OK, Sub() Raise(C(Of ToolStripItem)(List, "tsmi歌詞データファイル出力"), "OnClick", EventArgs.Empty))
+            Answer(DialogResult.OK, Sub() Raise(List.tsmi歌詞データファイル出力, "OnClick", EventArgs.Empty))
             Assert.Equal("la la", File.ReadAllText(Path.Combine(outDir, "a.mp3.txt")).Trim)
             Assert.Equal({"a.mp3.txt"}, Directory.GetFiles(outDir).Select(Function(f) Path.GetFileName(f)))
             Assert.Contains("出力OK：a.mp3" & Environment.NewLine & "対象外：b.mp3" & Environment.NewLine & "出力NG：c.mp3", LogText().Substring(before))
@@ -205,20 +205,20 @@ Public Class MusicListJobsTests
     <Fact>
     Sub PlayNext_PutsTheSelectionAfterThePlayingRow()
         Load()
-        Dim menu = C(Of ToolStripMenuItem)(List, "tsmiランダムリスト表示")
+        Dim menu = List.tsmiランダムリスト表示
         Try
             menu.Checked = False
             Dim pi = Enumerable.Range(1, Grid.RowCount - 1).First(Function(i) File.Exists(Rows(i).フォルダファイル名.Replace("\", "/")))
             Dim ni = If(pi = Grid.RowCount - 1, 0, Grid.RowCount - 1)
             Dim playing = Rows(pi).フォルダファイル名, nxt = Rows(ni).フォルダファイル名
             Grid.CurrentCell = Grid.Rows(pi).Cells("タイトル")
-            Raise(C(Of ToolStripItem)(List, "tsmi再生"), "OnClick", EventArgs.Empty)
+            Raise(List.tsmi再生, "OnClick", EventArgs.Empty)
             Wait(100)
             Dim at = Rows.FindIndex(Function(m) m.フォルダファイル名 = playing)
             Assert.Equal("P1", Rows(at).ファイル状態区分)
             Grid.CurrentCell = Grid.Rows(ni).Cells("タイトル")
             Grid.ClearSelection() : Grid.Rows(ni).Selected = True
-            Raise(C(Of ToolStripItem)(List, "tsmi次に再生"), "OnClick", EventArgs.Empty)
+            Raise(List.tsmi次に再生, "OnClick", EventArgs.Empty)
             Assert.Equal(nxt, Rows(Rows.FindIndex(Function(m) m.フォルダファイル名 = playing) + 1).フォルダファイル名)
         Finally
             menu.Checked = True
@@ -236,7 +236,7 @@ Public Class MusicListJobsTests
             Dim known = Application.OpenForms.Cast(Of Form).ToList
             Using timer As New Timer With {.Interval = 1}
                 AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form).Except(known).ToList.ForEach(
-                    Sub(f) If TypeOf f Is UserControl.UC_ProgressBar Then C(Of Button)(f, "btnキャンセル").PerformClick() Else f.DialogResult = DialogResult.OK)
+                    Sub(f) If TypeOf f Is UserControl.UC_ProgressBar Then f.Controls.OfType(Of Button).Single.PerformClick() Else f.DialogResult = DialogResult.OK)
                 timer.Start()
                 List.Reflesh_ミュージックリストの読込フォルダを再読込み()
             End Using

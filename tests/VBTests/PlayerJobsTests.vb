@@ -12,7 +12,7 @@ Public Class PlayerJobsTests
 
     Shared ReadOnly Property Grid As DataGridView
         Get
-            Return C(Of DataGridView)(Main.frmDockミュージックリスト, "dgvMusicList")
+            Return Main.frmDockミュージックリスト.dgvMusicList
         End Get
     End Property
 
@@ -49,21 +49,21 @@ Public Class PlayerJobsTests
         Return If(Pl()?.Source Is Nothing, Nothing, Pl().Source.OriginalString)
     End Function
 
-    Sub Click(name As String)
-        Raise(C(Of Control)(P, name), "OnClick", EventArgs.Empty)
+    Sub Click(button As Control)
+        Raise(button, "OnClick", EventArgs.Empty)
     End Sub
 
     <Fact>
     Sub Play_OpensTheRowsFileAndCountsThePlay()
         Dim l = Active(1, "p1.mp3", "p2.mp3")
-        Click("btn再生")
+        Click(P.btn再生)
         Assert.Equal(Dir & "\p2.mp3", Src())
         Assert.Equal(1, l(1).再生数)
         Assert.True(P.btn再生.Checked)
         Assert.Equal(2000, P.gtbシークバー.MaxValue)
         Assert.EndsWith(" / 00:02 - " & Dir & "\p2.mp3", P.Text)
         Assert.Equal("lyrics of p2.mp3", Main.frmDock歌詞ビュー.txt歌詞.Text)
-        Click("btn再生")
+        Click(P.btn再生)
         Assert.Equal(2, l(1).再生数)
     End Sub
 
@@ -71,7 +71,7 @@ Public Class PlayerJobsTests
     ' track's end time is set, which must not end the track at once.
     <Fact>
     Sub Play_FromStopWithAnApngArtwork()
-        Click("btn停止")
+        Click(P.btn停止)
         Mp3(Dir, "apng.mp3", 80)
         Using f = TagLib.File.Create(Path.Combine(Dir, "apng.mp3"))
             f.Tag.Pictures = {New TagLib.Picture(New TagLib.ByteVector(UserControlTests.MakeApng()))}
@@ -87,7 +87,7 @@ Public Class PlayerJobsTests
     ' A row marked missing ("×") plays nothing and counts nothing.
     <Fact>
     Sub Play_MissingRowPlaysNothing()
-        Click("btn停止")
+        Click(P.btn停止)
         Dim l = Active(0, "×gone.mp3")
         Assert.False(P.Play_再生())
         Assert.Null(Src())
@@ -102,8 +102,8 @@ Public Class PlayerJobsTests
         Try
             P.再生リスト = Nothing
             Assert.False(P.Play_再生())
-            Click("btn次曲へ")
-            Click("btn前曲へ")
+            Click(P.btn次曲へ)
+            Click(P.btn前曲へ)
             P.アクティブリスト = ""
             P.SetData_ランダム値(True)
         Finally
@@ -115,37 +115,37 @@ Public Class PlayerJobsTests
     <Fact>
     Sub PauseThenStop_HoldThenCloseThePlayer()
         Active(0, "s1.mp3")
-        Click("btn再生")
+        Click(P.btn再生)
         Threading.Thread.Sleep(100)
-        Click("btn一時停止")
+        Click(P.btn一時停止)
         Assert.True(P.IsPause)
         Assert.True(P.btn一時停止.Checked)
         Dim held As TimeSpan = Pl().Position
         Threading.Thread.Sleep(100)
         Assert.Equal(held, Pl().Position)
         Assert.True(held > TimeSpan.Zero)
-        Click("btn停止")
+        Click(P.btn停止)
         Assert.True(P.btn停止.Checked)
         Assert.False(P.IsPause)
         Assert.Null(Src())
         Assert.Equal(0, P.gtbシークバー.Value)
         ' A stop drops the players; play again so that windows reading Player(PIndex) afterwards find one.
-        Click("btn再生")
+        Click(P.btn再生)
     End Sub
 
     ' Previous from the first row wraps to the last; next from the last wraps to the first; next skips "×" rows.
     <Fact>
     Sub PreviousNext_WrapAroundAndSkipMissingRows()
-        If P.btnメドレー.Checked Then Click("btnメドレー")
+        If P.btnメドレー.Checked Then Click(P.btnメドレー)
         Active(0, "n1.mp3", "×n2.mp3", "n3.mp3")
-        Click("btn再生")
-        Click("btn前曲へ")
+        Click(P.btn再生)
+        Click(P.btn前曲へ)
         Assert.Equal(Dir & "\n3.mp3", Src())
         Assert.Equal(2, Grid.CurrentRow.Index)
-        Click("btn次曲へ")
+        Click(P.btn次曲へ)
         Assert.Equal(Dir & "\n1.mp3", Src())
         Assert.Equal(0, Grid.CurrentRow.Index)
-        Click("btn次曲へ")
+        Click(P.btn次曲へ)
         Assert.Equal(Dir & "\n3.mp3", Src())
         Assert.Equal(2, P.再生リスト選択行)
     End Sub
@@ -154,10 +154,10 @@ Public Class PlayerJobsTests
     <Fact>
     Sub Speed_StepsByThePopupValueWithinItsRange()
         Active(0, "v1.mp3")
-        Click("btn再生")
-        Click("btn倍速再生")
+        Click(P.btn再生)
+        Click(P.btn倍速再生)
         Assert.Equal(1.01, CDbl(Pl().SpeedRatio), 6)
-        Click("btn減速再生") : Click("btn減速再生")
+        Click(P.btn減速再生) : Click(P.btn減速再生)
         Assert.Equal(0.99, CDbl(Pl().SpeedRatio), 6)
         Assert.Equal("速度[0.99]", P.ToolTip1.GetToolTip(P.btn倍速再生))
         Dim box = P.FormContextMenuStripContents速度設定.txt速度設定
@@ -165,7 +165,7 @@ Public Class PlayerJobsTests
             Assert.Throws(Of ArgumentOutOfRangeException)(Sub() box.Value = 3.01D)
             Assert.Throws(Of ArgumentOutOfRangeException)(Sub() box.Value = 0D)
             box.Value = 0.5D
-            Click("btn倍速再生")
+            Click(P.btn倍速再生)
             Assert.Equal(1.49, CDbl(Pl().SpeedRatio), 6)
         Finally
             box.Value = 0.01D
@@ -176,7 +176,7 @@ Public Class PlayerJobsTests
     Sub Repeat_CyclesThroughItsThreeModes()
         Dim seen As New List(Of F0004ミュージックプレイヤー.連続再生選択)
         For i = 1 To 3
-            Click("btn連続再生")
+            Click(P.btn連続再生)
             seen.Add(P.連続再生選択状態)
             Assert.Equal(P.連続再生選択状態 <> F0004ミュージックプレイヤー.連続再生選択.繰返しなし, P.btn連続再生.Checked)
         Next
@@ -187,7 +187,7 @@ Public Class PlayerJobsTests
 
     Sub Repeat(mode As F0004ミュージックプレイヤー.連続再生選択)
         While P.連続再生選択状態 <> mode
-            Click("btn連続再生")
+            Click(P.btn連続再生)
         End While
     End Sub
 
@@ -195,9 +195,9 @@ Public Class PlayerJobsTests
     ' the same row again and counts the play, repeat-all plays the next row (wrapping), no repeat stops.
     <Fact>
     Sub TrackEnd_FollowsTheRepeatMode()
-        If P.btnメドレー.Checked Then Click("btnメドレー")
+        If P.btnメドレー.Checked Then Click(P.btnメドレー)
         Dim l = Active(1, "r1.mp3", "r2.mp3")
-        Click("btn再生")
+        Click(P.btn再生)
         Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返し一曲)
         Wait(400)
         Assert.InRange(P.gtbシークバー.Value, 200, 1000)
@@ -210,19 +210,19 @@ Public Class PlayerJobsTests
         Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返しなし)
         Wait(3000, Function() P.btn停止.Checked)
         Assert.Null(Src())
-        Click("btn再生")
+        Click(P.btn再生)
     End Sub
 
     ' The volume bar sets Volume (value / 100); the mute button mutes and gives the level back.
     <Fact>
     Sub VolumeAndMute_ReachThePlayer()
         Active(0, "m1.mp3")
-        Click("btn再生")
+        Click(P.btn再生)
         P.gtbボリュームコントロール.Value = 40
         Assert.Equal(0.4, CDbl(Pl().Volume), 6)
-        Click("btn音量")
+        Click(P.btn音量)
         Assert.True(CBool(Pl().IsMuted))
-        Click("btn音量")
+        Click(P.btn音量)
         Assert.False(CBool(Pl().IsMuted))
         Assert.Equal(40, P.gtbボリュームコントロール.Value)
         P.gtbボリュームコントロール.Value = 0
@@ -237,11 +237,11 @@ Public Class PlayerJobsTests
     <Fact>
     Sub MedleyNext_PlaysInANewInstanceInFrontOfTheFadingOne()
         Active(0, "d1.mp3", "d2.mp3")
-        Click("btn再生")
+        Click(P.btn再生)
         Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返し全曲)
-        If Not P.btnメドレー.Checked Then Click("btnメドレー")
+        If Not P.btnメドレー.Checked Then Click(P.btnメドレー)
         Try
-            Click("btn次曲へ")
+            Click(P.btn次曲へ)
             Assert.Equal(Dir & "\d2.mp3", Src())
             Assert.Equal(Dir & "\d1.mp3", CObj(P.Player(P.PIndexBkGround)).Source.OriginalString)
             Wait(3000, Function() Src() = Dir & "\d1.mp3")
@@ -251,7 +251,7 @@ Public Class PlayerJobsTests
             Wait(300)
             Assert.True(fading.Volume < volume)
         Finally
-            Click("btnメドレー")
+            Click(P.btnメドレー)
         End Try
     End Sub
 
@@ -261,7 +261,7 @@ Public Class PlayerJobsTests
     <Fact>
     Sub MiniPlayer_ReplacesThePlayerWindowAndDocksBack()
         Active(0, "k1.mp3")
-        Click("btn再生")
+        Click(P.btn再生)
         Dim players = P.Player
         P.tsmiミニプレイヤー.Checked = True ' CheckOnClick: a click checks it
         Dim mini = Main.frmDockミュージックプレイヤー

@@ -11,7 +11,7 @@ Public Class Program002Tests
     Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "p002_" & Guid.NewGuid.ToString("N"))).FullName & "/"
 
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
-    ReadOnly Grid As DataGridView = C(Of DataGridView)(List, "dgvMusicList")
+    ReadOnly Grid As DataGridView = List.dgvMusicList
 
     Shared Function Import(file As String, mode As CM_Const.ImportMode, result As DialogResult, ParamArray rows As String()) As Dictionary(Of String, Boolean)
         IO.File.WriteAllLines(Dir & file, {"ファイル名" & vbTab & "フォルダパス" & vbTab & "ファイル状態区分" & vbTab & "並び順標準" & vbTab & "並び順" & vbTab & "再生数"}.Concat(rows))
@@ -87,7 +87,7 @@ Public Class Program002Tests
     <Fact>
     Sub MouseUp_MedleyPaneFollowsTheSelection()
         Bind()
-        Dim label = C(Of Control)(Main.frmDockミュージックメドレー設定, "lblアクティブリスト")
+        Dim label = Main.frmDockミュージックメドレー設定.lblアクティブリスト
         Main.frmDockミュージックメドレー設定.Activate()
         label.Text = ""
         Raise(Grid, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
@@ -98,17 +98,17 @@ Public Class Program002Tests
     ' status bar; an unregistered name adds nothing.
     <Fact>
     Sub AddToPlaylist_OnlyForARegisteredName()
-        Dim pl = Main.frmDockプレイリスト, name = C(Of Control)(pl, "txtプレイリスト名"), add = C(Of ToolStripItem)(List, "tsmiプレイリストへ追加")
+        Dim pl = Main.frmDockプレイリスト, name = pl.txtプレイリスト名, add = List.tsmiプレイリストへ追加
         Bind()
         name.Text = "未登録"
         Raise(add, "OnClick", EventArgs.Empty)
-        Assert.Empty(Rows(C(Of DataGridView)(pl, "dgvPlayList")))
-        Answer(DialogResult.OK, Sub() Raise(C(Of Control)(pl, "btn保存"), "OnClick", EventArgs.Empty))
+        Assert.Empty(Rows(pl.dgvPlayList))
+        Answer(DialogResult.OK, Sub() Raise(pl.btn保存, "OnClick", EventArgs.Empty))
         name.Text = ""
         name.Text = "未登録"
         Raise(add, "OnClick", EventArgs.Empty)
-        Assert.Equal({"a.mp3"}, Rows(C(Of DataGridView)(pl, "dgvPlayList")))
-        Assert.Equal("プレイリスト：1曲", C(Of ToolStripStatusLabel)(Main, "tsslblプレイリスト").Text)
+        Assert.Equal({"a.mp3"}, Rows(pl.dgvPlayList))
+        Assert.Equal("プレイリスト：1曲", Main.tsslblプレイリスト.Text)
         Assert.Equal({"a.mp3"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト WHERE リスト名 = N'未登録'").Select(Function(m) m.ファイル名))
         name.Text = ""
     End Sub

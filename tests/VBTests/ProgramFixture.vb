@@ -102,11 +102,6 @@ Public Module ProgramFixture
         Return da.ExecuteQuery(Of T)(da.connection, sql, Nothing, Nothing).Cast(Of T).ToList
     End Function
 
-    ''' <summary>The forms' controls are Friend WithEvents properties: reached by name.</summary>
-    Public Function C(Of T)(obj As Object, name As String) As T
-        Return CType(obj.GetType.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(obj), T)
-    End Function
-
     ''' <summary>Raises a control's or menu item's event as a user action does (OnClick, OnKeyDown, OnMouseUp…).</summary>
     Public Sub Raise(obj As Object, method As String, e As EventArgs)
         obj.GetType.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType}, Nothing).Invoke(obj, {e})

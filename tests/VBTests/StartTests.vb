@@ -41,7 +41,7 @@ Public Class StartTests
             Answer(DialogResult.OK,
                 Sub()
                     Dim limit = Date.Now.AddSeconds(10)
-                    Do While start <> "2" AndAlso Not C(Of Label)(splash, "Message").Text.StartsWith("0%") AndAlso Date.Now < limit
+                    Do While start <> "2" AndAlso Not splash.Message.Text.StartsWith("0%") AndAlso Date.Now < limit
                         Application.DoEvents() : Threading.Thread.Sleep(50)
                     Loop
                     splash.Dispose() ' as the framework closes it once the main form is shown

@@ -4,7 +4,7 @@ Imports UserControl
 Imports Xunit
 
 ' UserControl (003): row drag-and-drop of UC_DataGridView (driven through OnDragDrop as WinForms
-' calls it), GetCell, UC_TimeUpDown's spin buttons, keys and parsing, and UC_PictureBox's APNG
+' calls it), UC_TimeUpDown's spin buttons, keys and parsing, and UC_PictureBox's APNG
 ' playback on a small APNG made here.
 Public Class UserControlTests
 
@@ -126,17 +126,6 @@ Public Class UserControlTests
             g.AllowUserToOrderRows = False
             g.Drop(RowData(g, 0), 3)
             Assert.Equal("b,c,a,d", g.Names)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GetCell_ReadsAndWritesBoundValue()
-        Using frm As New Form
-            Dim g = NewGrid(frm, "a", "b")
-            frm.Show()
-            Assert.Equal("b", g.GetCell(1, "Name").Value)
-            g.GetCell(0, "Name").Value = "A"
-            Assert.Equal("A,b", g.Names)
         End Using
     End Sub
 
