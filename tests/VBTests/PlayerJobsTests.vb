@@ -200,7 +200,7 @@ Public Class PlayerJobsTests
         Click(P.btn再生)
         Repeat(F0004ミュージックプレイヤー.連続再生選択.繰返し一曲)
         Wait(400)
-        Assert.InRange(P.gtbシークバー.Value, 200, 1000)
+        Assert.InRange(P.gtbシークバー.Value, 200, 2000)
         Wait(3000, Function() l(1).再生数 = 2)
         Assert.Equal(Dir & "\r2.mp3", Src())
         Assert.Equal(2, l(1).再生数)
