@@ -345,10 +345,7 @@ Public Class ArtworkJobsTests
             Assert.Equal({Color.Red, Color.Blue}(f).ToArgb, anim.ImgGifBitmap.GetPixel(1, 1).ToArgb)
         Next
         ' Once it has played, the box keeps its last frame.
-        Dim t = Date.Now.AddSeconds(3)
-        While anim.AnimationFlg AndAlso Date.Now < t
-            Application.DoEvents()
-        End While
+        Wait(3000, Function() Not anim.AnimationFlg)
         Assert.Equal(Color.Blue.ToArgb, CType(Art.FormContextMenuStripContents_Popupアートワーク.picアートワーク.Image, Bitmap).GetPixel(1, 1).ToArgb)
         Dim mgrid = Medley.dgvArtMedley
         Dim j = MedleyRow("f.mp3")

@@ -65,11 +65,8 @@ Public Class MedleyPlaylistJobsTests
     ' The merge into lstMusicMedleyAll runs as a counted task, finished on the window's thread.
     Sub WaitMerge()
         Dim f = GetType(F0005ミュージックメドレー設定).GetField("threadCount_Merge_ミュージックメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        Dim t = Date.Now.AddSeconds(10)
-        While Date.Now < t AndAlso CInt(f.GetValue(Nothing)) > 0
-            Application.DoEvents()
-        End While
-        For i = 1 To 5 : Application.DoEvents() : Threading.Thread.Sleep(10) : Next
+        Wait(10000, Function() CInt(f.GetValue(Nothing)) = 0)
+        Wait(50)
     End Sub
 
     Sub Click(col As String, row As Integer)
