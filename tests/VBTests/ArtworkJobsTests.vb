@@ -62,7 +62,8 @@ Public Class ArtworkJobsTests
         Settle()
     End Sub
 
-    ' F0008 merges on a worker thread: wait until none is pending.
+    ' F0008 merges on a worker thread: wait until none is pending. Not Wait: its 5 ms steps paint often enough, while
+    ' the merge runs, to hit a libgdiplus double free (GdipDeleteRegion) that stops the test process now and then.
     Sub Settle()
         Dim count = GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", CType(40, Reflection.BindingFlags))
         For n = 1 To 250
