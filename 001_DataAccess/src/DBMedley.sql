@@ -188,12 +188,13 @@ CREATE TYPE TYPE_ET_ミュージックメドレー設定 AS TABLE (
 )
 GO
 
--- ET_アートメドレー設定, then MD_T_アートメドレー
+-- ET_アートメドレー設定, then MD_T_アートメドレー. メドレー開始時間_入力前値 is DATETIME: Find_アートメドレー選曲リスト's
+-- IIF(…, 0, メドレー開始時間_入力前値) takes that type, and both 0 and a time text ('00:00:00') convert to it.
 CREATE TYPE TYPE_ET_アートメドレー設定 AS TABLE (
     ファイル状態区分 NVARCHAR(MAX) NULL,
     並び順 INT NULL,
     曲全長時間 NVARCHAR(MAX) NULL,
-    メドレー開始時間_入力前値 NVARCHAR(MAX) NULL,
+    メドレー開始時間_入力前値 DATETIME NULL,
     メドレー開始時間ミリ秒_入力前値 NVARCHAR(MAX) NULL,
     メドレー開始時間設定 NVARCHAR(MAX) NULL,
     メドレー終了時間_入力前値 NVARCHAR(MAX) NULL,

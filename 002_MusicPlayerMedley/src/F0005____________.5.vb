@@ -348,6 +348,8 @@ Partial Public Class F0005ミュージックメドレー設定
     End Sub
 
     Public Sub SetData_選択行の復元()
+        ' With no stored key (no row clicked yet) there is nothing to restore.
+        If グリッド選択行キー.Count = 0 Then Exit Sub
 
         Dim lst_S1 = CType(dgvMusicMedley.DataSource, SortableBindingList(Of ET_ミュージックメドレー設定))
 

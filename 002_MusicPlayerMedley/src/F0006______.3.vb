@@ -123,7 +123,7 @@ Partial Public Class F0006プレイリスト
                 ' Row 0 is also what a fresh binding selects. In that case the index is taken from
                 ' the file now playing, and it falls back to 0 when that file is not in the list.
                 If int現プレイヤーIndex = 0 Then
-                    Dim strMediaPlayer現在の曲のフルパス As String = MainForm.frmDockミュージックプレイヤー.Player(MainForm.frmDockミュージックプレイヤー.PIndex).Source.OriginalString
+                    Dim strMediaPlayer現在の曲のフルパス As String = MainForm.frmDockミュージックプレイヤー.Player(MainForm.frmDockミュージックプレイヤー.PIndex)?.Source?.OriginalString
 
                     int現プレイヤーIndex = (Me.lstPlayListSel.Select(Function(item, index) New With {Key .Item = item, .Index = index}).
                         ToList.Where(Function(s) s.Item.FullPath = strMediaPlayer現在の曲のフルパス).Select(Function(s) s.Index)).FirstOrDefault

@@ -122,8 +122,9 @@ Public Class UC_DataGridViewNumericUpDownEditingControl
 
     Protected Overrides Sub OnValueChanged(ByVal eventargs As System.EventArgs)
         ' This runs on every change, including clamping while limits are set, and needs a current
-        ' cell to write to.
-        Me.DataGridView.CurrentCell.Value = Me.Value.ToString
+        ' cell to write to. The cell parses the text to the type it stores: Windows' grid converts text for a bound
+        ' cell itself, Mono's takes only the bound property's type.
+        Me.DataGridView.CurrentCell.Value = Me.DataGridView.CurrentCell.ParseFormattedValue(Me.Value.ToString, Me.DataGridView.CurrentCell.InheritedStyle, Nothing, Nothing)
         Me.valueIsChanged = True
         EditingControlDataGridView.NotifyCurrentCellDirty(True)
         MyBase.OnValueChanged(eventargs)

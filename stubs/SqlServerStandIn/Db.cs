@@ -425,6 +425,16 @@ namespace SqlServerStandIn
                 case SqlT.Float:
                     if (s != null) return s.Trim().Length == 0 ? 0.0 : double.Parse(s, CultureInfo.InvariantCulture);
                     return Convert.ToDouble(v, CultureInfo.InvariantCulture);
+                case SqlT.DateTime:
+                    {
+                        // A number counts days from 1900-01-01, as does a text with a time only ('00:00:00'); '' is that day.
+                        var day0 = new DateTime(1900, 1, 1);
+                        if (v is long || v is double) return day0.AddDays(Convert.ToDouble(v, CultureInfo.InvariantCulture));
+                        if (s.Trim().Length == 0) return day0;
+                        if (!DateTime.TryParse(s, CultureInfo.InvariantCulture, DateTimeStyles.NoCurrentDateDefault, out DateTime dt))
+                            throw new SqlError(241, "Conversion failed when converting date and/or time from character string.");
+                        return dt.Date == DateTime.MinValue ? day0 + dt.TimeOfDay : dt;
+                    }
                 case SqlT.VarBinary:
                     return v as byte[] ?? Encoding.UTF8.GetBytes(Convert.ToString(v, CultureInfo.InvariantCulture));
                 default:

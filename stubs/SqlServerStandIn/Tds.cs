@@ -9,7 +9,7 @@ using System.Text;
 namespace SqlServerStandIn
 {
     /// <summary>SQL Server column types the stand-in answers with (db-facts H1).</summary>
-    public enum SqlT { Null, VarChar, NVarChar, Bit, Int, BigInt, Numeric, Float, VarBinary }
+    public enum SqlT { Null, VarChar, NVarChar, Bit, Int, BigInt, Numeric, Float, VarBinary, DateTime }
 
     public sealed class ColType
     {
@@ -36,6 +36,7 @@ namespace SqlServerStandIn
         {
             switch (t)
             {
+                case SqlT.DateTime: return 10;
                 case SqlT.Float: return 9;
                 case SqlT.Numeric: return 8;
                 case SqlT.BigInt: return 7;
@@ -60,6 +61,7 @@ namespace SqlServerStandIn
                 case "INT": case "INTEGER": case "SMALLINT": case "TINYINT": return new ColType(SqlT.Int);
                 case "BIGINT": return new ColType(SqlT.BigInt);
                 case "BIT": return new ColType(SqlT.Bit);
+                case "DATETIME": return new ColType(SqlT.DateTime);
                 case "FLOAT": case "REAL": case "DOUBLE": return new ColType(SqlT.Float);
                 case "DECIMAL": case "NUMERIC":
                     var c = new ColType(SqlT.Numeric);
@@ -86,6 +88,7 @@ namespace SqlServerStandIn
                     case SqlT.BigInt: return "bigint";
                     case SqlT.Bit: return "bit";
                     case SqlT.Float: return "float";
+                    case SqlT.DateTime: return "datetime";
                     case SqlT.Numeric: return "numeric(" + Prec + "," + Scale + ")";
                     case SqlT.VarBinary: return "varbinary(max)";
                     case SqlT.VarChar: return "varchar(" + (Len < 0 ? "max" : Len.ToString()) + ")";
@@ -227,6 +230,7 @@ namespace SqlServerStandIn
                 case SqlT.BigInt: B(0x26); B(8); break;
                 case SqlT.Bit: B(0x68); B(1); break;
                 case SqlT.Float: B(0x6D); B(8); break;
+                case SqlT.DateTime: B(0x6F); B(8); break;
                 case SqlT.Numeric: B(0x6C); B(17); B(t.Prec); B(t.Scale); break;
                 case SqlT.VarBinary: B(0xA5); U16(0xFFFF); break;
                 default: B(0xE7); U16(t.Len < 0 ? 0xFFFF : t.Len * 2); Bytes(Collation); break;
@@ -243,6 +247,12 @@ namespace SqlServerStandIn
                 case SqlT.BigInt: if (nul) B(0); else { B(8); I64(Convert.ToInt64(v)); } break;
                 case SqlT.Bit: if (nul) B(0); else { B(1); B((bool)v ? (byte)1 : (byte)0); } break;
                 case SqlT.Float: if (nul) B(0); else { B(8); Bytes(BitConverter.GetBytes(Convert.ToDouble(v))); } break;
+                case SqlT.DateTime:
+                    // Days since 1900-01-01, then the time of day in 1/300 seconds.
+                    if (nul) { B(0); break; }
+                    DateTime dt = (DateTime)v;
+                    B(8); I32((dt.Date - new DateTime(1900, 1, 1)).Days); I32((int)Math.Round(dt.TimeOfDay.TotalMilliseconds * 0.3));
+                    break;
                 case SqlT.Numeric:
                     if (nul) { B(0); break; }
                     decimal d = Math.Round((decimal)v, t.Scale);

@@ -238,6 +238,22 @@ Public Class ArtworkJobsTests
         Assert.Equal(Color.Blue.ToArgb, shown())
     End Sub
 
+    ' J70 then J67: after an edit has copied a row's times into its _入力前値 columns ('00:00:00'), selecting its song
+    ' with another still refreshes the pane, with no error box.
+    <Fact>
+    Sub ArtMedley_RefreshAfterAnEdit()
+        Load()
+        SelectSong("b.mp3")
+        Dim grid = Medley.dgvArtMedley
+        grid.CurrentCell = grid.Rows(0).Cells("メドレー開始時間")
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = "00:00:00"
+        grid.EndEdit()
+        Settle()
+        Assert.Equal(0, Answer(DialogResult.OK, Sub() SelectSong("b.mp3", "c.mp3")))
+        Assert.Equal({"b.mp3", "c.mp3"}, Medley.lstArtMedleySel.Select(Function(r) r.ファイル名).Distinct)
+    End Sub
+
     ' J57 + J64 + J65: with アートワーク登録機能 "使用しない" the add and drag columns are hidden, the type is read-only and
     ' delete does nothing (no prompt).
     <Fact>

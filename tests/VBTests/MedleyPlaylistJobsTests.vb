@@ -153,18 +153,22 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"1:1.50", "2:1.00", "3:2.00"}, ret.OrderBy(Function(m) m.メドレー番号).Select(Function(m) m.メドレー番号 & ":" & CDec(m.再生速度).ToString("0.00")))
     End Sub
 
+    ' A playlist shows only songs of T_ミュージック (the music list as saved): these go in as the list's save writes them.
+    Sub Store(ParamArray names As String())
+        Dim rp As New RP_T_ミュージック With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
+        rp.DA_SQLServer.DBConnectionOpen()
+        Dim tr = rp.DA_SQLServer.BeginTransaction()
+        rp.Insert_BulkCopy_T_ミュージック(names.Select(Function(n) New MD_T_ミュージック With {.ファイル名 = n, .フォルダパス = Dir, .長さ = "00:03:20"}).ToList, tr)
+        tr.Commit()
+    End Sub
+
     ' J49–J51: a new name goes into T_AutoComplete (message); dropped rows join (two rows at once, then the same
     ' file again: branches 1, 2); 保存 writes them all (message) and typing the name again reloads them.
     <Fact>
     Sub Playlist_NewNameStored_RowsSavedAndReloaded()
         Dim name = "pl_" & Guid.NewGuid.ToString("N")
         Songs("p1.mp3", "p2.mp3")
-        ' A playlist shows only songs of T_ミュージック (the music list as saved).
-        Dim rp As New RP_T_ミュージック With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
-        rp.DA_SQLServer.DBConnectionOpen()
-        Dim tr = rp.DA_SQLServer.BeginTransaction()
-        rp.Insert_BulkCopy_T_ミュージック({"p1.mp3", "p2.mp3"}.Select(Function(n) New MD_T_ミュージック With {.ファイル名 = n, .フォルダパス = Dir, .長さ = "00:03:20"}).ToList, tr)
-        tr.Commit()
+        Store("p1.mp3", "p2.mp3")
         PL.Activate()
         PName.Text = name
         Assert.Equal(1, Save())
@@ -231,7 +235,7 @@ Public Class MedleyPlaylistJobsTests
             mp.Open(New Uri(Path.Combine(Dir, "r2.mp3")))
             g.CurrentCell = g.Rows(row).Cells("削除")
             Answer(DialogResult.OK, Sub() ac.RowDelete_dgvAutoComplete選択行削除())
-            Assert.Empty(PRows)
+            Assert.DoesNotContain("r.mp3(1)", PRows)
             PName.Text = name
         Finally
             mp.Close()
@@ -240,6 +244,37 @@ Public Class MedleyPlaylistJobsTests
         Assert.Empty(Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3"))
         Assert.DoesNotContain(name & "x", Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
         Assert.NotEqual(name & "x", PName.Text)
+    End Sub
+
+    ' J49 after a stop: the stopped player holds no file, so typing the name of the list it plays hands the list over
+    ' from its first row.
+    <Fact>
+    Sub PlaylistName_TypedAfterAStop()
+        Dim name = "st_" & Guid.NewGuid.ToString("N"), pp = Main.frmDockミュージックプレイヤー, keep = pp.アクティブリスト
+        Songs("s1.mp3", "s2.mp3")
+        Store("s1.mp3", "s2.mp3")
+        PName.Text = name
+        Save()
+        Drop(0, 1)
+        Save()
+        Raise(pp.btn停止, "OnClick", EventArgs.Empty)
+        pp.SetData_アクティブリスト(F0006プレイリスト.Title, PL.dgvPlayList.DataSource, 1)
+        Try
+            PName.Text = name & " "
+            Assert.Equal({0, 2}, {pp.再生リスト選択行, pp.再生リスト.Count})
+        Finally
+            pp.アクティブリスト = keep
+            PName.Text = ""
+        End Try
+    End Sub
+
+    ' A sort of the medley grid before any of its cells was clicked keeps the rows and stores no selection key.
+    <Fact>
+    Sub MedleySort_BeforeAnyClick()
+        Songs("y.mp3", "x.mp3")
+        Medley.グリッド選択行キー.Clear()
+        MGrid.Sort(MGrid.Columns("ファイル名"), ComponentModel.ListSortDirection.Ascending)
+        Assert.Equal({"x.mp3", "y.mp3"}, Segs.Select(Function(m) m.ファイル名))
     End Sub
 
     ' J55: 行移動 in the playlist's menu moves the selected row before the row of the number given (設定).

@@ -148,6 +148,23 @@ Public Class MusicListJobsTests
         Assert.False(saved.Single(Function(s) s.項目名 = "コメント").表示)
     End Sub
 
+    ' J18: a 列幅 cell opens on its own value above the fresh editor's maximum (100), and a step in the editor reaches
+    ' the row.
+    <Fact>
+    Sub ColumnLayout_WidthCellOpensOnItsValue()
+        List.SetData_DgvSettingMusicList()
+        Dim g = List.DgvSettingMusicList.DataGridView, row = CType(g.DataSource, IList(Of ET_グリッド設定_表示非表示ソート順))(1)
+        row.列幅 = 250
+        g.CurrentCell = g.Rows(1).Cells("列幅")
+        g.BeginEdit(True)
+        Dim editor = CType(g.EditingControl, NumericUpDown)
+        Assert.Equal(250D, editor.Value)
+        editor.UpButton()
+        Assert.Equal(251, row.列幅)
+        g.EndEdit()
+        Raise(List.DgvSettingMusicList.PanelCtrlRowTop1.Controls("btnDgvSettingMusicList_CtrlRowTop1_キャンセル"), "OnClick", EventArgs.Empty)
+    End Sub
+
     ' J19: the file name (without extension) becomes the Title tag of the selected file, on disk and in the list.
     <Fact>
     Sub FileNameToTitle_WritesTheTag()
