@@ -49,10 +49,11 @@ Partial Class F0000スプラッシュスクリーン
         'lnk公式サイト
         '
         Me.lnk公式サイト.ActiveLinkColor = System.Drawing.Color.Blue
+        Me.lnk公式サイト.AutoSize = True
         Me.lnk公式サイト.BackColor = System.Drawing.Color.Transparent
         Me.lnk公式サイト.Cursor = System.Windows.Forms.Cursors.Hand
         Me.lnk公式サイト.Font = New System.Drawing.Font("メイリオ", 9.0!)
-        Me.lnk公式サイト.Location = New System.Drawing.Point(286, 106)
+        Me.lnk公式サイト.Location = New System.Drawing.Point(624, 106)
         Me.lnk公式サイト.Name = "lnk公式サイト"
         Me.lnk公式サイト.Size = New System.Drawing.Size(401, 20)
         Me.lnk公式サイト.TabIndex = 9

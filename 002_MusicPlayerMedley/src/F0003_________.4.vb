@@ -26,6 +26,8 @@ Partial Public Class F0003ミュージックリスト
         With lblDgvSettingMusicList_CtrlRowTop1
             .Name = NameOf(lblDgvSettingMusicList_CtrlRowTop1)
             .AutoSize = True
+            ' The text stops where the buttons start (y 70): a taller font must not lay the label over them.
+            .MaximumSize = New Size(0, 64)
             .Location = New Point(.Margin.Left, 6)
             sbMSG.Clear()
             sbMSG.AppendLine("リスト列項目の表示・非表示と並び順の設定")

@@ -125,6 +125,8 @@ Partial Public Class F0005ミュージックメドレー設定
 
         lblDgvSettingMusicMedley_CtrlRowTop1.Name = "lblDgvSettingMusicMedley_CtrlRowTop1"
         lblDgvSettingMusicMedley_CtrlRowTop1.AutoSize = True
+        ' The text stops where the buttons start (y 70): a taller font must not lay the label over them.
+        lblDgvSettingMusicMedley_CtrlRowTop1.MaximumSize = New Size(0, 64)
         lblDgvSettingMusicMedley_CtrlRowTop1.Location = New Point(lblDgvSettingMusicMedley_CtrlRowTop1.Margin.Left, 6)
         strMsg.Clear()
         strMsg.AppendLine("リスト列項目の表示・非表示と並び順の設定")

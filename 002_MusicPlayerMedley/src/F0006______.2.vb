@@ -223,6 +223,8 @@ Partial Public Class F0006プレイリスト
 
         lblDgvSettingPlayList_CtrlRowTop1.Name = "lblDgvSettingPlayList_CtrlRowTop1" '任意
         lblDgvSettingPlayList_CtrlRowTop1.AutoSize = True
+        ' The text stops where the buttons start (y 70): a taller font must not lay the label over them.
+        lblDgvSettingPlayList_CtrlRowTop1.MaximumSize = New Size(0, 64)
         lblDgvSettingPlayList_CtrlRowTop1.Location = New Point(lblDgvSettingPlayList_CtrlRowTop1.Margin.Left, 6)
         strTxt.Clear()
         strTxt.AppendLine("リスト列項目の表示・非表示と並び順の設定")

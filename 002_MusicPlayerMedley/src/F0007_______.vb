@@ -24,6 +24,8 @@ Partial Public Class F0007アートワーク
         With Me.lblDgvSettingMusicMedley_CtrlRowTop1
             .Name = "lblDgvSettingMusicMedley_CtrlRowTop1"
             .AutoSize = True
+            ' The text stops where the buttons start (y 70): a taller font must not lay the label over them.
+            .MaximumSize = New Size(0, 64)
             .Location = New Point(.Margin.Left, 6)
             str定型文.Clear()
             str定型文.AppendLine("リスト列項目の表示・非表示と並び順の設定")

@@ -140,6 +140,8 @@ Partial Public Class F0008アートメドレー設定
 
         Me.lblDgvSettingMusicMedley_CtrlRowTop1.Name = "lblDgvSettingMusicMedley_CtrlRowTop1"
         Me.lblDgvSettingMusicMedley_CtrlRowTop1.AutoSize = True
+        ' The text stops where the buttons start (y 70): a taller font must not lay the label over them.
+        Me.lblDgvSettingMusicMedley_CtrlRowTop1.MaximumSize = New Size(0, 64)
         Me.lblDgvSettingMusicMedley_CtrlRowTop1.Location = New Point(Me.lblDgvSettingMusicMedley_CtrlRowTop1.Margin.Left, 6)
         sb.Clear()
         sb.AppendLine("リスト列項目の表示・非表示と並び順の設定")

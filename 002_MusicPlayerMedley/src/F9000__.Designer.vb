@@ -186,10 +186,11 @@ Partial Class F9000情報
         'lnkReadMe
         '
         Me.lnkReadMe.ActiveLinkColor = System.Drawing.Color.Blue
+        Me.lnkReadMe.AutoSize = True
         Me.lnkReadMe.BackColor = System.Drawing.Color.Transparent
         Me.lnkReadMe.Cursor = System.Windows.Forms.Cursors.Hand
         Me.lnkReadMe.Font = New System.Drawing.Font("Yu Gothic UI", 9.0!)
-        Me.lnkReadMe.Location = New System.Drawing.Point(31, 258)
+        Me.lnkReadMe.Location = New System.Drawing.Point(191, 258)
         Me.lnkReadMe.Name = "lnkReadMe"
         Me.lnkReadMe.Size = New System.Drawing.Size(379, 20)
         Me.lnkReadMe.TabIndex = 18

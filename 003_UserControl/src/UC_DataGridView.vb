@@ -183,6 +183,14 @@ Public Class UC_DataGridView
         MyBase.OnMouseDown(e)
     End Sub
 
+    ''' <summary>The grid raises Click (and MouseClick) before MouseUp: a held-back press reaches it first, so that
+    ''' their handlers see the pressed row as the current one.</summary>
+    Protected Overrides Sub OnClick(e As EventArgs)
+        If pendingMouseDown IsNot Nothing Then MyBase.OnMouseDown(pendingMouseDown)
+        pendingMouseDown = Nothing
+        MyBase.OnClick(e)
+    End Sub
+
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
         dragBox = Rectangle.Empty
         If pendingMouseDown IsNot Nothing Then MyBase.OnMouseDown(pendingMouseDown)

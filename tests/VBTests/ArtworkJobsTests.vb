@@ -298,6 +298,22 @@ Public Class ArtworkJobsTests
         Assert.Equal({first}, Art.lstArtWorkSel.Select(Function(r) r.ファイル名).Distinct)
     End Sub
 
+    ' J72 among several selected rows: a click on another selected row's 使用可否 flips that row. The grid raises Click
+    ' before MouseUp, and holds back a press on a selected row (for a drag) until then.
+    <Fact>
+    Sub UseToggle_ClickAmongSelectedRows()
+        Load()
+        SelectSong("b.mp3", "c.mp3")
+        Dim grid = Medley.dgvArtMedley, j = MedleyRow("c.mp3"), Used = Function() Medley.lstArtMedleySel.Select(Function(r) CBool(r.使用可否)).ToList
+        grid.CurrentCell = grid.Rows(MedleyRow("b.mp3")).Cells("使用可否")
+        grid.SelectAll()
+        Dim was = Used()
+        MoveTo(grid, j, "使用可否", MouseButtons.Left)
+        Raise(grid, "OnClick", EventArgs.Empty) : Raise(grid, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Settle()
+        Assert.Equal(was.Select(Function(u, i) u Xor i = j), Used())
+    End Sub
+
     ' J74: "処理方法を選択" changes nothing; the split choice numbers メドレー番号 1, 2, … across the selected songs.
     <Fact>
     Sub BulkProcessing_RenumbersMedleyNumbers()

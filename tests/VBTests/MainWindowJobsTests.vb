@@ -160,9 +160,12 @@ Public Class MainWindowJobsTests
             Drive(Of F9000情報)(Sub() Raise(Main.tsmi情報, "OnClick", EventArgs.Empty), {}, Nothing,
                 Sub(f)
                     text = f.Version.Text
-                    For Each link In {f.lnk公式サイト, f.lnkベクターサイト, f.lnkReadMe}
+                    For Each link In {f.lnk公式サイト, f.lnkベクターサイト}
                         Raise(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
                     Next
+                    ' The right-aligned ReadMe link is pressed in the middle of its box, as the mouse does.
+                    Dim m As New MouseEventArgs(MouseButtons.Left, 1, f.lnkReadMe.Width \ 2, f.lnkReadMe.Height \ 2, 0)
+                    Raise(f.lnkReadMe, "OnMouseDown", m) : Raise(f.lnkReadMe, "OnMouseUp", m)
                     Raise(f.btnOK, "OnClick", EventArgs.Empty)
                 End Sub)
         Finally

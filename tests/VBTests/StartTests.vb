@@ -53,4 +53,21 @@ Public Class StartTests
         Next
     End Sub
 
+    ' J02: the splash's right-aligned 公式サイト link, pressed in the middle of its box as the mouse does, opens the site
+    ' through the browser stand-in (BROWSER_LOG).
+    <Fact>
+    Sub Splash_LinkOpensTheSite()
+        Dim log = Environment.GetEnvironmentVariable("BROWSER_LOG"), url = "https://official-site.example/view/musicplayer"
+        Using splash As New F0000スプラッシュスクリーン
+            Dim link = splash.lnk公式サイト, m As New MouseEventArgs(MouseButtons.Left, 1, link.Width \ 2, link.Height \ 2, 0)
+            Dim window = link.Handle ' the link lays out its text once it has a window
+            Raise(link, "OnMouseDown", m) : Raise(link, "OnMouseUp", m)
+        End Using
+        Dim limit = Date.Now.AddSeconds(10)
+        Do Until (IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(url)) OrElse Date.Now > limit
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Contains(url, IO.File.ReadAllLines(log))
+    End Sub
+
 End Class
