@@ -186,16 +186,19 @@ Public Class UC_DataGridView
     ''' <summary>The grid raises Click (and MouseClick) before MouseUp: a held-back press reaches it first, so that
     ''' their handlers see the pressed row as the current one.</summary>
     Protected Overrides Sub OnClick(e As EventArgs)
-        If pendingMouseDown IsNot Nothing Then MyBase.OnMouseDown(pendingMouseDown)
-        pendingMouseDown = Nothing
+        PressPendingMouseDown()
         MyBase.OnClick(e)
     End Sub
 
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
         dragBox = Rectangle.Empty
+        PressPendingMouseDown()
+        MyBase.OnMouseUp(e)
+    End Sub
+
+    Private Sub PressPendingMouseDown()
         If pendingMouseDown IsNot Nothing Then MyBase.OnMouseDown(pendingMouseDown)
         pendingMouseDown = Nothing
-        MyBase.OnMouseUp(e)
     End Sub
 
     Private Function IsDragStart(colIndex As Integer) As Boolean

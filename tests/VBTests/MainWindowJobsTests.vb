@@ -172,10 +172,7 @@ Public Class MainWindowJobsTests
             Environment.CurrentDirectory = cwd
         End Try
         Assert.Equal("Version " & My.Application.Info.Version.ToString, text) ' the running program's version, in all four parts
-        Dim limit = Date.Now.AddSeconds(10)
-        Do While Opened().Count < before + 3 AndAlso Date.Now < limit
-            Threading.Thread.Sleep(100)
-        Loop
+        Wait(10000, Function() Opened().Count >= before + 3)
         Assert.Equal({"https://official.example/medley", "https://download.example/soft/medley.html", Path.Combine(program, "ReadMe.txt")}.OrderBy(Function(s) s),
                      Opened().Skip(before).OrderBy(Function(s) s))
     End Sub

@@ -63,10 +63,7 @@ Public Class StartTests
             Dim window = link.Handle ' the link lays out its text once it has a window
             Raise(link, "OnMouseDown", m) : Raise(link, "OnMouseUp", m)
         End Using
-        Dim limit = Date.Now.AddSeconds(10)
-        Do Until (IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(url)) OrElse Date.Now > limit
-            Threading.Thread.Sleep(100)
-        Loop
+        Wait(10000, Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(url))
         Assert.Contains(url, IO.File.ReadAllLines(log))
     End Sub
 
