@@ -228,13 +228,12 @@ Partial Public Class F0006プレイリスト
                 '末尾行選択時にCurrentRowの値取得を行った上でShallowCopy処理を通す(20230315)
                 If IsNothing(dgvPlayList.CurrentRow) = False _
                    AndAlso dgvPlayList.CurrentRow.Index > -1 Then
-                    ' The grid leaves the dropped rows selected. Each new row in turn receives its IDs,
-                    ' then the order numbers are rebuilt, and only then is the result merged into the
-                    ' full list (the next row's リスト曲ID follows it).
+                    ' The grid leaves the dropped rows selected. Each new row in turn receives its IDs
+                    ' and joins the full list (the next row's リスト曲ID follows it); a merge before every
+                    ' row has its IDs would keep the rows still without them. The renumbering below merges.
                     For Each intRow In dgvPlayList.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) r.Index).OrderBy(Function(i) i).ToList
                         SetData_プレイリスト_曲追加後編集(intRow)
-                        SetData_プレイリスト_並替え時編集()
-                        Merge_PlayListAll()
+                        lstPlayListAll.Add(lstPlayListSel(intRow))
                     Next
 
                     dgvPlayList.Refresh()

@@ -175,6 +175,8 @@ Public Class MedleyPlaylistJobsTests
         Assert.Contains(name, Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
         Drop(0, 1) : Drop(0)
         Assert.Equal({"p1.mp3(1)", "p2.mp3(1)", "p1.mp3(2)"}, PRows)
+        ' The exit writes the full list: a row without its IDs there stops the next start.
+        Assert.DoesNotContain(PL.lstPlayListAll, Function(m) m.リストID = 0)
         Assert.Equal(1, Save())
         PName.Text = ""
         Assert.Empty(PRows)
