@@ -391,6 +391,7 @@ Partial Public Class F0008アートメドレー設定
                 Application.DoEvents()
                 dgvArtMedley.Refresh()
                 Merge_アートメドレー全曲リスト()
+                Me.FormContextMenuStripチェックボックス設定.Visible = False
             End If
         Finally
             dgvArtMedley.ResumeLayout()

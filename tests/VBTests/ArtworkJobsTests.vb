@@ -418,6 +418,7 @@ Public Class ArtworkJobsTests
         box.chkチェックボックス設定.Checked = False
         Raise(box.btnチェックボックス設定, "OnClick", EventArgs.Empty)
         Settle()
+        Assert.False(Medley.FormContextMenuStripチェックボックス設定.Visible)
         Assert.All(Medley.lstArtMedleySel, Sub(r) Assert.False(CBool(r.使用可否)))
         Assert.Equal({False}, all().Distinct)
     End Sub
