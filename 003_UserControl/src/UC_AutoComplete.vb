@@ -33,6 +33,7 @@ Public Class UC_AutoComplete
             AddHandler 対象コントロール.Click, AddressOf 対象コントロール_Click
             AddHandler 対象コントロール.Enter, AddressOf 対象コントロール_Enter
             AddHandler 対象コントロール.Leave, AddressOf 対象コントロール_Leave
+            AddHandler 対象コントロール.LostFocus, AddressOf 対象コントロール_LostFocus
             AddHandler 対象コントロール.KeyDown, AddressOf 対象コントロール_KeyDown
         End Set
     End Property
@@ -364,6 +365,11 @@ Public Class UC_AutoComplete
             Me.Visible = False
         End If
 
+    End Sub
+    Private Sub 対象コントロール_LostFocus(sender As Object, e As EventArgs)
+        ' Mono raises no Leave when the box's pane is hidden, and on Tab raises it while the box still has
+        ' the focus: focus that goes anywhere but this popup hides it as Leave does.
+        If Not Me.ContainsFocus Then 対象コントロール_Leave(sender, e)
     End Sub
     Private Sub UC_AutoComplete_LostFocus(sender As Object, e As EventArgs) Handles MyBase.LostFocus
 

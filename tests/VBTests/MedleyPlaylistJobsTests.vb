@@ -270,6 +270,18 @@ Public Class MedleyPlaylistJobsTests
         End Try
     End Sub
 
+    ' J49: the name list opened from the box hides when the music list's tab takes the box's place.
+    <Fact>
+    Sub PlaylistName_ListHidesWhenThePaneGoes()
+        Dim ac = PL.AutoCompleteプレイリスト名
+        PL.Activate()
+        PName.Focus()
+        Raise(PName, "OnClick", EventArgs.Empty)
+        Assert.True(ac.Visible)
+        List.Activate()
+        Assert.False(ac.Visible)
+    End Sub
+
     ' A sort of the medley grid before any of its cells was clicked keeps the rows and stores no selection key.
     <Fact>
     Sub MedleySort_BeforeAnyClick()
