@@ -180,7 +180,22 @@ Public Class UC_DataGridView
         End If
         ' A right click on a selected row keeps the selection, as on Windows (Mono's grid would select that row alone).
         If e.Button = MouseButtons.Right AndAlso hit.RowIndex >= 0 AndAlso Me.Rows(hit.RowIndex).Selected Then Return
+        BaseMouseDown(e)
+    End Sub
+
+    ''' <summary>The grid's own press. Mono's bound grid first moves the list position, which selects the pressed row
+    ''' alone, and then toggles that row for Ctrl: a ctrl+click keeps the rows selected before it and toggles the
+    ''' pressed row, as the grid does on Windows.</summary>
+    Private Sub BaseMouseDown(e As MouseEventArgs)
+        Dim hit = Me.HitTest(e.X, e.Y)
+        If e.Button <> MouseButtons.Left OrElse ModifierKeys <> Keys.Control OrElse hit.RowIndex < 0 OrElse Not Me.MultiSelect OrElse Me.SelectionMode <> DataGridViewSelectionMode.FullRowSelect Then
+            MyBase.OnMouseDown(e)
+            Return
+        End If
+        Dim was = Me.SelectedRows.Cast(Of DataGridViewRow).ToList, pressed = Me.Rows(hit.RowIndex), selected = Not pressed.Selected
         MyBase.OnMouseDown(e)
+        was.ForEach(Sub(r) r.Selected = True)
+        pressed.Selected = selected
     End Sub
 
     ''' <summary>The grid raises Click (and MouseClick) before MouseUp: a held-back press reaches it first, so that
@@ -197,7 +212,7 @@ Public Class UC_DataGridView
     End Sub
 
     Private Sub PressPendingMouseDown()
-        If pendingMouseDown IsNot Nothing Then MyBase.OnMouseDown(pendingMouseDown)
+        If pendingMouseDown IsNot Nothing Then BaseMouseDown(pendingMouseDown)
         pendingMouseDown = Nothing
     End Sub
 

@@ -41,6 +41,32 @@ Public Class MusicListJobsTests
         idx.ForEach(Sub(i) Grid.Rows(i).Selected = True)
     End Sub
 
+    ' A mouse press on a file's title cell, with Ctrl held as X reports it to Mono's keyboard state.
+    Sub Press(name As String, ctrl As Boolean)
+        Dim kb = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim keys = CType(kb.GetType.GetField("key_state_table", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(kb), Byte())
+        keys(Windows.Forms.Keys.ControlKey) = If(ctrl, &H80, 0)
+        Try
+            Dim r = Grid.GetCellDisplayRectangle(Grid.Columns("タイトル").Index, Rows.FindIndex(Function(m) m.フォルダパス = Dir AndAlso m.ファイル名 = name), False)
+            Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+            Raise(Grid, "OnMouseDown", e) : Raise(Grid, "OnMouseUp", e)
+        Finally
+            keys(Windows.Forms.Keys.ControlKey) = 0
+        End Try
+    End Sub
+
+    ' Grids: a ctrl+click adds the row to the selection and a second one takes it out again.
+    <Fact>
+    Sub CtrlClick_AddsAndRemovesARow()
+        Load()
+        Dim selected = Function() Grid.SelectedRows.Cast(Of DataGridViewRow).Select(Function(g) Rows(g.Index).ファイル名).OrderBy(Function(n) n)
+        Press("b.mp3", False)
+        Press("d.mp3", True)
+        Assert.Equal({"b.mp3", "d.mp3"}, selected())
+        Press("b.mp3", True)
+        Assert.Equal({"d.mp3"}, selected())
+    End Sub
+
     ' J15: the context menu copies the current row's title and its row number.
     <Fact>
     Sub Copy_TitleAndRowNumber()
