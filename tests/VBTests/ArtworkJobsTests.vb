@@ -154,9 +154,10 @@ Public Class ArtworkJobsTests
         SelectSong("c.mp3")
         AddPicture("c.mp3", Color.Blue)
         Dim ids = ArtRows("c.mp3").Select(Function(r) r.アートID).ToList
-        ' Row 2 dragged and dropped on row 1.
+        ' Row 2 dragged and dropped on row 1, made current first so that the grid scrolls it into view.
         Art.Activate() : Application.DoEvents()
         Dim grid = Art.dgvArtWork
+        grid.CurrentCell = grid.Rows(Row("c.mp3", 1)).Cells("アート番号")
         Dim rc = grid.GetCellDisplayRectangle(grid.Columns("アート番号").Index, Row("c.mp3", 1), False)
         Dim p = grid.PointToScreen(New Point(rc.X + 2, rc.Y + rc.Height \ 2))
         Raise(grid, "OnDragDrop", New DragEventArgs(New DataObject(GetType(DataGridViewRow).FullName, grid.Rows(Row("c.mp3", 2))), 0, p.X, p.Y, DragDropEffects.All, DragDropEffects.None))
