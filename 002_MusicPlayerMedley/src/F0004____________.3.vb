@@ -195,7 +195,7 @@ Partial Public Class F0004ミュージックプレイヤー
                                             Play_フェードアウト_残インスタンス(p)
                                         End If
                                     End If
-                                    If Not IsNothing(Player(p)) Then
+                                    If p <= Player.Count - 1 AndAlso Not IsNothing(Player(p)) Then
                                         If Player(p).Position >= New TimeSpan(0, 0, 0, 0, CType(Player(p).メドレー終了時間.TotalMilliseconds + ((Player(p).メドレー終了時間.TotalMilliseconds - Player(p).メドレー開始時間.TotalMilliseconds) * Player(p).音声フェード率), Integer)) _
                                        AndAlso Player(p).Volume >= 0 Then
                                             'フェードアウト開始中
