@@ -395,13 +395,17 @@ namespace DataAccess
         public int ExecuteSqlBulkCopyByList<T>(IDbConnection connection, IList<T> lstData, IDbTransaction trans = null)
         {
             int row = 0;
+            bool ownTrans = false;
 
             try
             {
                 // トランザクション-----
                 // 引数にトランザクションが渡されない場合、トランザクションを開始する
                 if (trans is null)
+                {
                     trans = BeginTransaction();
+                    ownTrans = true;
+                }
 
                 // 引数チェック
                 if (lstData is null || lstData.Count == 0)
@@ -457,10 +461,22 @@ namespace DataAccess
                 // The return value is the input list count, not a count reported by the server;
                 // after WriteToServer returns, this equals the rows sent.
                 row = lstData.Count; // 戻り値
+
+                // 内部で開始したトランザクションはここで確定する
+                if (ownTrans)
+                {
+                    trans.Commit();
+                    trans.Dispose();
+                }
             }
             catch (Exception ex)
             {
                 Interaction.MsgBox("[" + Conversions.ToString(Information.Err().Number) + "]" + ex.Message + Constants.vbCrLf + ex.StackTrace, MsgBoxStyle.OkOnly);
+                // 内部で開始したトランザクションは取り消す
+                if (ownTrans && trans.Connection is object)
+                {
+                    trans.Rollback();
+                }
                 throw new Exception("[ExecuteSqlBulkCopyByList] 例外エラー", ex);
             }
 

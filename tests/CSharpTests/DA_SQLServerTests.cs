@@ -75,6 +75,18 @@ namespace CSharpTests
         }
 
         [Fact]
+        public void BulkCopyWithoutTransaction_CommitsItsOwn()
+        {
+            using (DA_SQLServer da = Open())
+            {
+                da.Execute(da.connection, "DELETE FROM T_ミュージックフォルダ WHERE 1 = 1");
+                Assert.Equal(1, da.ExecuteSqlBulkCopyByList(da.connection, new List<MD_Folder> { new MD_Folder { フォルダパス = @"C:\曲\D" } }));
+            }
+            using (DA_SQLServer da = Open())
+                Assert.Equal(@"C:\曲\D", Folders(da).Single().フォルダパス);
+        }
+
+        [Fact]
         public void SqlError_SurfacesAsException()
         {
             using (DA_SQLServer da = Open())
