@@ -110,8 +110,8 @@ namespace SystemCommon
         /// <param name="str内容">内容</param>
         public static void Write(string str内容)
         {
-            // This call does not create a missing folder and has no catch, so it throws when the
-            // log folder does not yet exist.
+            // This call creates a missing folder and file first, and has no catch.
+            ChkCreate_LogDirFile();
             using(StreamWriter sw = new StreamWriter(出力フォルダ名 + 出力ファイル名, append: true, encoding:文字エンコード))
             {
                 sw.WriteLine(str内容);
@@ -124,7 +124,7 @@ namespace SystemCommon
         public static void WriteFormat(string strレベル, string str内容)
         {
             // The first write may fail because the folder or file is missing. The catch then
-            // creates them and calls itself again.
+            // creates them and writes once more.
             try
             {
                 using (StreamWriter sw = new StreamWriter(出力フォルダ名 + 出力ファイル名, append: true, encoding: 文字エンコード))
@@ -136,10 +136,13 @@ namespace SystemCommon
             {
                 ProjectData.SetProjectError(ex);
                 Exception ex2 = ex;
-                // If creating the folder or file throws, that exception leaves the catch block. If
-                // the write keeps failing for some other reason, the recursion does not end.
+                // If creating the folder or file throws, that exception leaves the catch block. The
+                // write is retried once; if it fails again, that exception leaves the catch block.
                 ChkCreate_LogDirFile();
-                WriteFormat(strレベル, str内容);
+                using (StreamWriter sw = new StreamWriter(出力フォルダ名 + 出力ファイル名, append: true, encoding: 文字エンコード))
+                {
+                    sw.WriteLine(DateAndTime.Now.ToString("yyyy/MM/dd HH:mm:ss") + Strings.Space(1) + strレベル + Strings.Space(1) + str内容);
+                }
                 ProjectData.ClearProjectError();
             }
         }

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.IO;
 using System.Linq;
 using SystemCommon;
 using Xunit;
@@ -61,6 +62,14 @@ namespace CSharpTests
             Assert.Null(lst[0].ファイル名);
             Assert.Equal(12, lst[0].再生数);
             Assert.True(lst[0].使用可否);
+        }
+
+        [Fact]
+        public void LogWrite_FileLocked_ThrowsOnceRetried()
+        {
+            CM_Log.WriteFormat(CM_Log.Level.Inf, "作成");
+            using (new FileStream(CM_Log.出力フォルダ名 + CM_Log.出力ファイル名, FileMode.Open, FileAccess.Read, FileShare.None))
+                Assert.IsType<IOException>(Record.Exception(() => CM_Log.WriteFormat(CM_Log.Level.Err, "ロック中")));
         }
     }
 }
