@@ -379,7 +379,7 @@ namespace SqlServerStandIn
             return t ?? new ColType(SqlT.Int);
         }
 
-        /// <summary>A SQLite value as the SQL Server type of its column (implicit conversions H1-H4).</summary>
+        /// <summary>A SQLite value as the SQL Server type of its column (implicit conversions).</summary>
         public static object ToColumn(object v, ColType t)
         {
             if (v == null) return null;

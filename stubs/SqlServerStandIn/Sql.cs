@@ -1,6 +1,6 @@
 // Stand-in for SQL Server LocalDB, which can't run here (no LocalDB on Linux; Mono's SqlClient refuses it).
 // T-SQL tokens, the rewrite to SQLite of what SQLite lacks (ISNULL, TRUNCATE TABLE, N'' literals, table-valued
-// parameters, [names]) and a small binder that gives each SELECT column the type SQL Server would (db-facts §4 H1-H3).
+// parameters, [names]) and a small binder that gives each SELECT column the type SQL Server would.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -395,8 +395,8 @@ namespace SqlServerStandIn
         }
 
         /// <summary>
-        /// Marks rewrites in place (Token.Out): SQL Server converts '' to 0 where it meets a number (H2) and
-        /// 'True'/'False' to 1/0 where it meets a bit (H3); ISNULL(number, '') gives the number's type.
+        /// Marks rewrites in place (Token.Out): SQL Server converts '' to 0 where it meets a number and
+        /// 'True'/'False' to 1/0 where it meets a bit; ISNULL(number, '') gives the number's type.
         /// </summary>
         public void MarkImplicitConversions()
         {

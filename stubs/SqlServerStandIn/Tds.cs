@@ -8,7 +8,7 @@ using System.Text;
 
 namespace SqlServerStandIn
 {
-    /// <summary>SQL Server column types the stand-in answers with (db-facts H1).</summary>
+    /// <summary>SQL Server column types the stand-in answers with.</summary>
     public enum SqlT { Null, VarChar, NVarChar, Bit, Int, BigInt, Numeric, Float, VarBinary, DateTime }
 
     public sealed class ColType

@@ -4,7 +4,7 @@ Imports MusicPlayerMedley
 Imports Repository
 Imports Xunit
 
-' F0007 (J57–J66) and F0008 (J67–J77) jobs through the program's windows, on small MP3 files made here, each with one
+' F0007 and F0008 jobs through the program's windows, on small MP3 files made here, each with one
 ' picture in its tags, registered as a music folder and read into the music list.
 Public Class ArtworkJobsTests
 
@@ -85,8 +85,8 @@ Public Class ArtworkJobsTests
         Return Art.lstArtWorkSel.ToList.FindIndex(Function(r) r.ファイル名 = name AndAlso r.フォルダパス = Dir AndAlso r.アート番号 = no)
     End Function
 
-    ' J62 + J61: "アート追加" adds an empty row after the song's picture; a picture set on it is written into the file's
-    ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2. J65: a type is first chosen in the row's
+    ' "アート追加" adds an empty row after the song's picture; a picture set on it is written into the file's
+    ' tags and T_アートワーク, and the list shows both pictures numbered 1, 2. A type is first chosen in the row's
     ' TYPE combo; the first picture's combo then opens on that picture's own type, so left unchanged it keeps it.
     Sub AddPicture(name As String, color As Color, Optional file As String = Nothing, Optional type As String = Nothing)
         Dim grid = Art.dgvArtWork
@@ -119,13 +119,13 @@ Public Class ArtworkJobsTests
         Assert.Equal({1, 2}, ArtRows("a.mp3").Select(Function(r) r.アート番号))
         Assert.Equal(Color.Blue.ToArgb, CType(ArtRows("a.mp3").Single(Function(r) r.アート番号 = 2).アートワーク, Bitmap).GetPixel(1, 1).ToArgb)
         Assert.Equal({0, 1}, Saved("a.mp3").Select(Function(r) r.アートINDEX))
-        ' J57: loaded again from the database, the song shows the same two pictures.
+        ' Loaded again from the database, the song shows the same two pictures.
         Art.SetData_アートワークリスト_データベース()
         SelectSong("b.mp3") : SelectSong("a.mp3")
         Assert.Equal(Saved("a.mp3").Select(Function(r) r.アートID), ArtRows("a.mp3").Select(Function(r) r.アートID))
     End Sub
 
-    ' J60: selected pictures are written as <song>.png, <song>(1).png; a relative folder writes nothing.
+    ' Selected pictures are written as <song>.png, <song>(1).png; a relative folder writes nothing.
     <Fact>
     Sub Export_WritesImageFiles()
         Load()
@@ -146,7 +146,7 @@ Public Class ArtworkJobsTests
         End Using
     End Sub
 
-    ' J63 + J64: a row dropped above another rewrites the file's picture order and renumbers アート番号; deleting a
+    ' A row dropped above another rewrites the file's picture order and renumbers アート番号; deleting a
     ' picture (OK) takes it out of the file and the table and renumbers the rest; Cancel deletes nothing.
     <Fact>
     Sub ReorderAndDelete_ChangeArtNumbers()
@@ -173,7 +173,7 @@ Public Class ArtworkJobsTests
         Assert.Equal(Color.Red.ToArgb, Px(Assert.Single(Pictures("c.mp3"))))
     End Sub
 
-    ' J70 "♪": with the player holding the row's file, a click on ♪ takes the player's position as the start time.
+    ' "♪": with the player holding the row's file, a click on ♪ takes the player's position as the start time.
     <Fact>
     Sub NoteCell_TakesThePlayersPosition()
         Load()
@@ -196,7 +196,7 @@ Public Class ArtworkJobsTests
         Assert.Equal("00:00:00.500", row0.メドレー開始時間 & "." & row0.メドレー開始時間ミリ秒)
     End Sub
 
-    ' J68 + J71 + J69 + J70 + J76: the default row (first picture, 0 to the song's length) and a row added under it,
+    ' The default row (first picture, 0 to the song's length) and a row added under it,
     ' given the second picture in the picker and a start time, are saved and come back after a reload.
     <Fact>
     Sub ArtMedleyRow_AddedTimedSaved_ComesBack()
@@ -212,7 +212,7 @@ Public Class ArtworkJobsTests
         Settle()
         Dim added = mine()(1)
         Dim i = Medley.lstArtMedleySel.IndexOf(added)
-        ' J69: the picker lists F0007's pictures of the song; choosing the second sets the row's アートINDEX.
+        ' The picker lists F0007's pictures of the song; choosing the second sets the row's アートINDEX.
         Medley.SetData_Dgvアートワーク選択リスト(added.フォルダファイル名)
         Dim picks = CType(Medley.Dgvアートワーク選択リスト.DataGridView.DataSource, IList(Of ET_アートワーク選択リスト))
         Assert.Equal({1, 2}, picks.Select(Function(p) p.アート番号))
@@ -220,7 +220,7 @@ Public Class ArtworkJobsTests
         Medley.Dgvアートワーク選択リスト_選択(1)
         Settle()
         Assert.Equal(1, added.アートINDEX)
-        ' J70: a start time typed with 5 ms (in the cell's numeric editor) is kept as "005".
+        ' A start time typed with 5 ms (in the cell's numeric editor) is kept as "005".
         grid.Rows(i).Cells("メドレー開始時間").Value = "00:00:00"
         grid.CurrentCell = grid.Rows(i).Cells("メドレー開始時間ミリ秒")
         grid.BeginEdit(True)
@@ -231,7 +231,7 @@ Public Class ArtworkJobsTests
         Medley.SetData_アートメドレーリスト_データベース()
         Dim back = Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "d.mp3").ToList
         Assert.Equal({"0|000", "1|005"}, back.Select(Function(r) r.アートINDEX & "|" & r.メドレー開始時間ミリ秒))
-        ' J38: played, the song shows the first picture, and the artwork timer switches to the second from 5 ms on.
+        ' Played, the song shows the first picture, and the artwork timer switches to the second from 5 ms on.
         SelectSong("d.mp3")
         Raise(MusicGrid, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, MusicGrid.CurrentRow.Index))
         Dim shown = Function() CType(Main.frmDockミュージックプレイヤー.picアートワーク.Image, Bitmap).GetPixel(1, 1).ToArgb
@@ -239,7 +239,7 @@ Public Class ArtworkJobsTests
         Assert.Equal(Color.Blue.ToArgb, shown())
     End Sub
 
-    ' J70 then J67: after an edit has copied a row's times into its _入力前値 columns ('00:00:00'), selecting its song
+    ' After an edit has copied a row's times into its _入力前値 columns ('00:00:00'), selecting its song
     ' with another still refreshes the pane, with no error box.
     <Fact>
     Sub ArtMedley_RefreshAfterAnEdit()
@@ -255,7 +255,7 @@ Public Class ArtworkJobsTests
         Assert.Equal({"b.mp3", "c.mp3"}, Medley.lstArtMedleySel.Select(Function(r) r.ファイル名).Distinct)
     End Sub
 
-    ' J57 + J64 + J65: with アートワーク登録機能 "使用しない" the add and drag columns are hidden, the type is read-only and
+    ' With アートワーク登録機能 "使用しない" the add and drag columns are hidden, the type is read-only and
     ' delete does nothing (no prompt).
     <Fact>
     Sub FlagOff_NoEditing()
@@ -276,7 +276,7 @@ Public Class ArtworkJobsTests
         Assert.True(Art.dgvArtWork.Columns("アート追加").Visible)
     End Sub
 
-    ' J61: a song loaded in the player keeps its pictures (the notice is shown instead).
+    ' A song loaded in the player keeps its pictures (the notice is shown instead).
     <Fact>
     Sub SetPicture_RefusedWhileInPlayer()
         Load()
@@ -287,7 +287,7 @@ Public Class ArtworkJobsTests
         Assert.Equal(Color.Red.ToArgb, Px(Assert.Single(Pictures("e.mp3"))))
     End Sub
 
-    ' J58: only the first N selected songs (the display limit) are shown.
+    ' Only the first N selected songs (the display limit) are shown.
     <Fact>
     Sub DisplayLimit_KeepsFirstSongs()
         Load()
@@ -299,7 +299,7 @@ Public Class ArtworkJobsTests
         Assert.Equal({first}, Art.lstArtWorkSel.Select(Function(r) r.ファイル名).Distinct)
     End Sub
 
-    ' J72 among several selected rows: a click on another selected row's 使用可否 flips that row. The grid raises Click
+    ' Among several selected rows: a click on another selected row's 使用可否 flips that row. The grid raises Click
     ' before MouseUp, and holds back a press on a selected row (for a drag) until then.
     <Fact>
     Sub UseToggle_ClickAmongSelectedRows()
@@ -315,7 +315,7 @@ Public Class ArtworkJobsTests
         Assert.Equal(was.Select(Function(u, i) u Xor i = j), Used())
     End Sub
 
-    ' J74: "処理方法を選択" changes nothing; the split choice numbers メドレー番号 1, 2, … across the selected songs.
+    ' "処理方法を選択" changes nothing; the split choice numbers メドレー番号 1, 2, … across the selected songs.
     <Fact>
     Sub BulkProcessing_RenumbersMedleyNumbers()
         Load()
@@ -347,7 +347,7 @@ Public Class ArtworkJobsTests
         If button <> MouseButtons.None Then Raise(grid, "OnMouseDown", e) : Raise(grid, "OnMouseClick", e)
     End Sub
 
-    ' J59 + J75: over a picture cell the 435x435 pop-up shows that picture and hides off it; a click on the picture
+    ' Over a picture cell the 435x435 pop-up shows that picture and hides off it; a click on the picture
     ' closes it. In the art medley the pop-up follows the two アートワーク拡大表示 choices.
     <Fact>
     Sub HoverPopups_ShowThePicture()
@@ -396,7 +396,7 @@ Public Class ArtworkJobsTests
         byArt.PerformClick()
     End Sub
 
-    ' J72: a click on 使用可否 flips it and merges it into the full list; the right-click pop-up sets it on every
+    ' A click on 使用可否 flips it and merges it into the full list; the right-click pop-up sets it on every
     ' selected row.
     <Fact>
     Sub UseToggle_ClickAndBulk()
@@ -424,7 +424,7 @@ Public Class ArtworkJobsTests
         Assert.Equal({False}, all().Distinct)
     End Sub
 
-    ' J73: the Delete key asks first; Cancel keeps the selected art-medley row, OK removes it from both lists.
+    ' The Delete key asks first; Cancel keeps the selected art-medley row, OK removes it from both lists.
     <Fact>
     Sub DeleteKey_RemovesRowsAfterOk()
         Load()
@@ -446,7 +446,7 @@ Public Class ArtworkJobsTests
         Assert.Equal(1, mine(Medley.lstArtMedleyAll))
     End Sub
 
-    ' J66 + J77: the menu toggles the panel rows; すべて選択 selects every row; a right-click on the header opens the
+    ' The menu toggles the panel rows; すべて選択 selects every row; a right-click on the header opens the
     ' column pop-up, whose 設定 hides the columns unticked there.
     <Fact>
     Sub PanelsAndLayout()

@@ -5,7 +5,7 @@ Imports Repository
 Imports SystemCommon
 Imports Xunit
 
-' Backup export and import (J90, J91) through the panes of the one main window, against the database stand-in.
+' Backup export and import through the panes of the one main window, against the database stand-in.
 ' Each pair: the exported file, imported after the table changed, gives back the same rows; a text in a number
 ' column refuses the whole file and the table stays as it was.
 Public Class BackupJobsTests
@@ -49,7 +49,7 @@ Public Class BackupJobsTests
         Assert.Equal(before, Rows(table))
     End Sub
 
-    ' J90/J91 from the main window's backup menu: the export writes under <CWD>\BackUp\CsvData (backslash paths
+    ' From the main window's backup menu: the export writes under <CWD>\BackUp\CsvData (backslash paths
     ' work with MONO_IOMAP=all), the import (replace) reads the files back and the lists are as they were.
     <Fact>
     Sub Menu_ExportThenImportReplace()

@@ -1,7 +1,7 @@
 Imports MusicPlayerMedley
 Imports Xunit
 
-' The lyrics view's jobs (J78-J80) through the lyrics window the start creates, on small MP3 files with lyrics
+' The lyrics view's jobs through the lyrics window the start creates, on small MP3 files with lyrics
 ' made by ProgramFixture.Mp3. Saving is switched on as the settings screen saves it (歌詞ビュー / 歌詞登録機能).
 Public Class LyricsJobsTests
 
@@ -78,7 +78,7 @@ Public Class LyricsJobsTests
         End Try
     End Sub
 
-    ' J81: the menu opened on txt歌詞 cuts and pastes there, though another control had the focus. SendKeys types into
+    ' The menu opened on txt歌詞 cuts and pastes there, though another control had the focus. SendKeys types into
     ' the active window: the main window gets the X focus as a desktop gives it.
     <Fact>
     Sub TextMenu_CutsAndPastesInTheBoxItWasOpenedOn()

@@ -4,7 +4,7 @@ Imports MusicPlayerMedley
 Imports Repository
 Imports Xunit
 
-' Issue 8: the main window's own jobs (J82–J89, J92, J93) through F0001 as the start creates it.
+' The main window's own jobs through F0001 as the start creates it.
 Public Class MainWindowJobsTests
 
     Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mwj_" & Guid.NewGuid.ToString("N"))).FullName
@@ -35,8 +35,8 @@ Public Class MainWindowJobsTests
         Return List.lstMusicListAll.Where(Function(m) m.フォルダパス = Dir).ToList
     End Function
 
-    ' J89 (J03, J04, J06, J09): ファイル → ミュージックフォルダ管理, add a folder through the picker, save; the list re-reads.
-    ' On the fresh database (the start found no list) the re-read hands its list to the player (J25).
+    ' ファイル → ミュージックフォルダ管理, add a folder through the picker, save; the list re-reads.
+    ' On the fresh database (the start found no list) the re-read hands its list to the player.
     Sub AddFolder()
         If Folders.Contains(Dir) Then Return
         Mp3(Dir, "x1.mp3") : Mp3(Dir, "x2.mp3") : File.WriteAllText(Path.Combine(Dir, "note.txt"), "no music")
@@ -52,12 +52,12 @@ Public Class MainWindowJobsTests
         AddFolder()
         Assert.Contains(Dir, Folders)
         Assert.Equal({"x1.mp3", "x2.mp3"}, MyRows.Select(Function(m) m.ファイル名).OrderBy(Function(n) n))
-        ' J25: 再生 plays the list's song.
+        ' 再生 plays the list's song.
         Dim P = Main.frmDockミュージックプレイヤー
         Raise(P.btn再生, "OnClick", EventArgs.Empty)
         Assert.StartsWith(Dir & "\x", CStr(CObj(P.Player(P.PIndex)).Source.OriginalString))
         Raise(P.btn停止, "OnClick", EventArgs.Empty)
-        ' J03 + J06: a folder saved while missing (× after the Yes answer) is listed again, and the next save keeps it.
+        ' A folder saved while missing (× after the Yes answer) is listed again, and the next save keeps it.
         Dim gone = Directory.CreateDirectory(Path.Combine(Dir, "gone")).FullName, shown As String = Nothing
         Drive(Of F0002ミュージックフォルダ)(Sub() Raise(Main.tsmiミュージックフォルダ, "OnClick", EventArgs.Empty),
             {DialogResult.Yes}, gone,
@@ -77,7 +77,7 @@ Public Class MainWindowJobsTests
         Assert.Contains(gone, Folders)
     End Sub
 
-    ' J05 + J07: one Delete press removes the selected row alone; a row removed and then cancelled leaves the table
+    ' One Delete press removes the selected row alone; a row removed and then cancelled leaves the table
     ' as it was.
     <Fact>
     Sub MusicFolderDialog_DeleteThenCancel_SavesNothing()
@@ -108,7 +108,7 @@ Public Class MainWindowJobsTests
         Assert.Contains(Dir, Folders)
     End Sub
 
-    ' J83–J85: オプション → 各種設定; a lyrics folder that doesn't exist is refused with its message; the picker's
+    ' オプション → 各種設定; a lyrics folder that doesn't exist is refused with its message; the picker's
     ' folder is saved to M_オプション.
     <Fact>
     Sub Settings_RefuseMissingFolder_SavePickedOne()
@@ -134,7 +134,7 @@ Public Class MainWindowJobsTests
         Assert.Equal(before, Stored())
     End Sub
 
-    ' J86: キャンセル leaves the stored options as they were.
+    ' キャンセル leaves the stored options as they were.
     <Fact>
     Sub Settings_Cancel_SavesNothing()
         Dim before = Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値
@@ -147,7 +147,7 @@ Public Class MainWindowJobsTests
         Assert.Equal(before, Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値)
     End Sub
 
-    ' J82: ヘルプ → 情報 shows the version, opens its two sites and the ReadMe beside the program (run from there) through
+    ' ヘルプ → 情報 shows the version, opens its two sites and the ReadMe beside the program (run from there) through
     ' the browser stand-in that tests/run.sh puts on PATH (it records them in BROWSER_LOG), and closes with OK.
     <Fact>
     Sub Info_ShowsVersion_OpensLinksAndReadMe()
@@ -177,7 +177,7 @@ Public Class MainWindowJobsTests
                      Opened().Skip(before).OrderBy(Function(s) s))
     End Sub
 
-    ' J87: 表示 hides and shows a dock window (its VisibleChanged keeps the check) and the status bar.
+    ' 表示 hides and shows a dock window (its VisibleChanged keeps the check) and the status bar.
     <Fact>
     Sub ViewMenu_HidesAndShowsWindowAndStatusBar()
         Dim frm = Main.frmDockミュージックメドレー設定, tsmi = Main.tsmi表示_ミュージックメドレー設定
@@ -199,7 +199,7 @@ Public Class MainWindowJobsTests
         Assert.True(bar.Visible)
     End Sub
 
-    ' J88: ヘルプ → ツールチップ表示 switches the windows' help tooltips.
+    ' ヘルプ → ツールチップ表示 switches the windows' help tooltips.
     <Fact>
     Sub HelpMenu_SwitchesTooltips()
         Dim col = List.dgvMusicList.Columns("ドラッグアンドドロップ")
@@ -209,7 +209,7 @@ Public Class MainWindowJobsTests
         Assert.Equal("", col.ToolTipText)
     End Sub
 
-    ' J92: the status bar counts the lists' rows; the split button follows the active list without showing it.
+    ' The status bar counts the lists' rows; the split button follows the active list without showing it.
     <Fact>
     Sub StatusBar_And_SplitButton()
         Main.SetData_ステータスバー()
@@ -222,7 +222,7 @@ Public Class MainWindowJobsTests
         Assert.Equal("ミュージックリスト", Main.tsSplitBtn検索対象.Text)
     End Sub
 
-    ' J93: closing saves the music list's play order. The shared window is not closed: its FormClosing is raised as
+    ' Closing saves the music list's play order. The shared window is not closed: its FormClosing is raised as
     ' closing raises it (the handler saves; closing itself would dispose the window the other tests use). The other
     ' panes first re-read their tables (as after an import), so their saves write back what other tests put there.
     <Fact>
@@ -232,7 +232,7 @@ Public Class MainWindowJobsTests
         Main.frmDockプレイリスト.SetData_AutoComplete()
         Main.frmDockミュージックメドレー設定.SetData_メドレー設定リスト_データベース()
         Main.frmDockアートメドレー設定.SetData_アートメドレーリスト_データベース()
-        ' J93 play counts: the list as the start loads it opens in the random view; a play there counts in what is saved.
+        ' Play counts: the list as the start loads it opens in the random view; a play there counts in what is saved.
         Answer(DialogResult.OK, AddressOf List.SetData_ミュージックリスト_データベース)
         Assert.EndsWith(" [ランダム]", List.Text)
         Dim grid = List.dgvMusicList, at = CType(grid.DataSource, IList(Of ET_ミュージックリスト)).ToList.FindIndex(Function(m) m.フォルダパス = Dir)

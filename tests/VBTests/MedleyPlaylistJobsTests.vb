@@ -4,7 +4,7 @@ Imports Repository
 Imports SystemCommon
 Imports Xunit
 
-' The medley-settings (F0005, J39–J48) and playlist (F0006, J49–J56) jobs through the windows the program creates,
+' The medley-settings (F0005) and playlist (F0006) jobs through the windows the program creates,
 ' against the database stand-in (MEDLEY_DB). Songs are rows of the music list in a folder of this class's own.
 Public Class MedleyPlaylistJobsTests
     Implements IDisposable
@@ -16,7 +16,7 @@ Public Class MedleyPlaylistJobsTests
     ReadOnly PL As F0006プレイリスト = Main.frmDockプレイリスト
     ReadOnly PName As Control = PL.txtプレイリスト名
 
-    ' Songs: the music list shows these songs (3:20), all selected, and the medley pane follows (J40). Dispose restores it.
+    ' Songs: the music list shows these songs (3:20), all selected, and the medley pane follows. Dispose restores it.
     ReadOnly KeepAll = List.lstMusicListAll, KeepDs = List.dgvMusicList.DataSource
     Sub Dispose() Implements IDisposable.Dispose
         List.lstMusicListAll = KeepAll
@@ -33,12 +33,12 @@ Public Class MedleyPlaylistJobsTests
         WaitMerge()
     End Sub
 
-    ' J50: 保存 as a user clicks it; returns the number of message boxes it showed.
+    ' 保存 as a user clicks it; returns the number of message boxes it showed.
     Function Save() As Integer
         Return Answer(DialogResult.OK, Sub() Raise(PL.btn保存, "OnClick", EventArgs.Empty))
     End Function
 
-    ' J51: drops music-list rows below the playlist's rows, as WinForms calls the grids: the rows are selected and
+    ' Drops music-list rows below the playlist's rows, as WinForms calls the grids: the rows are selected and
     ' the first is pressed on its drag handle (which takes the whole selection), then dropped.
     Sub Drop(ParamArray rows As Integer())
         Dim g = List.dgvMusicList
@@ -74,7 +74,7 @@ Public Class MedleyPlaylistJobsTests
         Raise(MGrid, "OnCellClick", New DataGridViewCellEventArgs(MGrid.Columns(col).Index, row))
     End Sub
 
-    ' J41: types a time into a cell as the grid's edit events see it.
+    ' Types a time into a cell as the grid's edit events see it.
     Sub Type(col As String, row As Integer, value As String)
         Dim c = MGrid.Columns(col).Index
         MGrid.CurrentCell = MGrid.Rows(row).Cells(c)
@@ -84,8 +84,8 @@ Public Class MedleyPlaylistJobsTests
         WaitMerge()
     End Sub
 
-    ' J40 + J43 + J41 + J48 (+ J44): a song's default segment; 追加 adds one below; its times typed, saved (as on
-    ' closing) and reloaded (J39).
+    ' A song's default segment; 追加 adds one below; its times typed, saved (as on
+    ' closing) and reloaded.
     <Fact>
     Sub Segment_AddedTimedSaved_ComesBackAfterReload()
         Songs("seg.mp3")
@@ -100,7 +100,7 @@ Public Class MedleyPlaylistJobsTests
         Dim rows = Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").OrderBy(Function(m) m.メドレー番号).ToList
         Assert.Equal({"00:00:00-00:03:20", "00:01:00-00:02:30"}, rows.Select(AddressOf Span))
         Assert.Equal(2, Query(Of MD_T_ミュージックメドレー)("SELECT * FROM T_ミュージックメドレー").Where(Function(m) m.ファイル名 = "seg.mp3").Count)
-        ' J44: the Delete key removes the selected segment after OK, from the shown and the full list.
+        ' The Delete key removes the selected segment after OK, from the shown and the full list.
         Songs("seg.mp3")
         MGrid.ClearSelection()
         MGrid.Rows(1).Selected = True
@@ -109,7 +109,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"00:00:00-00:03:20"}, Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").Select(AddressOf Span))
     End Sub
 
-    ' J41: each check puts back the value from before the edit; unreadable text also shows an error box.
+    ' Each check puts back the value from before the edit; unreadable text also shows an error box.
     <Theory>
     <InlineData("メドレー開始時間", "00:03:20", 0)>
     <InlineData("メドレー終了時間", "00:00:00", 0)>
@@ -122,7 +122,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal("00:00:00-00:03:20", Segs.Select(AddressOf Span).Single)
     End Sub
 
-    ' J45 + J46: the range 1番 of a 3:20 song is 10–40 % moved 3 s earlier and 13 s later; the 使用可否 and speed
+    ' The range 1番 of a 3:20 song is 10–40 % moved 3 s earlier and 13 s later; the 使用可否 and speed
     ' pop-ups set every selected row; all of it reaches the full list that is saved.
     <Fact>
     Sub BulkSettings_ReachEverySelectedRow()
@@ -141,7 +141,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.All(rows, Sub(m) Assert.Equal("00:00:17-00:01:33/False/1.50", m.メドレー開始時間 & "-" & m.メドレー終了時間 & "/" & m.使用可否 & "/" & CDec(m.再生速度).ToString("0.00")))
     End Sub
 
-    ' Issue 5: RP_T_ミュージックメドレー's merge as F0005 sends it: the selection's values win, other rows stay, new ones join.
+    ' RP_T_ミュージックメドレー's merge as F0005 sends it: the selection's values win, other rows stay, new ones join.
     <Fact>
     Sub MedleyMerge_SelectionWinsKeepsAndAdds()
         Dim rp As New RP_T_ミュージックメドレー With {.DA_SQLServer = New DataAccess.DA_SQLServer With {.パラメータ_接続文字列 = Nothing}}
@@ -162,7 +162,7 @@ Public Class MedleyPlaylistJobsTests
         tr.Commit()
     End Sub
 
-    ' J49–J51: a new name goes into T_AutoComplete (message); dropped rows join (two rows at once, then the same
+    ' A new name goes into T_AutoComplete (message); dropped rows join (two rows at once, then the same
     ' file again: branches 1, 2); 保存 writes them all (message) and typing the name again reloads them.
     <Fact>
     Sub Playlist_NewNameStored_RowsSavedAndReloaded()
@@ -185,7 +185,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal(3, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.リスト名 = name).Count)
     End Sub
 
-    ' J51 check: a drop while the name is not registered adds nothing.
+    ' A drop while the name is not registered adds nothing.
     <Fact>
     Sub Drop_RefusedForUnregisteredName()
         Songs("u.mp3")
@@ -194,7 +194,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Empty(PRows)
     End Sub
 
-    ' J53: the Delete key removes the selected row only after OK, from the shown list and the full list.
+    ' The Delete key removes the selected row only after OK, from the shown list and the full list.
     <Fact>
     Sub Delete_RemovesRowOnlyAfterOk()
         Dim name = "del_" & Guid.NewGuid.ToString("N")
@@ -212,7 +212,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"d2.mp3"}, PL.lstPlayListAll.Where(Function(m) m.リスト名 = name).Select(Function(m) m.ファイル名))
     End Sub
 
-    ' J54: renaming the name in the name pop-up renames the playlist's rows (a cleared name, "" under Mono, is put
+    ' Renaming the name in the name pop-up renames the playlist's rows (a cleared name, "" under Mono, is put
     ' back); its 削除 cell removes the name and the rows, also while the player plays that list.
     <Fact>
     Sub PlaylistName_RenameThenDelete()
@@ -230,7 +230,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({name}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3").Select(Function(m) m.リスト名))
         g.CurrentCell.Value = name & "x"
         Assert.Equal({name & "x"}, Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3").Select(Function(m) m.リスト名))
-        ' The player plays the list's second row, as a double-click on it does (J52).
+        ' The player plays the list's second row, as a double-click on it does.
         Dim pp = Main.frmDockミュージックプレイヤー, mp As Object = CObj(pp.Player)(pp.PIndex), keep = pp.アクティブリスト
         Try
             pp.SetData_アクティブリスト(F0006プレイリスト.Title, PL.dgvPlayList.DataSource, 1)
@@ -248,7 +248,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.NotEqual(name & "x", PName.Text)
     End Sub
 
-    ' J49 after a stop: the stopped player holds no file, so typing the name of the list it plays hands the list over
+    ' After a stop: the stopped player holds no file, so typing the name of the list it plays hands the list over
     ' from its first row.
     <Fact>
     Sub PlaylistName_TypedAfterAStop()
@@ -270,7 +270,7 @@ Public Class MedleyPlaylistJobsTests
         End Try
     End Sub
 
-    ' J49: the name list opened from the box hides when the music list's tab takes the box's place.
+    ' The name list opened from the box hides when the music list's tab takes the box's place.
     <Fact>
     Sub PlaylistName_ListHidesWhenThePaneGoes()
         Dim ac = PL.AutoCompleteプレイリスト名
@@ -291,7 +291,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"x.mp3", "y.mp3"}, Segs.Select(Function(m) m.ファイル名))
     End Sub
 
-    ' J55: 行移動 in the playlist's menu moves the selected row before the row of the number given (設定).
+    ' 行移動 in the playlist's menu moves the selected row before the row of the number given (設定).
     <Fact>
     Sub Playlist_MoveRow()
         Songs("m1.mp3", "m2.mp3", "m3.mp3")
@@ -307,7 +307,7 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"m3.mp3(1)", "m1.mp3(1)", "m2.mp3(1)"}, PRows)
     End Sub
 
-    ' J42: the "♪" cell takes the player's position when the player has the row's file open.
+    ' The "♪" cell takes the player's position when the player has the row's file open.
     <Fact>
     Sub NoteCell_TakesThePlayersPosition()
         Songs("n.mp3")

@@ -4,8 +4,8 @@ Imports Repository
 Imports SystemCommon
 Imports Xunit
 
-' The music list's jobs (F0003, J08–J20) through the window the program creates, on a folder of small MP3 files
-' made here, registered as a music folder and read in by the list's own re-read (J09).
+' The music list's jobs (F0003) through the window the program creates, on a folder of small MP3 files
+' made here, registered as a music folder and read in by the list's own re-read.
 Public Class MusicListJobsTests
 
     Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mlj_" & Guid.NewGuid.ToString("N"))).FullName
@@ -14,7 +14,7 @@ Public Class MusicListJobsTests
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
     ReadOnly Grid As DataGridView = List.dgvMusicList
 
-    ' Registers the folder once (as the folder dialog saves it); every test re-reads the folders (J09), which puts
+    ' Registers the folder once (as the folder dialog saves it); every test re-reads the folders, which puts
     ' its files back in the list whatever other tests left there.
     Sub Load()
         If Not Loaded Then
@@ -67,7 +67,7 @@ Public Class MusicListJobsTests
         Assert.Equal({"d.mp3"}, selected())
     End Sub
 
-    ' J15: the context menu copies the current row's title and its row number.
+    ' The context menu copies the current row's title and its row number.
     <Fact>
     Sub Copy_TitleAndRowNumber()
         Load()
@@ -78,7 +78,7 @@ Public Class MusicListJobsTests
         Assert.Equal(CStr(Mine.Single(Function(m) m.ファイル名 = "b.mp3").並び順), Clipboard.GetText())
     End Sub
 
-    ' J09 + J08: the re-read reads each new file's tags and length/bit rate and saves the list and grid layout; loading
+    ' The re-read reads each new file's tags and length/bit rate and saves the list and grid layout; loading
     ' the list again marks a changed file "UP" and a missing one "×".
     <Fact>
     Sub ReRead_ThenLoad_MarksChangedAndMissingFiles()
@@ -100,7 +100,7 @@ Public Class MusicListJobsTests
         End Try
     End Sub
 
-    ' J10: double-clicking a row hands the list and the row to the player, which plays that file.
+    ' Double-clicking a row hands the list and the row to the player, which plays that file.
     <Fact>
     Sub Play_HandsTheRowToThePlayer()
         Load()
@@ -113,7 +113,7 @@ Public Class MusicListJobsTests
         Assert.Equal(Path.Combine(Dir, "b.mp3"), CStr(players(player.PIndex).再生曲キー("フォルダファイル名")).Replace("\", "/"))
     End Sub
 
-    ' J12: the row-move box takes numbers from 1 to the row count only (a larger one becomes the row count); the
+    ' The row-move box takes numbers from 1 to the row count only (a larger one becomes the row count); the
     ' selection goes before the row of that number, and the selected row's own number moves nothing.
     <Fact>
     Sub MoveRow_NumberIsKeptInRange()
@@ -133,7 +133,7 @@ Public Class MusicListJobsTests
         Assert.Equal(Enumerable.Range(1, Grid.RowCount), Rows.Select(Function(m) m.並び順))
     End Sub
 
-    ' J17: the random view orders the list by ランダム値 with " [ランダム]" in the title; switching it off returns to
+    ' The random view orders the list by ランダム値 with " [ランダム]" in the title; switching it off returns to
     ' the standard order and title.
     <Fact>
     Sub RandomView_AndBack()
@@ -155,7 +155,7 @@ Public Class MusicListJobsTests
         End Try
     End Sub
 
-    ' J18: widths set in the column pop-up reach the grid, and the list's save writes them to M_グリッド列設定.
+    ' Widths set in the column pop-up reach the grid, and the list's save writes them to M_グリッド列設定.
     <Fact>
     Sub ColumnLayout_SavedToGridSettings()
         Load()
@@ -174,7 +174,7 @@ Public Class MusicListJobsTests
         Assert.False(saved.Single(Function(s) s.項目名 = "コメント").表示)
     End Sub
 
-    ' J18: a 列幅 cell opens on its own value above the fresh editor's maximum (100), and a step in the editor reaches
+    ' A 列幅 cell opens on its own value above the fresh editor's maximum (100), and a step in the editor reaches
     ' the row.
     <Fact>
     Sub ColumnLayout_WidthCellOpensOnItsValue()
@@ -191,7 +191,7 @@ Public Class MusicListJobsTests
         Raise(List.DgvSettingMusicList.PanelCtrlRowTop1.Controls("btnDgvSettingMusicList_CtrlRowTop1_キャンセル"), "OnClick", EventArgs.Empty)
     End Sub
 
-    ' J19: the file name (without extension) becomes the Title tag of the selected file, on disk and in the list.
+    ' The file name (without extension) becomes the Title tag of the selected file, on disk and in the list.
     <Fact>
     Sub FileNameToTitle_WritesTheTag()
         Load()
@@ -203,7 +203,7 @@ Public Class MusicListJobsTests
         Assert.Equal("b", Mine.Single(Function(m) m.ファイル名 = "b.mp3").タイトル)
     End Sub
 
-    ' J20: lyrics go to <file>.txt in the option's folder; a file without lyrics is 対象外 and an unreadable one 出力NG.
+    ' Lyrics go to <file>.txt in the option's folder; a file without lyrics is 対象外 and an unreadable one 出力NG.
     <Fact>
     Sub LyricsExport_CountsOkNgAndSkipped()
         Load()
@@ -225,7 +225,7 @@ Public Class MusicListJobsTests
         End Try
     End Sub
 
-    ' J22: the play-count pop-up adds the typed number to the selected rows; "-1" counts one play.
+    ' The play-count pop-up adds the typed number to the selected rows; "-1" counts one play.
     <Fact>
     Sub PlayCount_AddsTheTypedNumber()
         Load()
@@ -243,7 +243,7 @@ Public Class MusicListJobsTests
         Assert.Equal(before + 4, count())
     End Sub
 
-    ' J11 (standard view): once the player's timer marks the playing row "P1", 次に再生 puts the
+    ' In the standard view, once the player's timer marks the playing row "P1", 次に再生 puts the
     ' selection right after it.
     <Fact>
     Sub PlayNext_PutsTheSelectionAfterThePlayingRow()
@@ -268,7 +268,7 @@ Public Class MusicListJobsTests
         End Try
     End Sub
 
-    ' J09 cancel: the progress window's cancel stops the re-read with "キャンセルしました", closes the window and saves
+    ' The progress window's cancel stops the re-read with "キャンセルしました", closes the window and saves
     ' nothing.
     <Fact>
     Sub ReRead_CancelSavesNothing()

@@ -4,7 +4,7 @@ Imports Repository
 Imports SystemCommon
 Imports Xunit
 
-' The music player's jobs (J25-J36) through the player window the start creates, on the silent PresentationCore
+' The music player's jobs through the player window the start creates, on the silent PresentationCore
 ' stand-in; its timers tick while a test runs the message loop (Wait).
 Public Class PlayerJobsTests
 

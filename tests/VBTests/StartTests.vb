@@ -3,7 +3,7 @@ Imports Repository
 Imports WeifenLuo.WinFormsUI.Docking
 Imports Xunit
 
-' Issue 7: the start as the application framework runs it: the splash F0000 saves its load gauge, the main form F0001
+' The start as the application framework runs it: the splash F0000 saves its load gauge, the main form F0001
 ' creates every dock window and shows it in DockPanelMusicMain, with the options read from M_オプション.
 Public Class StartTests
 
@@ -22,7 +22,7 @@ Public Class StartTests
         Next
     End Sub
 
-    ' J01: the splash's Load (as the framework shows it) steps its gauge against the stored working set, then stores
+    ' The splash's Load (as the framework shows it) steps its gauge against the stored working set, then stores
     ' the current one (the process's, which Mono gives; its Environment.WorkingSet is 0). Below the working set the loop
     ' ends at once; above it, it steps until the framework closes the splash, and then ends quietly.
     <Fact>
@@ -53,7 +53,7 @@ Public Class StartTests
         Next
     End Sub
 
-    ' J02: the splash's right-aligned 公式サイト link, pressed in the middle of its box as the mouse does, opens the site
+    ' The splash's right-aligned 公式サイト link, pressed in the middle of its box as the mouse does, opens the site
     ' through the browser stand-in (BROWSER_LOG).
     <Fact>
     Sub Splash_LinkOpensTheSite()
