@@ -62,7 +62,7 @@ Partial Public Class F0003ミュージックリスト
 
 #Region " [ イベント - Form Events ] "
 
-    Private Sub F0001ミュージックリスト_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub F0003ミュージックリスト_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         DA_SQLServer.パラメータ_接続文字列 = Nothing
         DA_SQLServer.DBConnectionOpen()

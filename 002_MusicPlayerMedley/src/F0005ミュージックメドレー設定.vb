@@ -47,7 +47,7 @@ Partial Public Class F0005ミュージックメドレー設定
         Me.Text = Title
     End Sub
 
-    Private Sub F0001ミュージックリスト_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub F0005ミュージックメドレー設定_Load(sender As Object, e As EventArgs) Handles Me.Load
         DA_SQLServer.パラメータ_接続文字列 = Nothing
         DA_SQLServer.DBConnectionOpen()
 

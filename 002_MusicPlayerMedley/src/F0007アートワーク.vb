@@ -131,7 +131,7 @@ Partial Public Class F0007アートワーク
 
     End Sub
 
-    Private Sub F0001ミュージックリスト_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub F0007アートワーク_Load(sender As Object, e As EventArgs) Handles Me.Load
 
     End Sub
 

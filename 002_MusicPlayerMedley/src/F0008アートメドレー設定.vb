@@ -39,7 +39,7 @@ Partial Public Class F0008アートメドレー設定
         Init_初期化処理()
     End Sub
 
-    Private Sub F0001ミュージックリスト_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub F0008アートメドレー設定_Load(sender As Object, e As EventArgs) Handles Me.Load
     End Sub
 
     Private Sub F0008アートメドレー設定_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged

@@ -34,7 +34,7 @@ Public Class F9000情報
     End Sub
 
 
-    Private Sub F0002ミュージックフォルダ管理_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub F9000情報_Load(sender As Object, e As EventArgs) Handles Me.Load
         'データベースへ接続する。
         DA_SQLServer.パラメータ_接続文字列 = Nothing
         DA_SQLServer.DBConnectionOpen()
@@ -132,7 +132,7 @@ Public Class F9000情報
     ''' </summary>
     ''' <param name="sender">送信元</param>
     ''' <param name="e">イベント引数</param>
-    Private Sub F0002ミュージックフォルダ管理_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub F9000情報_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing by the user gives the same Cancel result as the OK button, unless another
         ' handler has already cancelled the close.
         If e.Cancel = False AndAlso e.CloseReason = CloseReason.UserClosing Then
