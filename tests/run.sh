@@ -12,7 +12,7 @@ browser=$(mktemp -d)
 stubs/Browser/xdg-open --install "$browser"
 export PATH="$browser:$PATH" BROWSER_LOG="$browser/opened.log"
 # --- database stand-in (stubs/SqlServerStandIn) ---
-# A fresh database from 001_DataAccess/src/DBMedley.sql on a free loopback port; tests read its connection string from MEDLEY_DB.
+# A fresh database from DataAccess/DBMedley.sql on a free loopback port; tests read its connection string from MEDLEY_DB.
 dotnet build stubs/SqlServerStandIn/SqlServerStandIn.csproj -nologo -v q
 dbdir=$(mktemp -d)
 standin=
@@ -20,7 +20,7 @@ trap 'kill $standin 2>/dev/null; rm -rf "$dbdir" "$browser"' EXIT
 new_database() {
   [ -z "$standin" ] || { kill $standin; wait $standin 2>/dev/null || true; }
   rm -f "$dbdir"/*
-  dotnet stubs/SqlServerStandIn/bin/Debug/SqlServerStandIn.dll --port 0 --db "$dbdir/DBMedley.sqlite" --schema 001_DataAccess/src/DBMedley.sql >"$dbdir/out" &
+  dotnet stubs/SqlServerStandIn/bin/Debug/SqlServerStandIn.dll --port 0 --db "$dbdir/DBMedley.sqlite" --schema DataAccess/DBMedley.sql >"$dbdir/out" &
   standin=$!
   for _ in $(seq 300); do grep -q listening "$dbdir/out" && break; kill -0 $standin; sleep 0.1; done
   export MEDLEY_DB="Data Source=tcp:127.0.0.1,$(grep -o '[0-9]*$' "$dbdir/out");User ID=medley;Password=medley"

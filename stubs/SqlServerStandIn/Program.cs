@@ -1,6 +1,6 @@
 // Stand-in for SQL Server LocalDB, which can't run here (no LocalDB on Linux; Mono's SqlClient refuses it).
 // A small SQL Server: listens on 127.0.0.1, speaks TDS 7.4 to System.Data.SqlClient (no TLS, SQL logins) and keeps
-// the data in a SQLite file, made from the T-SQL schema script (001_DataAccess/src/DBMedley.sql) when missing.
+// the data in a SQLite file, made from the T-SQL schema script (DataAccess/DBMedley.sql) when missing.
 //   dotnet SqlServerStandIn.dll --port 0 --db DBMedley.sqlite --schema DBMedley.sql
 // Prints "listening on 127.0.0.1:<port>" once it accepts connections (port 0 = a free port).
 using System;
