@@ -414,8 +414,7 @@ namespace DataAccess
                 }
 
                 // ジェネリック→datatable変換
-                var dt = new DataTable();
-                dt = SystemCommon.CM_Utility.Convert_IListToDataTable<T>(lstData, true);
+                var dt = SystemCommon.CM_Utility.Convert_IListToDataTable<T>(lstData, true);
 
                 // 引数データ(lstData)チェック
                 if (lstData is null || lstData.Count == 0)

@@ -135,7 +135,6 @@ namespace SystemCommon
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
                 // If creating the folder or file throws, that exception leaves the catch block. The
                 // write is retried once; if it fails again, that exception leaves the catch block.
                 ChkCreate_LogDirFile();
