@@ -86,7 +86,7 @@ Public Class UC_CheckBox
     '-----------------------------------------------------------------------------
     ' マウスが移動した時に発生します。
     '-----------------------------------------------------------------------------
-    Private Sub UC_Button_MouseMoveBefore(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMoveBefore
+    Private Sub UC_CheckBox_MouseMoveBefore(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMoveBefore
         ' MousePosition is the cursor in screen coordinates at the moment this runs, not where the
         ' event was raised.
         Me.MousePointScreen = MousePosition
@@ -110,7 +110,7 @@ Public Class UC_CheckBox
     Public Event MouseMoveBefore(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
     ' マウスが移動した時に発生します。
-    Private Sub UC_Button_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub UC_CheckBox_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         ' Passes the original sender and arguments on unchanged.
         RaiseEvent MouseMoveBefore(sender, e)
     End Sub

@@ -128,16 +128,16 @@ Public Class UC_DataGridViewNumericUpDownCell
         End If
 
         Dim numericUpDownEditingControl As UC_DataGridViewNumericUpDownEditingControl = Nothing
-        Dim cptCalendarColumn As UC_DataGridViewNumericUpDownColumn = Nothing
+        Dim numericUpDownColumn As UC_DataGridViewNumericUpDownColumn = Nothing
 
         ' This is read before the Try. Nothing converts to 0, while DBNull or non-numeric text
         ' throws here and is not caught.
-        Dim dateMemory As Decimal = System.Convert.ToDecimal(Me.Value)
+        Dim savedValue As Decimal = System.Convert.ToDecimal(Me.Value)
 
         Try
             '-- コントロールチェック --
             '1-2
-            cptCalendarColumn = TryCast(Me.OwningColumn, UC_DataGridViewNumericUpDownColumn)
+            numericUpDownColumn = TryCast(Me.OwningColumn, UC_DataGridViewNumericUpDownColumn)
 
             '1-3
             numericUpDownEditingControl = _
@@ -156,15 +156,15 @@ Public Class UC_DataGridViewNumericUpDownCell
                 ' NumericUpDown rejects a Value outside Minimum..Maximum, so the column limits go
                 ' on first and the saved value is set again. For example, 150 fails under the
                 ' default 0..100 but fits a column Maximum of 200.
-                ColumnとCellのユーザーコントロール_プロパティの同期(numericUpDownEditingControl, cptCalendarColumn)
+                ColumnとCellのユーザーコントロール_プロパティの同期(numericUpDownEditingControl, numericUpDownColumn)
                 numericUpDownEditingControl = CType(Me.DataGridView.EditingControl, UC_DataGridViewNumericUpDownEditingControl)
-                numericUpDownEditingControl.Value = dateMemory
+                numericUpDownEditingControl.Value = savedValue
             End If
 
         End Try
 
         '2
-        ColumnとCellのユーザーコントロール_プロパティの同期(numericUpDownEditingControl, cptCalendarColumn)
+        ColumnとCellのユーザーコントロール_プロパティの同期(numericUpDownEditingControl, numericUpDownColumn)
 
     End Sub
     '------------------------

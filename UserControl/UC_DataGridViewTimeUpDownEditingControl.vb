@@ -219,7 +219,7 @@ Public Class UC_DataGridViewTimeUpDownEditingControl
             Return Cursor
         End Get
     End Property
-    Private Sub DateTimePicker1_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
+    Private Sub UC_DataGridViewTimeUpDownEditingControl_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
         ' Only the first GotFocus moves the spinner. Later focuses only increase the count, and a
         ' nonzero count is what turns on the wrap handling in OnValueChanged.
         If intFocusCnt = 0 Then

@@ -38,9 +38,9 @@ Public Class UC_Image_GifAnimation
     Private ReadOnly FrameDelay As Integer = Convert.ToInt32("0x5100", 16) ' Get 0xPropertyTagFrameDelay
 
     ''' <summary>
-    ''' 0x5101 is the GDI+ loop-count property tag, whatever the field name says.
+    ''' 0x5101 is the GDI+ loop-count property tag.
     ''' </summary>
-    Private ReadOnly Frames As Integer = Convert.ToInt32("0x5101", 16)
+    Private ReadOnly LoopCountTag As Integer = Convert.ToInt32("0x5101", 16)
 
     ''' <summary>
     ''' Per-frame timer intervals in milliseconds, indexed 0 to FrameCountMax - 1. Only
@@ -403,19 +403,19 @@ Public Class UC_Image_GifAnimation
         Dim i_Frame As Integer
         ' The WPF decoder is used only to count frames. The GDI+ Bitmap does the selecting and
         ' drawing.
-        Dim bubble_decoder As BitmapDecoder = BitmapDecoder.Create(Me.ImgGifStream, BitmapCreateOptions.PreservePixelFormat, BitmapCacheOption.Default)
+        Dim decoder As BitmapDecoder = BitmapDecoder.Create(Me.ImgGifStream, BitmapCreateOptions.PreservePixelFormat, BitmapCacheOption.Default)
         ' The frames are taken from a copy of the image itself, not read back from the stream: Mono's GIF encoder
         ' (libgdiplus) writes each frame's control flags as 3, which marks palette index 0 transparent, so a
         ' re-encoded GIF read back see-through (Windows' re-encoding hands back the file's own bytes).
         Me.ImgGifBitmap = CType(Me.ImgGif.Clone(), Bitmap)
         Me.Dimension = New FrameDimension(Me.ImgGifBitmap.FrameDimensionsList(0))
-        Me.FrameCountMax = bubble_decoder.Frames.Count
+        Me.FrameCountMax = decoder.Frames.Count
         ReDim FrameDelays(Me.FrameCountMax - 1)
 
         '新しいFrameに含まれる'プロパティ'を取得
         PItemDelay = Me.ImgGifBitmap.GetPropertyItem(Me.FrameDelay)
         PItemLenDelay = PItemDelay.Len
-        PItemLoopCnt = Me.ImgGifBitmap.GetPropertyItem(Me.Frames)
+        PItemLoopCnt = Me.ImgGifBitmap.GetPropertyItem(Me.LoopCountTag)
         PItemLenLoop = PItemLoopCnt.Len
 
         'Frameごとの再生間隔を取得

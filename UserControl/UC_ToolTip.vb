@@ -668,7 +668,7 @@ Public Class UC_ToolTip
     ''' Runs before each draw and fixes the tooltip size. Blocks stack vertically: total width is
     ''' the widest block and total height is the sum of the four block heights.
     ''' </summary>
-    Private Sub ToolTip1_Popup(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PopupEventArgs) Handles Me.Popup
+    Private Sub UC_ToolTip_Popup(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PopupEventArgs) Handles Me.Popup
         カスタムToolTipsWidth = 0
         カスタムToolTipsHeight = 0
 
@@ -842,7 +842,7 @@ Public Class UC_ToolTip
         End Select
 
     End Function
-    Private Sub ToolTip1_Draw(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawToolTipEventArgs) Handles Me.Draw
+    Private Sub UC_ToolTip_Draw(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawToolTipEventArgs) Handles Me.Draw
         ' DrawBackground then paints the BackColor over this fill.
         e.Graphics.Clear(System.Drawing.SystemColors.Info)
         e.DrawBackground()
