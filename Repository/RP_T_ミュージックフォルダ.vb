@@ -18,7 +18,7 @@ Public Class RP_T_ミュージックフォルダ
     ''' 検索
     ''' </summary>
     Public Function Find(
-        Optional 追加条件 As RP_T_ミュージックフォルダ.追加条件 = CType(-1, RP_T_ミュージックフォルダ.追加条件),
+        Optional 追加条件 As RP_T_ミュージックフォルダ.追加条件 = RP_T_ミュージックフォルダ.追加条件.NoCondition,
         Optional trans As IDbTransaction = Nothing
         ) As SystemCommon.SortableBindingList(Of MD_T_ミュージックフォルダ)
 

@@ -70,7 +70,6 @@ Public Class UC_DataGridViewTimeUpDownCell
             End Try
         End If
 
-        Dim datevalue As UC_DataGridViewTimeUpDownColumn = TryCast(OwningColumn, UC_DataGridViewTimeUpDownColumn)
     End Sub
 
 

@@ -95,9 +95,9 @@ Public Class UC_DataGridViewNumericUpDownEditingControl
 
     Public Function EditingControlWantsInputKey(ByVal key As Keys, ByVal dataGridViewWantsInputKey As Boolean) As Boolean Implements IDataGridViewEditingControl.EditingControlWantsInputKey
         Dim result As Boolean = False
-        ' Masking with 65535 drops the Shift, Control and Alt bits, so Shift+Right still matches
+        ' Masking with Keys.KeyCode drops the Shift, Control and Alt bits, so Shift+Right still matches
         ' Keys.Right.
-        Select Case key And 65535
+        Select Case key And Keys.KeyCode
             ' Left, Up and Down return False, so the grid handles them. For example, Up moves to
             ' the row above instead of stepping the value. Only Right stays in the control.
             Case Keys.Left, Keys.Up, Keys.Down

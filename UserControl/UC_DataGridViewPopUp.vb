@@ -149,8 +149,6 @@ Public Partial Class UC_DataGridViewPopUp : Inherits UC_FormContextMenuStrip
             ' Start from the size of the rows and columns the grid currently displays, then add
             ' the edges around it.
             Dim grid表示サイズ As Size = Me.DataGridView.SizeSum_DisplayRowsColumns() 'Grid表示行列のサイズ
-            Dim 画面幅 As Integer = Screen.PrimaryScreen.Bounds.Width
-            Dim 画面高さ As Integer = Screen.PrimaryScreen.Bounds.Height
 
             ' Only edges with a positive size are added, which matches the zero default for a
             ' hidden edge.

@@ -113,9 +113,7 @@ Public Class UC_DataGridViewTimeUpDownEditingControl
                                                 ByVal dataGridViewWantsInputKey As Boolean) As Boolean
         ' The control never claims a key, so the grid keeps handling navigation keys such as Tab
         ' and the arrows.
-        Dim result As Boolean = False
-
-        Return result
+        Return False
     End Function
 
     Public Function GetEditingControlFormattedValue(ByVal context As DataGridViewDataErrorContexts) As Object

@@ -431,7 +431,7 @@ Public Class UC_PictureBox
     Private Function GetFrameDelay(frame As LibAPNG.Frame) As Integer
         fctlChunk = frame.fcTLChunk
         If Not IsNothing(fctlChunk) Then
-            delayNumerator = CType(fctlChunk.DelayNum, UInt16)
+            delayNumerator = fctlChunk.DelayNum
             delayDenominator = If(fctlChunk.DelayDen = 0, FrameDelayDefaultValue, fctlChunk.DelayDen)
             Return CInt((delayNumerator * 1000) / delayDenominator)
         Else
@@ -596,8 +596,7 @@ Public Class UC_PictureBox
             Dim frames As New List(Of Bitmap)()
             Dim delays As New List(Of Tuple(Of UInt16, UInt16))()
             For Each frame As LibAPNG.Frame In clsApng.Frames
-                Dim frameBitmap As Bitmap = GetFrameBitmap(frame)
-                frames.Add(frameBitmap)
+                frames.Add(GetFrameBitmap(frame))
                 ' Delays are kept as the raw numerator and denominator pairs, so the written
                 ' timing matches the source.
                 delays.Add(New Tuple(Of UInt16, UInt16)(frame.fcTLChunk.DelayNum, frame.fcTLChunk.DelayDen))

@@ -65,7 +65,7 @@ Public Class ArtworkJobsTests
     ' F0008 merges on a worker thread: wait until none is pending. Not Wait: its 5 ms steps paint often enough, while
     ' the merge runs, to hit a libgdiplus double free (GdipDeleteRegion) that stops the test process now and then.
     Sub Settle()
-        Dim count = GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", CType(40, Reflection.BindingFlags))
+        Dim count = GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         For n = 1 To 250
             Application.DoEvents()
             Threading.Thread.Sleep(20)
@@ -305,7 +305,7 @@ Public Class ArtworkJobsTests
     Sub UseToggle_ClickAmongSelectedRows()
         Load()
         SelectSong("b.mp3", "c.mp3")
-        Dim grid = Medley.dgvArtMedley, j = MedleyRow("c.mp3"), Used = Function() Medley.lstArtMedleySel.Select(Function(r) CBool(r.使用可否)).ToList
+        Dim grid = Medley.dgvArtMedley, j = MedleyRow("c.mp3"), Used = Function() Medley.lstArtMedleySel.Select(Function(r) r.使用可否).ToList
         grid.CurrentCell = grid.Rows(MedleyRow("b.mp3")).Cells("使用可否")
         grid.SelectAll()
         Dim was = Used()
@@ -405,12 +405,12 @@ Public Class ArtworkJobsTests
         Dim grid = Medley.dgvArtMedley
         Dim all = Function() Medley.lstArtMedleyAll.Where(Function(r) r.フォルダパス = Dir AndAlso {"b.mp3", "c.mp3"}.Contains(r.ファイル名)).Select(Function(r) r.使用可否).ToList
         Dim j = MedleyRow("b.mp3")
-        Dim was = CBool(Medley.lstArtMedleySel(j).使用可否)
+        Dim was = Medley.lstArtMedleySel(j).使用可否
         grid.CurrentCell = grid.Rows(j).Cells("使用可否")
         MoveTo(grid, j, "使用可否")
         Raise(grid, "OnClick", EventArgs.Empty)
         Settle()
-        Assert.Equal(Not was, CBool(Medley.lstArtMedleySel(j).使用可否))
+        Assert.Equal(Not was, Medley.lstArtMedleySel(j).使用可否)
         Assert.Contains(Not was, all())
         grid.SelectAll()
         MoveTo(grid, j, "使用可否", MouseButtons.Right)
@@ -420,7 +420,7 @@ Public Class ArtworkJobsTests
         Raise(box.btnチェックボックス設定, "OnClick", EventArgs.Empty)
         Settle()
         Assert.False(Medley.FormContextMenuStripチェックボックス設定.Visible)
-        Assert.All(Medley.lstArtMedleySel, Sub(r) Assert.False(CBool(r.使用可否)))
+        Assert.All(Medley.lstArtMedleySel, Sub(r) Assert.False(r.使用可否))
         Assert.Equal({False}, all().Distinct)
     End Sub
 

@@ -1,7 +1,7 @@
 Imports Repository
 Imports Xunit
 
-' Repository (004): the base class's SQL literal.
+' Repository: the base class's SQL literal.
 Public Class RepositoryTests
 
     <Fact>

@@ -3,7 +3,7 @@ Imports SystemCommon
 Imports UserControl
 Imports Xunit
 
-' UserControl (003): row drag-and-drop of UC_DataGridView (driven through OnDragDrop as WinForms
+' UserControl: row drag-and-drop of UC_DataGridView (driven through OnDragDrop as WinForms
 ' calls it), UC_TimeUpDown's spin buttons, keys and parsing, and UC_PictureBox's APNG
 ' playback on a small APNG made here.
 Public Class UserControlTests

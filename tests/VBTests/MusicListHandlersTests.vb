@@ -6,9 +6,9 @@ Imports Xunit
 
 ' The music list's joined handlers and the names joined in Import_ミュージックリスト's path, through the
 ' main window as the program starts it, against the database stand-in (MEDLEY_DB, see tests/run.sh).
-Public Class Program002Tests
+Public Class MusicListHandlersTests
 
-    Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "p002_" & Guid.NewGuid.ToString("N"))).FullName & "/"
+    Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "handlers_" & Guid.NewGuid.ToString("N"))).FullName & "/"
 
     ReadOnly List As F0003ミュージックリスト = Main.frmDockミュージックリスト
     ReadOnly Grid As DataGridView = List.dgvMusicList
