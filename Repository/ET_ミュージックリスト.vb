@@ -83,7 +83,6 @@ Public Class ET_ミュージックリスト
     Public Sub New()
         MyBase.New()
         リストID = 0
-        リストID = 0
         リスト名 = String.Empty
         リスト曲ID = 0
         ファイル重複枝番 = 0

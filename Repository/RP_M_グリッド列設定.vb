@@ -236,7 +236,6 @@ Public Class RP_M_グリッド列設定
             If IsNothing(DA_SQLServer) Then
                 DA_SQLServer.パラメータ_接続文字列 = Nothing
                 DA_SQLServer.DBConnectionOpen()
-                DA_SQLServer = DA_SQLServer
             End If
 
             Dim lstData As SortableBindingList(Of MD_M_グリッド列設定) = Find()
@@ -481,7 +480,6 @@ Public Class RP_M_グリッド列設定
                 If IsNothing(DA_SQLServer) Then
                     DA_SQLServer.パラメータ_接続文字列 = Nothing
                     DA_SQLServer.DBConnectionOpen()
-                    DA_SQLServer = DA_SQLServer
                 End If
 
                 Dim trans As IDbTransaction = DA_SQLServer.BeginTransaction()
