@@ -250,7 +250,7 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
         Window_全画面表示()
     End Sub
 
-    Private Sub PictureBox1_DoubleClick(sender As Object, e As EventArgs) Handles picアートワーク.DoubleClick
+    Private Sub picアートワーク_DoubleClick(sender As Object, e As EventArgs) Handles picアートワーク.DoubleClick
         ' The mini-player call is made first; full screen toggles only when it returns False.
         If Not DisplayDocking_ミニプレイヤー() Then
             Window_全画面表示()

@@ -703,11 +703,11 @@ Partial Public Class F0004ミュージックプレイヤー
     End Sub
 
 
-    Private Sub btn巻戻し_Click(sender As Object, e As EventArgs) Handles btn減速再生.Click
+    Private Sub btn減速再生_Click(sender As Object, e As EventArgs) Handles btn減速再生.Click
         Play_曲速度(-0.01)
     End Sub
 
-    Private Sub btn早送り_Click(sender As Object, e As EventArgs) Handles btn倍速再生.Click
+    Private Sub btn倍速再生_Click(sender As Object, e As EventArgs) Handles btn倍速再生.Click
         Play_曲速度(0.01)
     End Sub
 

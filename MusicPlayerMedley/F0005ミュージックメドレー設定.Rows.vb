@@ -72,7 +72,7 @@ Partial Public Class F0005ミュージックメドレー設定
         RowDelete_メドレー設定リスト選択行削除()
     End Sub
 
-    Private Sub dgvMusicList_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvMusicMedley.KeyDown
+    Private Sub dgvMusicMedley_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvMusicMedley.KeyDown
         Select Case e.KeyCode
             Case Keys.Delete
                 ' Handled stops the grid's own Delete handling, so removal goes through the

@@ -8,7 +8,7 @@ Partial Public Class F0005ミュージックメドレー設定
     ''' <summary>
     ''' 【ミュージックメドレー設定】コンボボックス.カスタムアイテム描画処理
     ''' </summary>
-    Private Sub cmb曲一括設定_DrawItem(sender As Object, e As System.Windows.Forms.DrawItemEventArgs) Handles cmbメドレー時間範囲.DrawItem
+    Private Sub cmbメドレー時間範囲_DrawItem(sender As Object, e As System.Windows.Forms.DrawItemEventArgs) Handles cmbメドレー時間範囲.DrawItem
         Call e.DrawBackground()
         Dim cmb As ComboBox = TryCast(sender, ComboBox)
 

@@ -286,7 +286,7 @@ Partial Public Class F0006プレイリスト
 #End Region
 
 #Region "行削除"
-    Private Sub tsmiプレイリスト削除_Click(sender As Object, e As EventArgs) Handles tsmiプレイリストから削除.Click
+    Private Sub tsmiプレイリストから削除_Click(sender As Object, e As EventArgs) Handles tsmiプレイリストから削除.Click
         Call RowDelete_プレイリスト選択行削除()
     End Sub
 

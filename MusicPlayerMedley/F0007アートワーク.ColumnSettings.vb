@@ -392,7 +392,7 @@ Partial Public Class F0007アートワーク
 
     End Sub
 #End Region
-    Private Sub dgvMusicMedley_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvArtWork.CellClick
+    Private Sub dgvArtWork_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvArtWork.CellClick
         ' An empty artwork list exits before CurrentRow is read.
         If CType(Me.dgvArtWork.DataSource, SortableBindingList(Of ET_アートワーク)).Count = 0 Then Exit Sub
 

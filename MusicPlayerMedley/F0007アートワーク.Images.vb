@@ -15,7 +15,7 @@ Partial Public Class F0007アートワーク
     ''' Exports each selected row's picture to the output folder, creating the folder if needed.
     ''' APNG pictures are reported instead of written.
     ''' </summary>
-    Private Sub btn一括出力_アート画像バックアップ出力フォルダ_Click(sender As Object, e As EventArgs) Handles btn一括出力_アート画像出力フォルダ.Click
+    Private Sub btn一括出力_アート画像出力フォルダ_Click(sender As Object, e As EventArgs) Handles btn一括出力_アート画像出力フォルダ.Click
 
         '入力チェック
         '出力アートワーク用フォルダ
@@ -138,7 +138,7 @@ Partial Public Class F0007アートワーク
     ''' On a right click, the header opens column settings, and the artwork column opens the file
     ''' dialog when saving is permitted. Any other column shows the context menu.
     ''' </summary>
-    Private Sub dgvMusicMedley_MouseClick(sender As Object, e As MouseEventArgs) Handles dgvArtWork.MouseClick
+    Private Sub dgvArtWork_MouseClick(sender As Object, e As MouseEventArgs) Handles dgvArtWork.MouseClick
         Select Case e.Button
             Case MouseButtons.Right
                 If dgvArtWork.IsColumnsHeader_MousePoint = True Then

@@ -20,12 +20,12 @@ Partial Public Class F0007アートワーク
 
 
     ''' <summary>
-    ''' EventHandler dgvMusicMedley.CellBeginEdit
+    ''' EventHandler dgvArtWork.CellBeginEdit
     ''' </summary>
     ''' <param name="sender">イベント発生sender</param>
     ''' <param name="e">イベント情報</param>
     ''' <remarks></remarks>
-    Private Sub dgvMusicMedley_CellBeginEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvArtWork.CellBeginEdit
+    Private Sub dgvArtWork_CellBeginEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvArtWork.CellBeginEdit
         ' Every row of the same file is flagged while one of its cells is being edited.
         Dim lst本体アートワーク利用確認用DT = (From rows In lstArtWorkSel
                                                 Where CType(rows.フォルダファイル名, String) = CType(lstArtWorkSel(e.RowIndex).フォルダファイル名, String)
@@ -44,12 +44,12 @@ Partial Public Class F0007アートワーク
     End Sub
 
     ''' <summary>
-    ''' EventHandler dgvMusicMedley.CellEndEdit
+    ''' EventHandler dgvArtWork.CellEndEdit
     ''' </summary>
     ''' <param name="sender">イベント発生sender</param>
     ''' <param name="e">イベント情報</param>
     ''' <remarks></remarks>
-    Private Sub dgvMusicMedley_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles dgvArtWork.CellEndEdit
+    Private Sub dgvArtWork_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles dgvArtWork.CellEndEdit
         Dim lst本体アートワーク利用確認用DT = (From rows In lstArtWorkSel
                                                 Where CType(rows.フォルダファイル名, String) = CType(lstArtWorkSel(e.RowIndex).フォルダファイル名, String)
                                                     ).ToList
@@ -69,7 +69,7 @@ Partial Public Class F0007アートワーク
     ''' </summary>
     ''' <param name="sender">イベント発生sender</param>
     ''' <param name="e">イベント情報</param>
-    Private Sub dgvMusicMedley_Sorted(sender As Object, e As EventArgs) Handles dgvArtWork.Sorted
+    Private Sub dgvArtWork_Sorted(sender As Object, e As EventArgs) Handles dgvArtWork.Sorted
         '再表示
         SetData_選択行の復元()
     End Sub
@@ -186,15 +186,15 @@ Partial Public Class F0007アートワーク
 
     End Sub
 
-    Private Sub tsmiメドレー削除_Click(sender As Object, e As EventArgs) Handles tsmiアートワーク削除.Click
+    Private Sub tsmiアートワーク削除_Click(sender As Object, e As EventArgs) Handles tsmiアートワーク削除.Click
         RowDelete_メドレー設定リスト選択行削除()
     End Sub
 
     ''' <summary>
-    ''' EventHandler dgvMusicList.KeyDown
+    ''' EventHandler dgvArtWork.KeyDown
     ''' </summary>
     ''' <remarks>削除追加</remarks>
-    Private Sub dgvMusicList_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles dgvArtWork.KeyDown
+    Private Sub dgvArtWork_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles dgvArtWork.KeyDown
 
         Select Case e.KeyCode
 
@@ -391,7 +391,7 @@ Partial Public Class F0007アートワーク
         Me.txtアートワーク表示上限数.Text = CType(MainForm.frmDockミュージックリスト.lstMusicListAll.Count, String)
     End Sub
 
-    Private Sub tsmiメドレーモード設定_CheckedChanged(sender As Object, e As EventArgs) Handles tsmiアートワーク一括設定.CheckedChanged
+    Private Sub tsmiアートワーク一括設定_CheckedChanged(sender As Object, e As EventArgs) Handles tsmiアートワーク一括設定.CheckedChanged
         Show_メドレー設定パネル()
     End Sub
     ''' <summary>

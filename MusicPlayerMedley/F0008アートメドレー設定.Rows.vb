@@ -96,11 +96,11 @@ Partial Public Class F0008アートメドレー設定
 
     End Sub
 
-    Private Sub tsmiメドレー削除_Click(sender As Object, e As EventArgs) Handles tsmiアートメドレー削除.Click
+    Private Sub tsmiアートメドレー削除_Click(sender As Object, e As EventArgs) Handles tsmiアートメドレー削除.Click
         RowDelete_メドレー設定リスト選択行削除()
     End Sub
 
-    Private Sub dgvMusicList_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvArtMedley.KeyDown
+    Private Sub dgvArtMedley_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvArtMedley.KeyDown
         Select Case e.KeyCode
             Case Keys.Delete
                 ' Handled stops the grid's own Delete handling, so only the confirmed delete below
@@ -160,7 +160,7 @@ Partial Public Class F0008アートメドレー設定
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub tsmiメドレーモード設定_CheckedChanged(sender As Object, e As EventArgs) Handles tsmiアートワーク一括設定.CheckedChanged
+    Private Sub tsmiアートワーク一括設定_CheckedChanged(sender As Object, e As EventArgs) Handles tsmiアートワーク一括設定.CheckedChanged
         Show_メドレー設定パネル()
     End Sub
 
@@ -216,7 +216,7 @@ Partial Public Class F0008アートメドレー設定
         dgvArtMedley.SelectAll()
     End Sub
 
-    Private Sub btn一括設定_Click(sender As Object, e As EventArgs) Handles btnアートメドレー一括処理.Click
+    Private Sub btnアートメドレー一括処理_Click(sender As Object, e As EventArgs) Handles btnアートメドレー一括処理.Click
 
         ' Only this exact menu text runs the renumbering; any other choice does nothing.
         Select Case cmbアートメドレー一括処理.Text
@@ -254,7 +254,7 @@ Partial Public Class F0008アートメドレー設定
 
     End Sub
 
-    Private Sub dgvMusicMedley_MouseClick(sender As Object, e As MouseEventArgs) Handles dgvArtMedley.MouseClick
+    Private Sub dgvArtMedley_MouseClick(sender As Object, e As MouseEventArgs) Handles dgvArtMedley.MouseClick
         Select Case e.Button
             Case MouseButtons.Left
                 If dgvArtMedley.IsColumnsHeader_MousePoint Then
@@ -398,7 +398,7 @@ Partial Public Class F0008アートメドレー設定
         End Try
     End Sub
 
-    Private Sub dgvArtWork_DragDropBefore(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles dgvArtMedley.DragDropBefore
+    Private Sub dgvArtMedley_DragDropBefore(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles dgvArtMedley.DragDropBefore
         If dgvArtMedley.DragDataFormats.Contains(DataFormats.FileDrop) AndAlso dgvArtMedley.RowCount = 0 Then
             dgvArtMedley.イベント中断 = True
         End If

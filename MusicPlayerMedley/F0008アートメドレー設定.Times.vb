@@ -148,7 +148,7 @@ Partial Public Class F0008アートメドレー設定
     ''' Keep the values from before the edit, so the check can write them back when a new time is
     ''' rejected.
     ''' </summary>
-    Private Sub dgvMusicMedley_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles dgvArtMedley.CellBeginEdit
+    Private Sub dgvArtMedley_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles dgvArtMedley.CellBeginEdit
         '時間内容を記憶
         dgvArtMedley.GetCell(e.RowIndex, "メドレー開始時間_入力前値").Value = dgvArtMedley.GetCell(e.RowIndex, "メドレー開始時間").Value
         dgvArtMedley.GetCell(e.RowIndex, "メドレー開始時間ミリ秒_入力前値").Value = dgvArtMedley.GetCell(e.RowIndex, "メドレー開始時間ミリ秒").Value
@@ -161,7 +161,7 @@ Partial Public Class F0008アートメドレー設定
         Exit Sub
     End Sub
 
-    Private Sub dgvMusicMedley_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles dgvArtMedley.CellEndEdit
+    Private Sub dgvArtMedley_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles dgvArtMedley.CellEndEdit
         lstArtMedleySel.Where(Function(o) o.フォルダファイル名 = dgvArtMedley.GetCell(e.RowIndex, "フォルダファイル名").Value).ToList.ForEach(Sub(s) s.編集中 = False)
         ' Pad the milliseconds to three digits, for example 5 becomes "005".
         dgvArtMedley.GetCell(e.RowIndex, "メドレー開始時間ミリ秒").Value = dgvArtMedley.GetCell(e.RowIndex, "メドレー開始時間ミリ秒").Value.ToString.PadLeft(3, "0"c)
@@ -222,7 +222,7 @@ Partial Public Class F0008アートメドレー設定
 
     End Function
 
-    Private Sub dgvMusicMedley_Sorted(sender As Object, e As EventArgs) Handles dgvArtMedley.Sorted
+    Private Sub dgvArtMedley_Sorted(sender As Object, e As EventArgs) Handles dgvArtMedley.Sorted
         SetData_選択行の復元()
     End Sub
 
