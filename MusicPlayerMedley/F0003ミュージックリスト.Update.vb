@@ -177,12 +177,12 @@ Partial Public Class F0003ミュージックリスト
 
                 If ミュージック.長さ = "00:00:00" Then
                     'VBSシェルアプリケーションを使用して
-                    ミュージック.長さ = folder.GetDetailsOf(fileItem, 27)
+                    ミュージック.長さ = folder.GetDetailsOf(fileItem, CM_Const.ファイルタグ.長さ)
                 End If
                 ' The shell fallback runs only when TagLib reported a zero bitrate, so the text
                 ' must match the format built above.
                 If ミュージック.ビットレート = "0 Kbps" Then
-                    ミュージック.ビットレート = folder.GetDetailsOf(fileItem, 28).Replace("kbps", " Kbps")
+                    ミュージック.ビットレート = folder.GetDetailsOf(fileItem, CM_Const.ファイルタグ.ビットレート).Replace("kbps", " Kbps")
                 End If
 
                 ' New files go to the top of the list. 並び順 still reflects their position in

@@ -183,7 +183,7 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
             End Select
             If IsPause = False Then
                 If Is遅延再生_実施チェック_ミュージックメドレー設定タブ()("遅延再生_実施チェック") = False Then
-                    Player.Item(PIndex).SpeedRatio = 1
+                    Player.Item(PIndex).SpeedRatio = 曲速度.通常速度
                 End If
             End If
         End If
@@ -310,9 +310,9 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
                             TableLayoutPanelBase.SuspendLayout()
                             ' Collapsing rows 1 to 3 hides the title and time, the seek bar, and
                             ' the player and volume bars.
-                            TableLayoutPanelBase.RowStyles.Item(1) = New RowStyle(SizeType.Absolute, 0)
-                            TableLayoutPanelBase.RowStyles.Item(2) = New RowStyle(SizeType.Absolute, 0)
-                            TableLayoutPanelBase.RowStyles.Item(3) = New RowStyle(SizeType.Absolute, 0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.ミュージックタイトル名時間) = New RowStyle(SizeType.Absolute, 0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.シークバー) = New RowStyle(SizeType.Absolute, 0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.プレイヤーコントロール) = New RowStyle(SizeType.Absolute, 0)
                             TableLayoutPanelBase.ResumeLayout()
                         End If
                     End If
@@ -340,10 +340,10 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
                             doc.FloatPane.ResumeLayout()
                             doc.ResumeLayout()
 
-                            ' These heights must match Case 0 in ShowMove_全画面表示時プレイヤーコントロール.
-                            TableLayoutPanelBase.RowStyles.Item(1) = New RowStyle(SizeType.Absolute, 20.0)
-                            TableLayoutPanelBase.RowStyles.Item(2) = New RowStyle(SizeType.Absolute, 24.0)
-                            TableLayoutPanelBase.RowStyles.Item(3) = New RowStyle(SizeType.Absolute, 44.0)
+                            ' These heights must match the 通常表示 case of ShowMove_全画面表示時プレイヤーコントロール.
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.ミュージックタイトル名時間) = New RowStyle(SizeType.Absolute, 20.0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.シークバー) = New RowStyle(SizeType.Absolute, 24.0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.プレイヤーコントロール) = New RowStyle(SizeType.Absolute, 44.0)
 
 
                         End If
@@ -368,36 +368,35 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
     Public Sub ShowMove_全画面表示時プレイヤーコントロール()
         With True
             Select Case ウィンドウ状態
-                ' 通常表示 has no case here; its row heights come from Window_全画面表示.
-                Case 0
-                    TableLayoutPanelBase.RowStyles.Item(1) = New RowStyle(SizeType.Absolute, 20.0)
-                    TableLayoutPanelBase.RowStyles.Item(2) = New RowStyle(SizeType.Absolute, 24.0)
-                    TableLayoutPanelBase.RowStyles.Item(3) = New RowStyle(SizeType.Absolute, 44.0)
+                Case ウィンドウ状態値.通常表示
+                    TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.ミュージックタイトル名時間) = New RowStyle(SizeType.Absolute, 20.0)
+                    TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.シークバー) = New RowStyle(SizeType.Absolute, 24.0)
+                    TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.プレイヤーコントロール) = New RowStyle(SizeType.Absolute, 44.0)
                 Case ウィンドウ状態値.全画面表示
                     Select Case tsmiプレイヤーコントロール表示.Checked
                         Case False
-                            TableLayoutPanelBase.RowStyles.Item(1) = New RowStyle(SizeType.Absolute, 0.0)
-                            TableLayoutPanelBase.RowStyles.Item(2) = New RowStyle(SizeType.Absolute, 0.0)
-                            TableLayoutPanelBase.RowStyles.Item(3) = New RowStyle(SizeType.Absolute, 0.0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.ミュージックタイトル名時間) = New RowStyle(SizeType.Absolute, 0.0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.シークバー) = New RowStyle(SizeType.Absolute, 0.0)
+                            TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.プレイヤーコントロール) = New RowStyle(SizeType.Absolute, 0.0)
                         Case True
                             Me.DoubleBuffered = True
                             ' Grows row 1 by 4 px per step up to 20, refreshing each time so the
                             ' growth is drawn. The loop holds the UI thread until it finishes.
                             For i As Single = 0.0 To 5.0
-                                TableLayoutPanelBase.RowStyles.Item(1) = New RowStyle(SizeType.Absolute, i * 4)
+                                TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.ミュージックタイトル名時間) = New RowStyle(SizeType.Absolute, i * 4)
                                 pnlミュージックタイトル名時間.Refresh()
                             Next
                             ' i * 4 is exact in Single, so this equality holds once row 1 reaches
                             ' 20. Rows 2 and 3 then follow in turn, up to 24 and 44.
-                            If TableLayoutPanelBase.RowStyles.Item(1).Height = 20.0 Then
+                            If TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.ミュージックタイトル名時間).Height = 20.0 Then
                                 For i As Single = 0.0 To 6.0
-                                    TableLayoutPanelBase.RowStyles.Item(2) = New RowStyle(SizeType.Absolute, i * 4)
+                                    TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.シークバー) = New RowStyle(SizeType.Absolute, i * 4)
                                     pnlシークバー.Refresh()
                                 Next
                             End If
-                            If TableLayoutPanelBase.RowStyles.Item(2).Height = 24.0 Then
+                            If TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.シークバー).Height = 24.0 Then
                                 For i As Single = 0.0 To 11.0
-                                    TableLayoutPanelBase.RowStyles.Item(3) = New RowStyle(SizeType.Absolute, i * 4)
+                                    TableLayoutPanelBase.RowStyles.Item(TableLayoutPanelBaseIndex.プレイヤーコントロール) = New RowStyle(SizeType.Absolute, i * 4)
                                     pnlPlayerBar.Refresh()
                                     pnlボリュームコントロール.Refresh()
                                 Next

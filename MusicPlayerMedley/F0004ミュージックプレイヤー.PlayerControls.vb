@@ -704,11 +704,11 @@ Partial Public Class F0004ミュージックプレイヤー
 
 
     Private Sub btn減速再生_Click(sender As Object, e As EventArgs) Handles btn減速再生.Click
-        Play_曲速度(-0.01)
+        Play_曲速度(曲速度.減速値)
     End Sub
 
     Private Sub btn倍速再生_Click(sender As Object, e As EventArgs) Handles btn倍速再生.Click
-        Play_曲速度(0.01)
+        Play_曲速度(曲速度.倍速値)
     End Sub
 
     Public Sub Play_曲速度(ByVal dbl速度 As Double)

@@ -211,7 +211,7 @@ Partial Public Class F0004ミュージックプレイヤー
                 Me.UC_ToolTip1.Item(cIdx).タイトル_Value = Me.strToolTip1.ToString
 
                 Me.strToolTip1.Clear()
-                Me.strToolTip1.AppendLine("通常速度は[1.00]で、１回押すごとに[" & (-0.01).ToString & "]ずつ減速再生します。")
+                Me.strToolTip1.AppendLine("通常速度は[1.00]で、１回押すごとに[" & 曲速度.減速値.ToString & "]ずつ減速再生します。")
                 Me.strToolTip1.AppendLine("速度最小値の、[" & (0.0).ToString("0.00") & "]まで減速できます。")
                 Me.strToolTip1.AppendLine("※速度を上げたい場合は、「倍速再生」を押してください。")
                 Me.strToolTip1.AppendLine("※減速再生ボタンの、右クリックメニューより１回押すごとの速度設定が可能です。")
@@ -233,7 +233,7 @@ Partial Public Class F0004ミュージックプレイヤー
                 Me.UC_ToolTip1.Item(cIdx).タイトル_Value = Me.strToolTip1.ToString
 
                 Me.strToolTip1.Clear()
-                Me.strToolTip1.AppendLine("通常速度は[1.00]で、１回押すごとに[" & (0.01).ToString & "]ずつ倍速再生します。")
+                Me.strToolTip1.AppendLine("通常速度は[1.00]で、１回押すごとに[" & 曲速度.倍速値.ToString & "]ずつ倍速再生します。")
                 Me.strToolTip1.AppendLine("速度最高値の、[" & (3.0).ToString("0.00") & "]まで倍速できます。")
                 Me.strToolTip1.AppendLine("※速度を下げたい場合は、「減速再生」を押してください。")
                 Me.strToolTip1.AppendLine("※倍速再生ボタンの、右クリックメニューより１回押すごとの速度設定が可能です。")

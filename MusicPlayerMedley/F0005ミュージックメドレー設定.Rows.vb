@@ -222,15 +222,15 @@ Partial Public Class F0005ミュージックメドレー設定
                     ' Content wider than the client area shows a scrollbar, and the panel row
                     ' grows by the scrollbar size to keep the 56-pixel controls visible.
                     If pnlメドレーモード設定.ClientSize.Width < pnlメドレーモード設定.DisplayRectangle.Size.Width Then
-                        rowStyle2 = New RowStyle(SizeType.Absolute, 56 + SystemInformation.VerticalScrollBarWidth)
+                        rowStyle2 = New RowStyle(SizeType.Absolute, TableLayoutPanelBaseClass.Height.メドレーモード設定 + SystemInformation.VerticalScrollBarWidth)
                     Else
-                        rowStyle2 = New RowStyle(SizeType.Absolute, 56)
+                        rowStyle2 = New RowStyle(SizeType.Absolute, TableLayoutPanelBaseClass.Height.メドレーモード設定)
                     End If
-                    TableLayoutPanelBase.RowStyles(1) = rowStyle2
+                    TableLayoutPanelBase.RowStyles(TableLayoutPanelBaseClass.Index.メドレーモード設定) = rowStyle2
                     Exit Sub
                 Case Else
                     ' A height of 0 hides the settings row.
-                    TableLayoutPanelBase.RowStyles(1) = New RowStyle(SizeType.Absolute, 0)
+                    TableLayoutPanelBase.RowStyles(TableLayoutPanelBaseClass.Index.メドレーモード設定) = New RowStyle(SizeType.Absolute, 0)
             End Select
         End If
     End Sub

@@ -429,29 +429,29 @@ Partial Public Class F0007アートワーク
                 Select Case tsmiアートワーク一括設定.Checked
                     Case False
                         ' Height 0 hides the panel row.
-                        Me.TableLayoutPanelBase.RowStyles(1) = New RowStyle(SizeType.Absolute, 0)
+                        Me.TableLayoutPanelBase.RowStyles(TableLayoutPanelBaseClass.Index.アート画像一括設定) = New RowStyle(SizeType.Absolute, 0)
                     Case trueResultCount
                         ' Content wider than the client area brings a horizontal scroll bar, so
                         ' its thickness is added. For example, with a 17 px scroll bar the row
                         ' becomes 36 + 17 = 53.
                         If pnlメドレーモード設定.ClientSize.Width < pnlメドレーモード設定.DisplayRectangle.Size.Width Then
-                            stl = New RowStyle(SizeType.Absolute, 36 + SystemInformation.VerticalScrollBarWidth)
+                            stl = New RowStyle(SizeType.Absolute, TableLayoutPanelBaseClass.Height.アート画像一括設定 + SystemInformation.VerticalScrollBarWidth)
                         Else
-                            stl = New RowStyle(SizeType.Absolute, 36)
+                            stl = New RowStyle(SizeType.Absolute, TableLayoutPanelBaseClass.Height.アート画像一括設定)
                         End If
                         Me.TableLayoutPanelBase.RowStyles(1) = stl
                 End Select
 
                 Select Case tsmi表示_アートワーク表示上限数.Checked
                     Case False
-                        Me.TableLayoutPanelBase.RowStyles(2) = New RowStyle(SizeType.Absolute, 0)
+                        Me.TableLayoutPanelBase.RowStyles(TableLayoutPanelBaseClass.Index.アートワーク表示パフォーマンス設定) = New RowStyle(SizeType.Absolute, 0)
                     Case trueResultCount
                         If pnlミュージックリスト選択表示上限数.ClientSize.Width < pnlミュージックリスト選択表示上限数.DisplayRectangle.Size.Width Then
-                            stl = New RowStyle(SizeType.Absolute, 36 + SystemInformation.VerticalScrollBarWidth)
+                            stl = New RowStyle(SizeType.Absolute, TableLayoutPanelBaseClass.Height.アートワーク表示パフォーマンス設定 + SystemInformation.VerticalScrollBarWidth)
                         Else
-                            stl = New RowStyle(SizeType.Absolute, 36)
+                            stl = New RowStyle(SizeType.Absolute, TableLayoutPanelBaseClass.Height.アートワーク表示パフォーマンス設定)
                         End If
-                        Me.TableLayoutPanelBase.RowStyles(2) = stl
+                        Me.TableLayoutPanelBase.RowStyles(TableLayoutPanelBaseClass.Index.アートワーク表示パフォーマンス設定) = stl
                 End Select
             End If
         Finally
