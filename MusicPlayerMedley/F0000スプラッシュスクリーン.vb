@@ -13,7 +13,7 @@ Public NotInheritable Class F0000スプラッシュスクリーン
     Delegate Sub lblMessage(strパーセンテージ As String)
 
     Private Sub SetMessage(strパーセンテージ As String)
-        Message.Text = strパーセンテージ.ToString + "% 読み込みました"
+        Message.Text = strパーセンテージ + "% 読み込みました"
     End Sub
 
     Function UpDate_オプション設定() As Boolean

@@ -45,15 +45,13 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
         ' ms it sets the step; otherwise a fixed 5000 is used. Example: a 60000 ms section, rate
         ' 0.1, slider 80 and a 100 ms timer give 6000 / 0.1 = 60000 ms, which is 60 s. The step is
         ' then 0.8 / 60 ≈ 0.0133 volume per tick.
-        If CInt(CDbl((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIndex).音声フェード率)) > 3000 Then
-            Dim _測 = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(CInt((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIndex).音声フェード率) / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
-            _音声フェード率1 = _測
+        If CInt((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIndex).音声フェード率) > 3000 Then
+            _音声フェード率1 = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(CInt((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIndex).音声フェード率) / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
         Else
             ' Example for the fixed length: a 100 ms timer gives 5000 / 0.1 = 50000 ms, which is
             ' 50 s, so slider 80 gives a step of 0.016. A timer interval of 0 makes the quotient
             ' infinite, and CInt then throws OverflowException.
-            Dim _測 = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(5000 / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
-            _音声フェード率1 = _測
+            _音声フェード率1 = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(5000 / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
         End If
         If _音声フェード率1 < 0 Then
             If _音声フェード率1 < -0.01 Then
@@ -64,22 +62,22 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
         End If
         ' Volume is lowered only while the player is at most one step above the slider level. A
         ' louder track is not faded by this call.
-        If (gtbボリュームコントロール.Value / 100) >= CDbl(Player(PIdxInsCnt).Volume) - _音声フェード率1 Then
+        If (gtbボリュームコントロール.Value / 100) >= Player(PIdxInsCnt).Volume - _音声フェード率1 Then
             ' Near zero the step is scaled down by band. For example, a step of 1.5 takes 1.5 /
             ' 100 * 5 = 0.075. Steps of 0.1 or less match no band and take nothing here.
-            If CDbl(Player(PIdxInsCnt).Volume) <= 0.01 Then
+            If Player(PIdxInsCnt).Volume <= 0.01 Then
                 Select Case True
-                    Case CDbl(_音声フェード率1) > 3
+                    Case _音声フェード率1 > 3
                         Player(PIdxInsCnt).Volume -= _音声フェード率1 / 300 * 5
-                    Case CDbl(_音声フェード率1) > 1
+                    Case _音声フェード率1 > 1
                         Player(PIdxInsCnt).Volume -= _音声フェード率1 / 100 * 5
-                    Case CDbl(_音声フェード率1) > 0.75
+                    Case _音声フェード率1 > 0.75
                         Player(PIdxInsCnt).Volume -= _音声フェード率1 / 75 * 5
-                    Case CDbl(_音声フェード率1) > 0.5
+                    Case _音声フェード率1 > 0.5
                         Player(PIdxInsCnt).Volume -= _音声フェード率1 / 50 * 5
-                    Case CDbl(_音声フェード率1) > 0.25
+                    Case _音声フェード率1 > 0.25
                         Player(PIdxInsCnt).Volume -= _音声フェード率1 / 25 * 5
-                    Case CDbl(_音声フェード率1) > 0.1
+                    Case _音声フェード率1 > 0.1
                         Player(PIdxInsCnt).Volume -= _音声フェード率1 / 10 * 5
                 End Select
             Else
@@ -88,14 +86,14 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
         End If
         ' This runs after the block above, so a volume at or below 0.01 loses the full step on top
         ' of any banded step in the same call.
-        If CDbl(Player(PIdxInsCnt).Volume) <= 0.01 Then
+        If Player(PIdxInsCnt).Volume <= 0.01 Then
             Player(PIdxInsCnt).Volume -= _音声フェード率1
         End If
         With Player(PIdxInsCnt).NaturalDuration.HasTimeSpan
         End With
         ' Stop, Close and clearing the fade flag happen together once volume reaches 0. With a
         ' slider value of 0 the step is 0, so this is reached only if volume is already 0.
-        If CDbl(Player(PIdxInsCnt).Volume) <= 0 Then
+        If Player(PIdxInsCnt).Volume <= 0 Then
             Player(PIdxInsCnt).Stop()
             Player(PIdxInsCnt).Close()
             Player(PIdxInsCnt).フェード処理中フラグ = False

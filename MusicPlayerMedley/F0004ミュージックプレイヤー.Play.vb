@@ -174,10 +174,10 @@ Partial Public Class F0004ミュージックプレイヤー
                 Dim rand_c_right As String = r.Next(60)
                 ' The last digit of a value from 0 to 59 becomes the rate, e.g. 47 gives "7" and
                 ' 0.07.
-                Dim rand_f_left_rate As Double = CDbl(rand_f_left.Substring(rand_f_left.ToString().Length - 1, 1)) / 100
-                Dim rand_f_right_rate As Double = CDbl(rand_f_right.Substring(rand_f_right.ToString().Length - 1, 1)) / 100
-                Dim rand_c_left_rate As Double = CDbl(rand_c_left.Substring(rand_c_left.ToString().Length - 1, 1)) / 100
-                Dim rand_c_right_rate As Double = CDbl(rand_c_right.Substring(rand_c_right.ToString().Length - 1, 1)) / 100
+                Dim rand_f_left_rate As Double = CDbl(rand_f_left.Substring(rand_f_left.Length - 1, 1)) / 100
+                Dim rand_f_right_rate As Double = CDbl(rand_f_right.Substring(rand_f_right.Length - 1, 1)) / 100
+                Dim rand_c_left_rate As Double = CDbl(rand_c_left.Substring(rand_c_left.Length - 1, 1)) / 100
+                Dim rand_c_right_rate As Double = CDbl(rand_c_right.Substring(rand_c_right.Length - 1, 1)) / 100
                 'フェードイン決定値:0.00～0.09
                 'フェードアウト決定値:0.00～0.09
                 'カット　決定値:0.00～0.09

@@ -159,7 +159,7 @@ Partial Public Class F0005ミュージックメドレー設定
                     ' Columns with no row of the same メンバ名 keep their current position, width and
                     ' visibility.
                     Dim rst = From rs In lstGrid
-                              Where CType(col, DataGridViewColumn).Name = rs.メンバ名
+                              Where col.Name = rs.メンバ名
 
                     rst.ToList.ForEach(
                     Sub(rs)

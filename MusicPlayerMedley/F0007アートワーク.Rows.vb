@@ -28,7 +28,7 @@ Partial Public Class F0007アートワーク
     Private Sub dgvArtWork_CellBeginEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvArtWork.CellBeginEdit
         ' Every row of the same file is flagged while one of its cells is being edited.
         Dim lst本体アートワーク利用確認用DT = (From rows In lstArtWorkSel
-                                                Where CType(rows.フォルダファイル名, String) = CType(lstArtWorkSel(e.RowIndex).フォルダファイル名, String)
+                                                Where rows.フォルダファイル名 = lstArtWorkSel(e.RowIndex).フォルダファイル名
                                                     ).ToList
 
         lst本体アートワーク利用確認用DT.ForEach(Sub(s) s.編集中 = True)
@@ -51,7 +51,7 @@ Partial Public Class F0007アートワーク
     ''' <remarks></remarks>
     Private Sub dgvArtWork_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles dgvArtWork.CellEndEdit
         Dim lst本体アートワーク利用確認用DT = (From rows In lstArtWorkSel
-                                                Where CType(rows.フォルダファイル名, String) = CType(lstArtWorkSel(e.RowIndex).フォルダファイル名, String)
+                                                Where rows.フォルダファイル名 = lstArtWorkSel(e.RowIndex).フォルダファイル名
                                                     ).ToList
 
         lst本体アートワーク利用確認用DT.ForEach(Sub(s) s.編集中 = False)
@@ -129,7 +129,7 @@ Partial Public Class F0007アートワーク
         ' Rows added by AddRow_アート追加 keep -1 and stay out until then.
         dt_Source_merged = SystemCommon.CM_Utility.Convert_IListToDataTable(
                             (From ET In lstArtWorkSel
-                                Where DirectCast(ET, Repository.MD_T_アートワーク).アートINDEX <> -1 Or CType(ET, ET_アートワーク).削除フラグ = True
+                                Where DirectCast(ET, Repository.MD_T_アートワーク).アートINDEX <> -1 Or ET.削除フラグ = True
                             ).ToList, False
                         )
 

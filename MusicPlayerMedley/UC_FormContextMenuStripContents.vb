@@ -1087,7 +1087,7 @@ Public Class UC_FormContextMenuStripContents
                 txtファイルタグ設定.Text = strCellData
                 ' Starting the selection at the text length places the caret at the end. The
                 ' length is clipped to what remains.
-                txtファイルタグ設定.Select(txtファイルタグ設定.Text.ToString.Length, txtファイルタグ設定.Text.ToString.Length)
+                txtファイルタグ設定.Select(txtファイルタグ設定.Text.Length, txtファイルタグ設定.Text.Length)
                 txtファイルタグ設定.Focus()
 
             ' blnEditAllMode is always True, so this case is the checked, list-selection path.
@@ -1108,7 +1108,7 @@ Public Class UC_FormContextMenuStripContents
 
                 '編集前のセル内容を設定
                 txtcmbファイルタグ設定.Text = strCellData
-                txtcmbファイルタグ設定.Select(txtcmbファイルタグ設定.Text.ToString.Length, txtcmbファイルタグ設定.Text.ToString.Length)
+                txtcmbファイルタグ設定.Select(txtcmbファイルタグ設定.Text.Length, txtcmbファイルタグ設定.Text.Length)
                 txtcmbファイルタグ設定.Focus()
         End Select
 
