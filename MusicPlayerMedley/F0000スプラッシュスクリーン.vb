@@ -163,8 +163,6 @@ Public NotInheritable Class F0000スプラッシュスクリーン
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
 
-            'デスクトップの領域を取得する
-            Dim ss = Screen.PrimaryScreen.Bounds
 
             ' The form moves by the cursor's offset from the point grabbed on mouse down.
             Me.Left = Me.Left + e.X - Me.pnlMain_MousePointX

@@ -391,7 +391,7 @@ Public Class F0002ミュージックフォルダ
         End If
 
         'T_ミュージックフォルダ更新
-        Dim int更新件数 As Boolean = Me.UpDate_T_ミュージックフォルダ()
+        Me.UpDate_T_ミュージックフォルダ()
 
         'ダイアログ結果をセットし、閉じる
         Me.DialogResult = DialogResult.OK

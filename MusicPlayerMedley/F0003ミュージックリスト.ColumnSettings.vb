@@ -35,7 +35,6 @@ Partial Public Class F0003ミュージックリスト
             sbMSG.AppendLine("　「列順元値」をヘッダクリックソートすることで")
             sbMSG.AppendLine("　「列順」を変更前（画面表示前）に戻せます。")
             .Text = sbMSG.ToString
-            Dim sz As Size = TextRenderer.MeasureText(lblDgvSettingMusicList_CtrlRowTop1.Text, lblDgvSettingMusicList_CtrlRowTop1.Font)
         End With
         With btnDgvSettingMusicList_CtrlRowTop1_キャンセル
             .Name = NameOf(btnDgvSettingMusicList_CtrlRowTop1_キャンセル)
@@ -87,7 +86,6 @@ Partial Public Class F0003ミュージックリスト
         End With
 
 
-        Dim sbMsg2 As New StringBuilder
 
 
         ' The upper bound is read once. Swapping the 列幅 column with RemoveAt and Insert at the

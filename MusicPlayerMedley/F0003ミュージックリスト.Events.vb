@@ -61,7 +61,6 @@ Partial Public Class F0003ミュージックリスト
             End If
 
             'メドレーの状態を確認する。
-            Dim intPIndex As Integer = MainForm.frmDockミュージックプレイヤー.PIndex
             MainForm.frmDockミュージックプレイヤー.btn再生.Checked = True
 
             'アクティブリスト情報の設定
@@ -150,7 +149,6 @@ Partial Public Class F0003ミュージックリスト
         dgvMusicList.DataSource = lstミュージックリスト
 
         'アクティブリスト情報の設定
-        Dim intPIndex As Integer = MainForm.frmDockミュージックプレイヤー.PIndex
         ' The player is handed the new order only when this list is the active one, together with
         ' the playing row's index.
         If MainForm.frmDockミュージックプレイヤー.アクティブリスト = Title Then

@@ -262,7 +262,6 @@ Partial Public Class F0003ミュージックリスト
         'キーボード入力-インクリメント検索
         dgvMusicList.U_Search_キー入力検索使用 = True
 
-        Dim strToolTipText As New StringBuilder
         For Index As Integer = 0 To dgvMusicList.ColumnCount - 1
             With dgvMusicList
                 ' Every column is read-only; values change only through the popups.

@@ -172,7 +172,6 @@ Partial Public Class F0003ミュージックリスト
                 ' and the table is never left empty.
                 Dim objTran As IDbTransaction = DA_SQLServer.BeginTransaction
                 Try
-                    Dim lstDatakey As Dictionary(Of String, String) = New Dictionary(Of String, String)
                     '★既存データを削除
                     T_ミュージック.Delete_T_ミュージック(objTran)
                     '★データのBulk

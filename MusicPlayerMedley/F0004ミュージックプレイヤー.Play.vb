@@ -241,7 +241,6 @@ Partial Public Class F0004ミュージックプレイヤー
     lstData As SortableBindingList(Of ET_ミュージックリスト),
     int選択行 As Integer)
 
-    Dim ins = MainForm.frmDockミュージックプレイヤー.PIndex
     MainForm.frmDockミュージックプレイヤー.アクティブリスト = strName
     Dim temp再生リスト As New SortableBindingList(Of ET_ミュージックリスト)
 

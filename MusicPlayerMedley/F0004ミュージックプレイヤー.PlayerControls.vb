@@ -625,7 +625,6 @@ Partial Public Class F0004ミュージックプレイヤー
     Public Sub Play_曲移動(ByVal int曲移動方法 As 曲移動方法,
                           Optional 任意行 As Integer = -1)
 
-        Dim intBeforeリスト選択行 As Integer = 再生リスト選択行
 
         IsPause = False
 

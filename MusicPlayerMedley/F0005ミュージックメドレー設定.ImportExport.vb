@@ -219,7 +219,6 @@ Partial Public Class F0005ミュージックメドレー設定
                         '       注）ファイル重複枝番の採番ルール　
                         '       　　既存データの最後のファイル重複枝番を取得
                         Dim intLastGroupIDB As Integer = MainForm.frmDockプレイリスト.lstPlayListAll.Select(Function(c) c.リストID).DefaultIfEmpty.Max
-                        Dim intLastSubGroupIDB As Integer = 0
 
                         '       　　取込データのグループID
                         lstImportData.OrderBy(Function(groupIDB) groupIDB.リストID).ToList.ForEach(

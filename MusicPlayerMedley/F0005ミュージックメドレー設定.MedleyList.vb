@@ -135,7 +135,6 @@ Partial Public Class F0005ミュージックメドレー設定
         strMsg.AppendLine("　「列順」を変更前（画面表示前）に戻せます。")
         lblDgvSettingMusicMedley_CtrlRowTop1.Text = strMsg.ToString
 
-        Dim size = TextRenderer.MeasureText(lblDgvSettingMusicMedley_CtrlRowTop1.Text, lblDgvSettingMusicMedley_CtrlRowTop1.Font)
 
         btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル.Name = "btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル"
         btnDgvSettingMusicMedley_CtrlRowTop1_キャンセル.Text = "キャンセル"
@@ -189,7 +188,6 @@ Partial Public Class F0005ミュージックメドレー設定
             .DataSource = New SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)
         End With
 
-        Dim sb As New StringBuilder()
         ' Replacing a column keeps the same index, so the column count and the loop bounds do not
         ' change.
         For intpt As Integer = 0 To Me.DgvSettingMusicMedley.DataGridView.ColumnCount - 1

@@ -335,7 +335,6 @@ Partial Public Class F0006プレイリスト
 
                     If dgvPlayList.DataSource(dgvPlayList.CurrentRow.Index).ファイル状態区分 = "×" Then Exit Sub
 
-                    Dim intPIndex As Integer = .frmDockミュージックプレイヤー.PIndex
 
                     .frmDockミュージックプレイヤー.btn再生.Checked = True
 
@@ -421,7 +420,6 @@ Partial Public Class F0006プレイリスト
         Merge_PlayListAll()
         'ミュージックプレイヤーのアクティブリスト取得(20200815)
         With MainForm.frmDockミュージックプレイヤー
-            Dim intPIndex As Integer = .PIndex
             ' The player's active list is updated only when it is playing this playlist, so
             ' re-sorting here leaves another playing list alone.
             If .アクティブリスト = F0006プレイリスト.Title Then

@@ -34,7 +34,6 @@ Partial Public Class F0007アートワーク
             str定型文.AppendLine("　「列順」を変更前（画面表示前）に戻せます。")
 
             .Text = str定型文.ToString
-            Dim calcSize As Size = TextRenderer.MeasureText(.Text, .Font)
         End With
 
         'ボタン_キャンセル
@@ -90,7 +89,6 @@ Partial Public Class F0007アートワーク
         '----------------------------------------------------------------
         Me.DgvSettingMusicMedley.DataGridView.DataSource = New SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)
 
-        Dim str定型文_Clm As New System.Text.StringBuilder
 
         '----- 項目列 -----
         '列設定

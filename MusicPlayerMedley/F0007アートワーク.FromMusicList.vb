@@ -26,7 +26,6 @@ Partial Public Class F0007アートワーク
         End If
 
         Dim lstArtWorks_選曲リスト = New SortableBindingList(Of ET_アートワーク)
-        Dim lstArtWorks_選択中 = New SortableBindingList(Of ET_アートワーク)
 
         If IsNothing(lstArtWorkAll) = False Then
             If SelectedRows.Count > 0 Then

@@ -244,7 +244,6 @@ Partial Public Class F0008アートメドレー設定
         ' The loop below then styles or replaces those columns.
         Dgvアートワーク選択リスト.DataGridView.DataSource = New SortableBindingList(Of ET_アートワーク選択リスト)
 
-        Dim tmpStrMsg As New Text.StringBuilder
         Dim tmpDGVImageColumn_Artwork As DataGridViewImageColumn
         Dim tmpColumn_ArtSelect As DataGridViewButtonColumn
 

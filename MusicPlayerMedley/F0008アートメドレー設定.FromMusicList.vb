@@ -197,7 +197,6 @@ Partial Public Class F0008アートメドレー設定
         ' The loop below finds them by those names.
         DgvSettingMusicMedley.DataGridView.DataSource = New SystemCommon.SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)
 
-        Dim sb2 As New StringBuilder
         For i As Integer = 0 To DgvSettingMusicMedley.DataGridView.ColumnCount - 1
             ' The generated width column is swapped for a numeric up-down column at the same
             ' index. Index i stays valid, and the checks below apply to the new column. Widths are

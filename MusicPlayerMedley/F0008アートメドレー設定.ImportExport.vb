@@ -207,8 +207,6 @@ Partial Public Class F0008アートメドレー設定
                         ' below.
                         lstData.InsertRange(0, lstRecTarget)
                         'Where・Find・Sort関数を使ってデータ検索・整列
-                        Dim strFileName As String = ""
-                        Dim intMedleyNo As Integer = 0
                         ' The sort compares the joined strings as text, so start times are ordered
                         ' by their string form.
                         Dim tmpResult = lstData.OrderBy(Function(f) f.フォルダパス & "_" & f.ファイル名 & "_" & f.メドレー開始時間 & "_" & f.メドレー開始時間ミリ秒).ToList

@@ -230,7 +230,6 @@ Partial Public Class F0008アートメドレー設定
                 lstフォルダファイル名 = lstフォルダファイル名.Distinct.ToList
 
                 Dim intメドレー番号 = 0
-                Dim str想定メドレー終了時間 = ""
 
                 Dim lst0 = (From item In lstArtMedleySel
                             Where lstフォルダファイル名.Contains(item.フォルダファイル名)).ToList
