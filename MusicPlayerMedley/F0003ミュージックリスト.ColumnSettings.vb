@@ -292,9 +292,7 @@ Partial Public Class F0003ミュージックリスト
 
     Private Sub btnDgvSettingMusicList_CtrlRowTop1_設定_Click(sender As Object, e As EventArgs)
         DgvSettingMusicList.Visible = False
-        Dim lstDataGridViewSetColSort As New SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)()
-
-        lstDataGridViewSetColSort = CType(DgvSettingMusicList.DataGridView.DataSource, SortableBindingList(Of ET_グリッド設定_表示非表示ソート順))
+        Dim lstDataGridViewSetColSort As SortableBindingList(Of ET_グリッド設定_表示非表示ソート順) = CType(DgvSettingMusicList.DataGridView.DataSource, SortableBindingList(Of ET_グリッド設定_表示非表示ソート順))
         ' Builds a new ordered list, so the bound list's rows keep their order.
         lstDataGridViewSetColSort = New SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)(lstDataGridViewSetColSort.OrderBy(Function(o) o.メンバ順).ToList)
 

@@ -40,8 +40,7 @@ Partial Public Class F0003ミュージックリスト
                 Return ret
             End If
 
-            Dim lstCSVData As List(Of String()) = New List(Of String())
-            lstCSVData = CM_Utility.GetData_TxtFileToArray(入力フォルダ名 & 入力ファイル名, vbTab)
+            Dim lstCSVData As List(Of String()) = CM_Utility.GetData_TxtFileToArray(入力フォルダ名 & 入力ファイル名, vbTab)
             ' Row 0 is the header row, so a file with only a header counts as having no data, the
             ' same as an empty file.
             If lstCSVData.Count <= 1 Then

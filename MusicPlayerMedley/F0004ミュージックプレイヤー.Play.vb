@@ -242,10 +242,7 @@ Partial Public Class F0004ミュージックプレイヤー
     int選択行 As Integer)
 
     MainForm.frmDockミュージックプレイヤー.アクティブリスト = strName
-    Dim temp再生リスト As New SortableBindingList(Of ET_ミュージックリスト)
-
-    temp再生リスト = ET_ミュージックリスト.DeepCopy_ListData(lstData)
-    MainForm.frmDockミュージックプレイヤー.再生リスト = temp再生リスト
+    MainForm.frmDockミュージックプレイヤー.再生リスト = ET_ミュージックリスト.DeepCopy_ListData(lstData)
     Me.再生リスト選択行 = int選択行
 
   End Sub

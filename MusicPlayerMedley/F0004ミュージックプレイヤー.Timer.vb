@@ -337,9 +337,8 @@ Partial Public Class F0004ミュージックプレイヤー
     ''' </remarks>
     Public Function Is遅延再生_実施チェック_ミュージックメドレー設定タブ() As Dictionary(Of String, Object)
 
-        Dim blnInit As Boolean = True
         'プレイヤーインスタンス未設定
-        If IsNothing(Player(PIndex).Source) = blnInit Then
+        If IsNothing(Player(PIndex).Source) = True Then
             ' With no source loaded, only the check flag is set, and the mode and rate keep their
             ' previous values.
             dic処理結果_遅延再生_実施チェック("遅延再生_実施チェック") = True

@@ -69,8 +69,7 @@ Partial Public Class F0005ミュージックメドレー設定
 
 
         Catch ex As Exception
-            Dim msg As String = "[ ERROR ]"
-            CM_Log.WriteFormat(msg, "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
+            CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
             MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)
 
         End Try
@@ -136,8 +135,7 @@ Partial Public Class F0005ミュージックメドレー設定
 
         DgvSettingMusicMedley.Visible = False
 
-        Dim lstGrid As New SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)
-        lstGrid = DgvSettingMusicMedley.DataGridView.DataSource
+        Dim lstGrid As SortableBindingList(Of ET_グリッド設定_表示非表示ソート順) = DgvSettingMusicMedley.DataGridView.DataSource
 
         'メンバ順に並び直し
         Dim prst = From rs In lstGrid Order By rs.メンバ順
@@ -327,8 +325,7 @@ Partial Public Class F0005ミュージックメドレー設定
 
         Catch ex As Exception
 
-            Dim msg As String = "[ ERROR ]"
-            CM_Log.WriteFormat(msg, "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
+            CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
             MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)
             lstMusicMedleySel(iRow).メドレー開始時間 = CStr(dgvMusicMedley.GetCell(iRow, "メドレー開始時間_入力前値").Value)
             lstMusicMedleySel(iRow).メドレー終了時間 = CStr(dgvMusicMedley.GetCell(iRow, "メドレー終了時間_入力前値").Value)

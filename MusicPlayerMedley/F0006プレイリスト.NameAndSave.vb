@@ -76,8 +76,7 @@ Partial Public Class F0006プレイリスト
     Private Sub btnDgvSettingPlayList_CtrlRowTop1_設定_Click(sender As Object, e As EventArgs)
         DgvSettingPlayList.Visible = False
 
-        Dim lstデータグリッド列 As New SystemCommon.SortableBindingList(Of Repository.ET_グリッド設定_表示非表示ソート順)
-        lstデータグリッド列 = DirectCast(DgvSettingPlayList.DataGridView.DataSource, SystemCommon.SortableBindingList(Of Repository.ET_グリッド設定_表示非表示ソート順))
+        Dim lstデータグリッド列 As SystemCommon.SortableBindingList(Of Repository.ET_グリッド設定_表示非表示ソート順) = DirectCast(DgvSettingPlayList.DataGridView.DataSource, SystemCommon.SortableBindingList(Of Repository.ET_グリッド設定_表示非表示ソート順))
         ' OrderBy builds a new list, so the order of the list bound to the settings grid is left
         ' unchanged.
         lstデータグリッド列 = New SystemCommon.SortableBindingList(Of Repository.ET_グリッド設定_表示非表示ソート順)(lstデータグリッド列.OrderBy(Function(o) o.メンバ順).ToList())
@@ -260,8 +259,7 @@ Partial Public Class F0006プレイリスト
             'プレイリスト一覧表から、データを戻して更新
             Me.Merge_PlayListAll()
 
-            Dim int更新リストID As String = Me.GetData_プレイリストID_From_PlayListAll(Me.txtプレイリスト名.Text.Trim)
-            If Me.UpDate_プレイリスト(int更新リストID) Then
+            If Me.UpDate_プレイリスト(Me.GetData_プレイリストID_From_PlayListAll(Me.txtプレイリスト名.Text.Trim)) Then
                 MsgBox("プレイリストに曲を保存しました。", MsgBoxStyle.Information, "プレイリストに曲を保存")
             End If
         End If

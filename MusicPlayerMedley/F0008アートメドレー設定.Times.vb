@@ -42,8 +42,7 @@ Partial Public Class F0008アートメドレー設定
 
     Private Sub btnDgvアートワーク選択リスト_CtrlRowTop1_設定_Click(sender As Object, e As EventArgs)
         Dgvアートワーク選択リスト.Visible = False
-        Dim lstソート前 As New SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)
-        lstソート前 = Dgvアートワーク選択リスト.DataGridView.DataSource
+        Dim lstソート前 As SortableBindingList(Of ET_グリッド設定_表示非表示ソート順) = Dgvアートワーク選択リスト.DataGridView.DataSource
         'メンバ順でソート
         lstソート前 = New SortableBindingList(Of ET_グリッド設定_表示非表示ソート順)(lstソート前.OrderBy(Function(o) o.メンバ順).ToList)
 
