@@ -473,8 +473,6 @@ Public Class F0002ミュージックフォルダ
             '行編集用リスト
             Dim list As New List(Of String)
             'ヘッダー
-            list = Nothing
-            list = New List(Of String)
             ' Import matches columns by these header names. Renaming one here makes the import
             ' skip that column.
             list.Add("フォルダ状態区分")

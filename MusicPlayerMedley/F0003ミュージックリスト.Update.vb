@@ -282,10 +282,8 @@ Partial Public Class F0003ミュージックリスト
         Try
             Dim strCSV As New System.Text.StringBuilder()
             Dim lstColumn As New List(Of String)
-            lstColumn = Nothing
 
             'ヘッダー部
-            lstColumn = New List(Of String)
             ' The header order must match the field order added for each row below.
             lstColumn.Add("ファイル名")
             lstColumn.Add("フォルダパス")

@@ -29,8 +29,6 @@ Partial Public Class F0005ミュージックメドレー設定
             Dim strData As New List(Of String)
 
             '1.CSVヘッダー
-            strData = Nothing
-            strData = New List(Of String)
             strData.Add("リストID")
             strData.Add("リスト名")
             strData.Add("ファイル名")

@@ -300,8 +300,6 @@ Partial Public Class F0007アートワーク
             Dim sbOutput As New StringBuilder
             Dim lstExportHeader As New List(Of String)
 
-            lstExportHeader = Nothing
-            lstExportHeader = New List(Of String)
 
             lstExportHeader.Add("ファイル名")
             lstExportHeader.Add("フォルダパス")

@@ -40,8 +40,6 @@ Partial Public Class F0008アートメドレー設定
             Dim lstString As List(Of String) = New List(Of String)()
 
             'タイトル行
-            lstString = Nothing
-            lstString = New List(Of String)()
             lstString.Add("ファイル名")
             lstString.Add("フォルダパス")
             lstString.Add("アートID")

@@ -240,11 +240,7 @@ Public Class RP_M_グリッド列設定
 
             Dim lstData As SortableBindingList(Of MD_M_グリッド列設定) = Find()
             Dim stringBuffer As New System.Text.StringBuilder
-            Dim lstData_Project As New System.Collections.Generic.List(Of String)
-
-            lstData_Project = Nothing
-
-            lstData_Project = New List(Of String)()
+            Dim lstData_Project As New List(Of String)
             lstData_Project.Add("グリッド名")
             lstData_Project.Add("項目名")
             lstData_Project.Add("列順")
