@@ -320,14 +320,14 @@ Partial Public Class F0003ミュージックリスト
                     ' B(4).
                     If lst非選択行.Item(index).並び順 = int移動先行番号 Then
 
-                        Dim strIndex As Integer = index
+                        Dim int移動先Index As Integer = index
 
                         If bln次に再生 = False Then
 
                             For Each et In lst選択行
 
                                 lst非選択行.Insert(index, et)
-                                int移動元RowIndex = strIndex
+                                int移動元RowIndex = int移動先Index
                                 index = index + 1
 
                             Next
@@ -337,7 +337,7 @@ Partial Public Class F0003ミュージックリスト
                             For Each et In lst選択行
 
                                 lst非選択行.Insert(index + 1, et)
-                                int移動元RowIndex = strIndex + 1
+                                int移動元RowIndex = int移動先Index + 1
                                 index = index + 1
 
                             Next

@@ -283,7 +283,7 @@ Partial Public Class F0005ミュージックメドレー設定
             ' CDate throws on text that is not a time. The catch then logs, shows the error, puts
             ' back the values saved at CellBeginEdit and returns False.
             Dim dtm開始時間 As Date = CDate(lstMusicMedleySel(iRow).メドレー開始時間)
-            Dim dtmステータスバー As Date = CDate(lstMusicMedleySel(iRow).メドレー終了時間)
+            Dim dtm終了時間 As Date = CDate(lstMusicMedleySel(iRow).メドレー終了時間)
             Dim dtm曲の長さ As Date = CDate(lstMusicMedleySel(iRow).曲全長時間)
             Dim dtm項目値 As Date
 
@@ -297,7 +297,7 @@ Partial Public Class F0005ミュージックメドレー設定
                     ' pass the song length. On failure the value saved at CellBeginEdit is put
                     ' back. Example: end 00:03:00 with start 00:03:10 is rejected. Only TimeOfDay
                     ' is compared, so the date part CDate fills in plays no role.
-                    If dtmステータスバー.TimeOfDay <= dtm項目値.TimeOfDay Then
+                    If dtm終了時間.TimeOfDay <= dtm項目値.TimeOfDay Then
                         lstMusicMedleySel(iRow).メドレー開始時間 = CStr(dgvMusicMedley.GetCell(iRow, "メドレー開始時間_入力前値").Value)
                         Return False
                     ElseIf dtm曲の長さ.TimeOfDay < dtm項目値.TimeOfDay Then

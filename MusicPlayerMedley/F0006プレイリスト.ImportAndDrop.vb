@@ -343,16 +343,16 @@ Partial Public Class F0006プレイリスト
                                          DirectCast(dgvPlayList.DataSource, SystemCommon.SortableBindingList(Of ET_ミュージックリスト)), _
                                          dgvPlayList.CurrentRow.Index)
 
-                    Dim intMedley As Boolean = .frmDockミュージックプレイヤー.btnメドレー.Checked
+                    Dim blnMedley As Boolean = .frmDockミュージックプレイヤー.btnメドレー.Checked
 
                     ' Outside a medley the row plays directly; during a medley it is played as an
                     ' interruption.
-                    If intMedley = False Then
+                    If blnMedley = False Then
 
                         '通常再生（任意の１行を再生)
                         .frmDockミュージックプレイヤー.Play_曲移動(F0004ミュージックプレイヤー.曲移動方法.任意行, _
                                                         dgvPlayList.CurrentRow.Index)
-                    ElseIf intMedley = flg_ファイル切替中チェック Then
+                    ElseIf blnMedley = flg_ファイル切替中チェック Then
 
                         'メドレー中の割込再生
                         .frmDockミュージックプレイヤー.Play_メドレー中の割込再生(F0004ミュージックプレイヤー.曲移動方法.任意行, _
