@@ -37,6 +37,9 @@ Public Class ArtworkJobsTests
 
     ' Registers the folder and re-reads the music list once; sets アートワーク登録機能 as the settings screen saves it.
     Sub Load(Optional value As String = "使用する")
+        ' F0008's merge resumes after its Await on the window thread, as under Application.Run; with xunit's context it
+        ' resumed on pool threads and refreshed the grid beside the window thread (libgdiplus then corrupted its heap).
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext)
         If Not Loaded Then
             For Each name In {"a.mp3", "b.mp3", "c.mp3", "d.mp3", "e.mp3", "f.mp3"}
                 Mp3(Dir, name, picture:=Png("red.png", Color.Red))
@@ -62,8 +65,7 @@ Public Class ArtworkJobsTests
         Settle()
     End Sub
 
-    ' F0008 merges on a worker thread: wait until none is pending. Not Wait: its 5 ms steps paint often enough, while
-    ' the merge runs, to hit a libgdiplus double free (GdipDeleteRegion) that stops the test process now and then.
+    ' F0008 merges on a worker thread: wait until none is pending and its window-thread rest has run.
     Sub Settle()
         Dim count = GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         For n = 1 To 250
