@@ -135,13 +135,9 @@ namespace SystemCommon
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                // If creating the folder or file throws, that exception leaves the catch block. The
-                // write is retried once; if it fails again, that exception leaves the catch block.
-                ChkCreate_LogDirFile();
-                using (StreamWriter sw = new StreamWriter(出力フォルダ名 + 出力ファイル名, append: true, encoding: 文字エンコード))
-                {
-                    sw.WriteLine(DateAndTime.Now.ToString("yyyy/MM/dd HH:mm:ss") + Strings.Space(1) + strレベル + Strings.Space(1) + str内容);
-                }
+                // Write creates the folder and file and writes once more; if creating or writing
+                // throws, that exception leaves the catch block.
+                Write(DateAndTime.Now.ToString("yyyy/MM/dd HH:mm:ss") + Strings.Space(1) + strレベル + Strings.Space(1) + str内容);
                 ProjectData.ClearProjectError();
             }
         }
