@@ -224,11 +224,11 @@ Partial Public Class F0003ミュージックリスト
         Dim intリストと再生曲が選択時の行INDEX As Integer = SetData_再生中の曲を選択(True)
         Dim blnはい As Boolean = True
         ' FirstOrDefault returns 0 both when no row is playing and when the playing row is the
-        ' first one, so "play next" does nothing in either case. Otherwise index + 1 is the
+        ' first one, so row 0 is checked to tell the two apart. Otherwise index + 1 is the
         ' playing row's 1-based 並び順, and the selection is inserted right after it.
-        If (intリストと再生曲が選択時の行INDEX = 0) = blnはい Then
+        If (intリストと再生曲が選択時の行INDEX = 0 AndAlso (dgvMusicList.RowCount = 0 OrElse dgvMusicList.DataSource(0).ファイル状態区分 <> "P1")) = blnはい Then
             Exit Sub
-        ElseIf (intリストと再生曲が選択時の行INDEX > 0) = blnはい Then
+        ElseIf (intリストと再生曲が選択時の行INDEX >= 0) = blnはい Then
             '再生中の曲の次の曲行へ移動し
             選択行移動(intリストと再生曲が選択時の行INDEX + 1, True)
         End If
@@ -259,7 +259,6 @@ Partial Public Class F0003ミュージックリスト
             IsNothing(dgvMusicList.CurrentCell) = True Then
 
             CM_Log.WriteFormat("[ ERROR ]", "◆◆◆◆◆　アートイメージの処理でエラーとなるやつ　◆◆◆◆◆")
-            選択行移動(int移動先行番号, bln次に再生)
             Return False
 
         Else
@@ -305,11 +304,11 @@ Partial Public Class F0003ミュージックリスト
 
                 '選択行を抽出した一覧と非選択行を抽出した一覧にわけ
                 '非選択行一覧に選択行一覧を挿入する。
-                Dim lst選択行 As IList(Of ET_ミュージックリスト) = CM_Utility.DeepCopy_Entity((From s In lstMusicListSel Where (strドラッグ操作利用の_選択行のフォルダファイル名一覧.Contains(s.フォルダファイル名)) Select s).ToList)
-                ' Rows are split by フォルダファイル名, so every row sharing that name moves with the
-                ' selection. Moved rows keep their list order, not the order they were selected
-                ' in.
-                Dim lst非選択行 As IList(Of ET_ミュージックリスト) = CM_Utility.DeepCopy_Entity((From s In lstMusicListSel Where (strドラッグ操作利用の_選択行のフォルダファイル名一覧.Contains(s.フォルダファイル名) = False) Select s).ToList)
+                Dim lst選択行 As IList(Of ET_ミュージックリスト) = CM_Utility.DeepCopy_Entity((From s In lstMusicListSel Where (strドラッグ操作利用の_選択行のフォルダファイル名一覧.Contains(s.フォルダファイル名) AndAlso s.並び順 <> int移動先行番号) Select s).ToList)
+                ' Rows are split by フォルダファイル名, so every row sharing that name, except the
+                ' target row, moves with the selection. Moved rows keep their list order, not the
+                ' order they were selected in.
+                Dim lst非選択行 As IList(Of ET_ミュージックリスト) = CM_Utility.DeepCopy_Entity((From s In lstMusicListSel Where (strドラッグ操作利用の_選択行のフォルダファイル名一覧.Contains(s.フォルダファイル名) = False OrElse s.並び順 = int移動先行番号) Select s).ToList)
 
                 For index As Integer = 0 To lst非選択行.Count - 1
 
@@ -414,7 +413,7 @@ Partial Public Class F0003ミュージックリスト
 
     ''' <summary>
     ''' Returns the index of the first row marked "P1", or 0 when there is none. The cell moves
-    ''' there only when the argument is False and a current cell exists.
+    ''' there only when the argument is False, a current cell exists and a row is marked "P1".
     ''' </summary>
     Public Function SetData_再生中の曲を選択(Optional bln行選択せず行番号のみ取得 As Boolean = False) As Integer
 
@@ -425,7 +424,7 @@ Partial Public Class F0003ミュージックリスト
                                           Select(Function(s) s.Index).FirstOrDefault
 
         If bln行選択せず行番号のみ取得 = False Then
-            If IsNothing(dgvMusicList.CurrentCell) = False Then
+            If IsNothing(dgvMusicList.CurrentCell) = False AndAlso lst.Any(Function(w) w.ファイル状態区分 = "P1") Then
                 dgvMusicList.CurrentCell = dgvMusicList.Rows(intRowIndexNo).Cells(dgvMusicList.CurrentCell.ColumnIndex)
             End If
         End If
