@@ -324,9 +324,9 @@ Partial Public Class F0003ミュージックリスト
                     ' The edited source is deep-copied back into whichever cached list was matched
                     ' above. This keeps the cache in step with the edit without sharing the grid's
                     ' objects.
-                    Case (strグリッド行数 = Me.lstMusicListAll.GetHashCode OrElse Me.dgvMusicList.RowCount = Me.lstMusicListAll.Count)
+                    Case (strグリッド行数 = Me.lstMusicListAll.GetHashCode.ToString OrElse Me.dgvMusicList.RowCount = Me.lstMusicListAll.Count)
                         Me.lstMusicListAll = CM_Utility.DeepCopy_Entity(lstdgvMusicListSource)
-                    Case (strグリッド行数 = Me.lstMusicListSel.GetHashCode OrElse Me.dgvMusicList.RowCount = Me.lstMusicListSel.Count)
+                    Case (strグリッド行数 = Me.lstMusicListSel.GetHashCode.ToString OrElse Me.dgvMusicList.RowCount = Me.lstMusicListSel.Count)
                         Me.lstMusicListSel = CM_Utility.DeepCopy_Entity(lstdgvMusicListSource)
                     Case Else
                         Try
