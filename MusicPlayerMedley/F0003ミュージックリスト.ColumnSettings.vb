@@ -265,9 +265,9 @@ Partial Public Class F0003ミュージックリスト
     End Sub
 
     Sub SetData_DgvSettingMusicList_DataGridView_並替え時編集()
+        ' A sort on 列順元値 is renumbered like any other, so the original order comes back.
         If DgvSettingMusicList.DataGridView.RowCount = 0 Then
 
-        ElseIf DgvSettingMusicList.DataGridView.MousePointHitTestColumnsName = NameOf(ET_グリッド設定_表示非表示ソート順.列順元値) Then '列順元値
         Else
             If IsNothing(DgvSettingMusicList.DataGridView.CurrentCell) Then
                 DgvSettingMusicList.DataGridView.CurrentCell = DgvSettingMusicList.DataGridView.Rows(0).Cells(0)
@@ -321,6 +321,9 @@ Partial Public Class F0003ミュージックリスト
                          End Sub)
             End Select
         Next col
+        For Each setCol As ET_グリッド設定_表示非表示ソート順 In lstDataGridViewSetColSort.OrderBy(Function(o) o.列順実値).ToList
+            dgvMusicList.Columns(setCol.列ID).DisplayIndex = setCol.列順実値
+        Next setCol
         dgvMusicList.Refresh()
 
     End Sub
