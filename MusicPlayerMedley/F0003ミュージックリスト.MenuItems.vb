@@ -15,11 +15,12 @@ Partial Public Class F0003ミュージックリスト
         ' This cast assumes the grid is bound to a SortableBindingList of ET_ミュージックリスト.
         Dim bufDataSource As SystemCommon.SortableBindingList(Of Repository.ET_ミュージックリスト) = CType(dgvMusicList.DataSource, SystemCommon.SortableBindingList(Of Repository.ET_ミュージックリスト))
         Dim bufList As String = ""
+        Dim bufSaveCount As Integer = 0
 
         '(全曲)
         If dgvMusicList.GetHashCode = lstMusicListAll.GetHashCode OrElse dgvMusicList.RowCount = lstMusicListAll.Count Then
-            ' bufList is a String, so it holds the hash code as text. The later comparison with
-            ' GetHashCode relies on implicit conversion (Option Strict off).
+            ' bufList is a String, so it holds the hash code as text, and the later comparison
+            ' is with GetHashCode.ToString.
             bufList = lstMusicListAll.GetHashCode
             '(選択)
         ElseIf dgvMusicList.GetHashCode = Me.lstMusicListSel.GetHashCode OrElse dgvMusicList.RowCount = Me.lstMusicListSel.Count Then
@@ -63,6 +64,7 @@ Partial Public Class F0003ミュージックリスト
                                                                ' Save writes the new title back into the audio file
                                                                ' itself, not only into the grid entry.
                                                                Me.FileTag.Save()
+                                                               bufSaveCount += 1
 
                                                            Catch ex As Exception
                                                                ' Errors are caught per file, so one unreadable file
@@ -77,12 +79,12 @@ Partial Public Class F0003ミュージックリスト
             dgvMusicList.Refresh()
 
             '(全曲)
-            If bufList = Me.lstMusicListAll.GetHashCode OrElse dgvMusicList.RowCount = Me.lstMusicListAll.Count Then
+            If bufList = Me.lstMusicListAll.GetHashCode.ToString OrElse dgvMusicList.RowCount = Me.lstMusicListAll.Count Then
                 ' The edited grid contents are copied back into the stored list so the new titles
                 ' remain after the list is switched or rebuilt.
                 Me.lstMusicListAll = SystemCommon.CM_Utility.DeepCopy_Entity(Of Repository.ET_ミュージックリスト)(bufDataSource)
                 '(選択)
-            ElseIf bufList = Me.lstMusicListSel.GetHashCode OrElse dgvMusicList.RowCount = Me.lstMusicListSel.Count Then
+            ElseIf bufList = Me.lstMusicListSel.GetHashCode.ToString OrElse dgvMusicList.RowCount = Me.lstMusicListSel.Count Then
                 Me.lstMusicListSel = SystemCommon.CM_Utility.DeepCopy_Entity(Of Repository.ET_ミュージックリスト)(bufDataSource)
             Else
                 Try
@@ -105,7 +107,9 @@ Partial Public Class F0003ミュージックリスト
         '-----------------------------------------------------
         'ファイル名をタイトルへ設定終了メッセージ
         '-----------------------------------------------------
-        MsgBox("ファイル名をタイトルへ設定しました。", MsgBoxStyle.Information, "ファイル名をタイトルへ設定")
+        If bufSaveCount > 0 Then
+            MsgBox("ファイル名をタイトルへ設定しました。", MsgBoxStyle.Information, "ファイル名をタイトルへ設定")
+        End If
 
     End Sub
 
@@ -130,8 +134,9 @@ Partial Public Class F0003ミュージックリスト
 
         '▼歌詞データファイル出力処理------
         Dim lstOutData As IList(Of Repository.ET_ミュージックリスト) = SystemCommon.CM_Utility.DeepCopy_Entity(Of Repository.ET_ミュージックリスト)(dgvMusicList.DataSource)
-        ' Keyed by file name. Each value is one of 出力OK, 出力NG or 対象外, which the summary counts.
-        Dim dicOutData As New Dictionary(Of String, String)
+        ' One entry per selected row: its file name and one of 出力OK, 出力NG or 対象外, which the
+        ' summary counts. A list, so rows that share a file name each keep their entry.
+        Dim lstOutResult As New List(Of KeyValuePair(Of String, String))
         For Each Idx As Integer In lstRowIndex
             Try
                 ' Idx is a grid row index used against the copied DataSource, so grid row order
@@ -145,20 +150,20 @@ Partial Public Class F0003ミュージックリスト
                     Using writer As New System.IO.StreamWriter(bufFilePath & lstOutData(Idx).ファイル名 & bufExtension, False, System.Text.Encoding.UTF8)
                         writer.WriteLine(bufLyrics)
                     End Using
-                    dicOutData.Add(lstOutData(Idx).ファイル名, "出力OK")
+                    lstOutResult.Add(New KeyValuePair(Of String, String)(lstOutData(Idx).ファイル名, "出力OK"))
                 Else
-                    dicOutData.Add(lstOutData(Idx).ファイル名, "対象外")
+                    lstOutResult.Add(New KeyValuePair(Of String, String)(lstOutData(Idx).ファイル名, "対象外"))
                 End If
             Catch ex As Exception
                 SystemCommon.CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
                 ' A failure is logged and recorded for this file, and the loop goes on with the
                 ' remaining rows.
-                dicOutData.Add(lstOutData(Idx).ファイル名, "出力NG")
+                lstOutResult.Add(New KeyValuePair(Of String, String)(lstOutData(Idx).ファイル名, "出力NG"))
             End Try
         Next
 
         '▼結果をログ出力------
-        Dim orderedResult As List(Of KeyValuePair(Of String, String)) = dicOutData.ToList.OrderBy(Function(o) o.Value).OrderBy(Function(o) o.Key).ToList
+        Dim orderedResult As List(Of KeyValuePair(Of String, String)) = lstOutResult.OrderBy(Function(o) o.Value).OrderBy(Function(o) o.Key).ToList
         Dim str結果出力 As New System.Text.StringBuilder
         For Each kvp As KeyValuePair(Of String, String) In orderedResult
             If kvp.Value <> "" Then
