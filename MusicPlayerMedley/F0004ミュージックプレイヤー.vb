@@ -543,7 +543,7 @@ Partial Public Class F0004ミュージックプレイヤー
                 Me.SetData_ミュージックファイルタグ情報()
 
             Catch ex As Exception
-                Throw New FileNotFoundException(Me.FileTag.Name)
+                Throw New FileNotFoundException(ex.Message, If(IsNothing(Me.FileTag), Nothing, Me.FileTag.Name), ex)
             End Try
         End If
 
