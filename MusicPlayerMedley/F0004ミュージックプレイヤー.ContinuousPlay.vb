@@ -216,14 +216,18 @@ Partial Public Class F0004ミュージックプレイヤー
                     Case "ミュージックリスト"
                         MainForm.frmDockミュージックリスト.dgvMusicList.DataSource = 再生リスト
                         ' A current cell must already exist; its column is kept on the new row.
-                        MainForm.frmDockミュージックリスト.dgvMusicList.CurrentCell = MainForm.frmDockミュージックリスト.dgvMusicList.Rows(再生リスト選択行).Cells(MainForm.frmDockミュージックリスト.dgvMusicList.CurrentCell.ColumnIndex)
+                        If 再生リスト.Count > 0 Then
+                            MainForm.frmDockミュージックリスト.dgvMusicList.CurrentCell = MainForm.frmDockミュージックリスト.dgvMusicList.Rows(再生リスト選択行).Cells(MainForm.frmDockミュージックリスト.dgvMusicList.CurrentCell.ColumnIndex)
+                        End If
                         MainForm.frmDockミュージックリスト.SetData_ミュージックメドレー設定リスト()
                         ' Removing the suffix before appending keeps exactly one " [ランダム]" after
                         ' repeated shuffles.
                         MainForm.frmDockミュージックリスト.Text = MainForm.frmDockミュージックリスト.Text.Replace(" [ランダム]", "") & " [ランダム]"
                     Case "プレイリスト"
                         MainForm.frmDockプレイリスト.dgvPlayList.DataSource = 再生リスト
-                        MainForm.frmDockプレイリスト.dgvPlayList.CurrentCell = MainForm.frmDockプレイリスト.dgvPlayList.Rows(再生リスト選択行).Cells(MainForm.frmDockプレイリスト.dgvPlayList.CurrentCell.ColumnIndex)
+                        If 再生リスト.Count > 0 Then
+                            MainForm.frmDockプレイリスト.dgvPlayList.CurrentCell = MainForm.frmDockプレイリスト.dgvPlayList.Rows(再生リスト選択行).Cells(MainForm.frmDockプレイリスト.dgvPlayList.CurrentCell.ColumnIndex)
+                        End If
                         MainForm.frmDockプレイリスト.SetData_ミュージックメドレー設定リスト()
                         MainForm.frmDockプレイリスト.Text = MainForm.frmDockプレイリスト.Text.Replace(" [ランダム]", "") & " [ランダム]"
                 End Select
