@@ -279,11 +279,10 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
                 DockState = Global.WeifenLuo.WinFormsUI.Docking.DockState.Float
                 Dim _screenWidth As Integer = Screen.PrimaryScreen.Bounds.Width
                 Dim _screenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
-                ' Every floating content in the main dock panel is resized. The saved bounds are
-                ' overwritten on each pass, so they end up holding the last floating window's
-                ' values.
+                ' Only this panel's float window is resized, and its bounds are saved for the
+                ' restore.
                 For Each doc As WeifenLuo.WinFormsUI.Docking.DockContent In MainForm.DockPanelMusicMain.Contents
-                    If doc.DockState = Global.WeifenLuo.WinFormsUI.Docking.DockState.Float Then
+                    If doc Is Me AndAlso doc.DockState = Global.WeifenLuo.WinFormsUI.Docking.DockState.Float Then
                         If doc.FloatPane IsNot Nothing Then
                             全画面表示ウィンドウ元Location = doc.FloatPane.FloatWindow.Location
                             全画面表示ウィンドウ元Size = doc.FloatPane.FloatWindow.ClientSize
@@ -324,7 +323,7 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
             Case ウィンドウ状態値.全画面表示
                 ウィンドウ状態 = ウィンドウ状態値.通常表示
                 For Each doc As WeifenLuo.WinFormsUI.Docking.DockContent In MainForm.DockPanelMusicMain.Contents
-                    If doc.DockState = Global.WeifenLuo.WinFormsUI.Docking.DockState.Float Then
+                    If doc Is Me AndAlso doc.DockState = Global.WeifenLuo.WinFormsUI.Docking.DockState.Float Then
                         If doc.FloatPane IsNot Nothing Then
                             doc.SuspendLayout()
                             doc.FloatPane.SuspendLayout()
