@@ -159,7 +159,7 @@ Partial Public Class F0004ミュージックプレイヤー
                         ' and 0.45, start is (30,30) and end is (200-90, 200-90) = (110,110).
                         Me.intグラデーション開始_X = (picアートワーク.Image.Width * intグラデーション開始_X軸係数)
                         Me.intグラデーション開始_Y = (picアートワーク.Image.Height * intグラデーション開始_Y軸係数)
-                        Me.intグラデーション終了_X = (picアートワーク.Image.Width - Math.Floor(picアートワーク.Image.Height * intグラデーション終了_Y軸係数))
+                        Me.intグラデーション終了_X = (picアートワーク.Image.Width - Math.Floor(picアートワーク.Image.Width * intグラデーション終了_X軸係数))
                         Me.intグラデーション終了_Y = (picアートワーク.Image.Height - Math.Floor(picアートワーク.Image.Height * intグラデーション終了_Y軸係数))
 
                         'マイナス値は正の値に変換
