@@ -280,14 +280,13 @@ Partial Public Class F0004ミュージックプレイヤー
                                             Player(PIndexBkGround).Close()
                                             ' After this RemoveAt, PIndexBkGround refers to the
                                             ' instance that followed, so the pause check below
-                                            ' reads that instance, not the one just closed.
+                                            ' is skipped in this tick.
                                             Player.RemoveAt(PIndexBkGround)
                                             Play_再生()
                                             Player(PIndex).遅延再生フラグ = False
-                                        End If
 
                                         'ミュージックリストで停止処理が行われた時起因の一時停止
-                                        If Player(PIndexBkGround).一時停止フラグ Then
+                                        ElseIf Player(PIndexBkGround).一時停止フラグ Then
                                             Player(PIndexBkGround).Stop()
                                             Player(PIndexBkGround).Close()
                                             Player.RemoveAt(PIndexBkGround)
@@ -524,14 +523,14 @@ Partial Public Class F0004ミュージックプレイヤー
                 End If
 
             Case フェードモード.フェードアウト
-                ' The ratio comes from Player(PIndex) while the span comes from the background
+                ' The ratio and the span both come from the background
                 ' instance. A fade longer than 3 s is spread over its own length, and a shorter
                 ' one over a fixed 5 s. For example, 10000 ms at a 100 ms interval is 100 ticks,
                 ' which gives 0.005 per tick at target 0.5.
-                If 3000 < CInt((Player(PIndexBkGround).メドレー終了時間.TotalMilliseconds - Player(PIndexBkGround).メドレー開始時間.TotalMilliseconds) * Player(PIndex).音声フェード率) Then
+                If 3000 < CInt((Player(PIndexBkGround).メドレー終了時間.TotalMilliseconds - Player(PIndexBkGround).メドレー開始時間.TotalMilliseconds) * Player(PIndexBkGround).音声フェード率) Then
                     'メドレー再生（3秒超）
 
-                    dblフェードVol = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(CInt(((Player(PIndexBkGround).メドレー終了時間).TotalMilliseconds - (Player(PIndexBkGround).メドレー開始時間).TotalMilliseconds) * Player(PIndex).音声フェード率) / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
+                    dblフェードVol = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(CInt(((Player(PIndexBkGround).メドレー終了時間).TotalMilliseconds - (Player(PIndexBkGround).メドレー開始時間).TotalMilliseconds) * Player(PIndexBkGround).音声フェード率) / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
                 Else
                     '通常再生
                     dblフェードVol = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(5000 / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
