@@ -132,7 +132,7 @@ Partial Public Class F0004ミュージックプレイヤー
               If IsNothing(FileTag.Tag.Pictures(アートメドレー対象曲アート.アートINDEX).Data.Data) Then
                 CM_Log.WriteFormat("[ ERROR ]", $"⑦FileTag.Tag.Pictures")
               End If
-              If FileTag.Tag.Pictures.Length - 1 <= アートメドレー対象曲アート.アートINDEX Then
+              If FileTag.Tag.Pictures.Length - 1 < アートメドレー対象曲アート.アートINDEX Then
                 CM_Log.WriteFormat("[ ERROR ]", $"⑦FileTag.Tag.Pictures.Length - 1 > アートメドレー対象曲アート.アートINDEX" & vbCrLf &
                                                      $"  FileTag.Tag.Pictures.Length - 1       ：{FileTag.Tag.Pictures.Length - 1}" & vbCrLf &
                                                      $"  アートメドレー対象曲アート.アートINDEX：{アートメドレー対象曲アート.アートINDEX}" & vbCrLf &
@@ -152,6 +152,7 @@ Partial Public Class F0004ミュージックプレイヤー
                 IsAnimation = If(t_pic.RawFormat.Equals(System.Drawing.Imaging.ImageFormat.Png) AndAlso t_pic.FrameDimensionsList.Count > 0 AndAlso picアートワーク.IsAPNG(binData), 1, 0)
                 If IsAnimation = 1 Then
                   picアートワーク.ImageAPNG(binData)
+                  t_pic.Dispose()
                 Else
                   picアートワーク.StopAnimationAPNG()
                   picアートワーク.Image = t_pic
@@ -212,6 +213,7 @@ Partial Public Class F0004ミュージックプレイヤー
               picアートワーク.StopAnimationAPNG()
               picアートワーク.Image = CType(t_pic.Clone, System.Drawing.Image)
             End If
+            t_pic.Dispose()
 
             picアートワーク.Update()
             picアートワーク.Refresh()
