@@ -26,6 +26,11 @@ Partial Class F0005ミュージックメドレー設定
 
         If blnVisible = True Then
             'ヘルプの設定
+            For Each tip As UserControl.UC_ToolTip In Me.UC_ToolTip1
+                tip.Active = False
+                tip.RemoveAll()
+                tip.Dispose()
+            Next
             Me.UC_ToolTip1.Clear()
             ' Each call with True starts from an empty list, so index 0 is always the screen help
             ' and the entries after it keep the order below.
@@ -226,13 +231,31 @@ Partial Class F0005ミュージックメドレー設定
                 intI += 1
                 Me.UC_ToolTip1(intI).OwnerDraw = False
                 Me.UC_ToolTip1(intI).Active = False
+                Me.UC_ToolTip1(intI).SetToolTip(chkFadeIn, Nothing)
+                Me.UC_ToolTip1(intI).RemoveAll()
+                Me.UC_ToolTip1(intI).Dispose()
+                intI += 1
+                Me.UC_ToolTip1(intI).OwnerDraw = False
+                Me.UC_ToolTip1(intI).Active = False
+                Me.UC_ToolTip1(intI).SetToolTip(chkFadeOut, Nothing)
+                Me.UC_ToolTip1(intI).RemoveAll()
+                Me.UC_ToolTip1(intI).Dispose()
+                intI += 1
+                Me.UC_ToolTip1(intI).OwnerDraw = False
+                Me.UC_ToolTip1(intI).Active = False
+                Me.UC_ToolTip1(intI).SetToolTip(lbl次曲再生開始遅延, Nothing)
+                Me.UC_ToolTip1(intI).RemoveAll()
+                Me.UC_ToolTip1(intI).Dispose()
+                intI += 1
+                Me.UC_ToolTip1(intI).OwnerDraw = False
+                Me.UC_ToolTip1(intI).Active = False
                 Me.UC_ToolTip1(intI).SetToolTip(btn一括設定, Nothing)
                 Me.UC_ToolTip1(intI).RemoveAll()
                 Me.UC_ToolTip1(intI).Dispose()
                 intI += 1
                 Me.UC_ToolTip1(intI).OwnerDraw = False
                 Me.UC_ToolTip1(intI).Active = False
-                Me.UC_ToolTip1(intI).SetToolTip(cmbメドレー時間範囲, Nothing)
+                Me.UC_ToolTip1(intI).SetToolTip(lbl曲一括設定名称, Nothing)
                 Me.UC_ToolTip1(intI).RemoveAll()
                 Me.UC_ToolTip1(intI).Dispose()
                 intI += 1
