@@ -89,7 +89,13 @@ Partial Public Class F0005ミュージックメドレー設定
                 Dim DtMusicList As DataTable = CM_Utility.Convert_IListToDataTable(lstMusicList, False)
                 ' 選曲リストの算出処理
                 '  複数選択可の場合
-                lstMusicMedleySel = T_ミュージックメドレー.Find_ミュージックメドレー選曲リスト(DtMusicMedleyAll, DtMusicList, Nothing)
+                ' The row being edited, kept above, stands in for its stored copy.
+                Dim 編集行 As ET_ミュージックメドレー設定 = lstMusicMedleySel.FirstOrDefault
+                For Each item In T_ミュージックメドレー.Find_ミュージックメドレー選曲リスト(DtMusicMedleyAll, DtMusicList, Nothing)
+                    If Not IsNothing(編集行) AndAlso item.リストID = 編集行.リストID AndAlso item.フォルダファイル名 = 編集行.フォルダファイル名 AndAlso
+                       item.ファイル重複枝番 = 編集行.ファイル重複枝番 AndAlso item.メドレー番号 = 編集行.メドレー番号 Then Continue For
+                    lstMusicMedleySel.Add(item)
+                Next
 
                 Me.lstMusicMedleySel = lstMusicMedleySel
                 Me.dgvMusicMedley.DataSource = Me.lstMusicMedleySel
