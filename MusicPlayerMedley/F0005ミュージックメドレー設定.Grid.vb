@@ -161,7 +161,7 @@ Partial Public Class F0005ミュージックメドレー設定
 
                     rst.ToList.ForEach(
                     Sub(rs)
-                        col.DisplayIndex = rs.列順
+                        col.DisplayIndex = rs.列順実値
                         col.Width = rs.列幅
                         col.Visible = rs.表示
                     End Sub)
