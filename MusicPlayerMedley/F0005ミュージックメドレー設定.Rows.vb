@@ -49,13 +49,14 @@ Partial Public Class F0005ミュージックメドレー設定
         lstMusicMedleySel.Insert(addIndex + 1, medleyDefault)
 
         Dim medleyNo As Integer = 0
-        ' Renumbers every row in this list with the same フォルダファイル名 as 1, 2, 3… in list order, so
+        ' Renumbers every row in this list with the same フォルダファイル名 and ファイル重複枝番 as 1, 2, 3… in list order, so
         ' numbers follow row position. Example: segments 1, 2, 3 and a row added after 2 give 1,
         ' 2, 3 (new), 4 (old 3). Rows for other files keep their numbers.
         Dim md = lstMusicMedleySel.Select(Function(item, index) New With {.Item = item, .Index = index}).ToList.Where(Function(s) s.Item.リストID = lstMusicMedleySel(addIndex).リストID).ToList
         md.OrderBy(Function(o) o.Index).ToList.
                                               ForEach(Sub(s)
-                                                          If s.Item.フォルダファイル名 = lstMusicMedleySel(addIndex).フォルダファイル名 Then
+                                                          If s.Item.フォルダファイル名 = lstMusicMedleySel(addIndex).フォルダファイル名 AndAlso
+                                                             s.Item.ファイル重複枝番 = lstMusicMedleySel(addIndex).ファイル重複枝番 Then
                                                               medleyNo += 1
                                                               s.Item.メドレー番号 = medleyNo
                                                           End If
