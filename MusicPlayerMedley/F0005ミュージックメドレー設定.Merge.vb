@@ -29,8 +29,9 @@ Partial Public Class F0005ミュージックメドレー設定
 
 #End Region
 
-    Public Async Sub Merge_ミュージックメドレー全曲リスト()
+    Public Async Sub Merge_ミュージックメドレー全曲リスト(Optional intRetry As Integer = 0)
         Dim result As Boolean = False
+        Dim countedThread As Boolean = False
         Dim lstMusicMedleySel_Thread As SortableBindingList(Of ET_ミュージックメドレー設定) = New SortableBindingList(Of ET_ミュージックメドレー設定)()
         Dim lstMusicMedleyAll_Return As SortableBindingList(Of ET_ミュージックメドレー設定) = New SortableBindingList(Of ET_ミュージックメドレー設定)()
         result = False
@@ -43,6 +44,7 @@ Partial Public Class F0005ミュージックメドレー設定
                 Exit Sub
             Else
                 threadCount_Merge_ミュージックメドレー全曲リスト += 1
+                countedThread = True
             End If
             ' The background task works on a deep copy of the selection, so edits made in the grid
             ' during the merge do not reach it.
@@ -59,15 +61,14 @@ Partial Public Class F0005ミュージックメドレー設定
                                        ' repository call.
                                        SyncLock (syncLockObj_Merge_ミュージックメドレー全曲リスト)
                                            lstMusicMedleyAll_Return = Me.T_ミュージックメドレー.Find_ミュージックメドレー全曲リスト_Merge(dt_lstMusicMedleyAll, dt_lstMusicMedleySel, Nothing)
-                                           threadCount_Merge_ミュージックメドレー全曲リスト -= 1
                                            result = True
                                        End SyncLock
                                    Catch ex As Exception
                                        WriteFormat("[ ERROR ]",
                                                "＠＠＠＠＠＠＠Merge_ミュージックメドレー全曲リスト＠＠＠＠＠＠＠" & vbNewLine & "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
-                                       ' On failure the whole merge starts again as a new call,
-                                       ' which passes through the counter check above.
-                                       Me.Merge_ミュージックメドレー全曲リスト()
+                                       ' On failure the whole merge starts again as a new call on
+                                       ' the window thread, at most three times in a row.
+                                       If intRetry < 3 Then Me.BeginInvoke(New Action(Sub() Me.Merge_ミュージックメドレー全曲リスト(intRetry + 1)))
                                    End Try
                                End If
                            End Sub)
@@ -87,7 +88,15 @@ Partial Public Class F0005ミュージックメドレー設定
             GC.Collect()
 
         Catch ex As Exception
-            Me.Merge_ミュージックメドレー全曲リスト()
+            WriteFormat("[ ERROR ]",
+                    "＠＠＠＠＠＠＠Merge_ミュージックメドレー全曲リスト＠＠＠＠＠＠＠" & vbNewLine & "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
+            If Not result AndAlso intRetry < 3 Then
+                Me.Merge_ミュージックメドレー全曲リスト(intRetry + 1)
+            End If
+        Finally
+            If countedThread Then
+                threadCount_Merge_ミュージックメドレー全曲リスト -= 1
+            End If
         End Try
 
     End Sub
@@ -98,10 +107,10 @@ Partial Public Class F0005ミュージックメドレー設定
         If Ctrl.Name = FormContextMenuStripContents再生開始遅延.btn再生開始遅延設定.Name Then
             Dim ImportList As Boolean = True
             For Each r As DataGridViewRow In dgvMusicMedley.SelectedRows
-                ImportList = False
+                ImportList = True
 
                 ' With only "fade-in off" checked, rows that have fade-in keep their delay; with
-                ' both boxes checked, every selected row gets the delay.
+                ' both boxes checked or neither, every selected row gets the delay.
                 If FormContextMenuStripContents再生開始遅延.chk再生開始遅延設定_FadeIn_Off.Checked Then
 
                     If r.Cells("フェードインフラグ").Value = False Then
