@@ -18,9 +18,12 @@ Partial Public Class F0005ミュージックメドレー設定
         If e.Index > 0 Then
             imag = New Bitmap(cmb.DataSource(e.Index).Value, New Size(CType(cmb.DataSource(e.Index).Value, Image).Width, CType(cmb.DataSource(e.Index).Value, Image).Height))
         Else
-            imag = New Bitmap(My.Resources.メドレー設定全長, New Size(My.Resources.メドレー設定全長.Width, My.Resources.メドレー設定全長.Height))
+            Using src As Image = My.Resources.メドレー設定全長
+                imag = New Bitmap(src, New Size(src.Width, src.Height))
+            End Using
         End If
         Call e.Graphics.DrawImage(imag, e.Bounds.X, e.Bounds.Y)
+        Call imag.Dispose()
 
         Call e.DrawFocusRectangle()
     End Sub
