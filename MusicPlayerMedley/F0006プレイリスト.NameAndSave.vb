@@ -141,9 +141,8 @@ Partial Public Class F0006プレイリスト
             ' edits held in lstPlayListAll.
             lstPlayListAll = Repository.ET_ミュージックリスト.DeepCopy_ListData(Of Repository.ET_ミュージックリスト)(Me.T_プレイリスト.Find(Nothing))
         End If
-        ' The filter depends on the text box, not the name passed in. While the box is blank the
-        ' result is always empty, even when a name is given, as in the rename path.
-        If Me.txtプレイリスト名.Text.Trim <> "" Then
+        ' The filter depends on the name passed in. When that name is blank the result is empty.
+        If Not String.IsNullOrWhiteSpace(strプレイリスト名) Then
             ' The copy is deep, so edits to the selected list do not reach lstPlayListAll. Rename
             ' and save call Merge_PlayListAll before writing.
             lstBuf = Repository.ET_ミュージックリスト.DeepCopy_ListData(Of Repository.ET_ミュージックリスト)(
@@ -251,7 +250,7 @@ Partial Public Class F0006プレイリスト
             Function(w) w.内容 = Me.txtプレイリスト名.Text.Trim).Count = 0 Then
 
             'AutoCompleteプレイリストに追加
-            Me.AddRow_プレイリスト名_To_UpDate_プレイリスト名_T_AutoComplete()
+            If Not Me.AddRow_プレイリスト名_To_UpDate_プレイリスト名_T_AutoComplete() Then Exit Sub
             ' A new name is saved with no songs; nothing else is written until the next save.
             MsgBox("プレイリスト名を追加しました。" & vbNewLine & "プレイリストに、ミュージックリストから曲を追加してください。", MsgBoxStyle.Information, "プレイリスト名の追加")
             Exit Sub
@@ -275,11 +274,15 @@ Partial Public Class F0006プレイリスト
         Dim tran As System.Data.IDbTransaction = DA_SQLServer.BeginTransaction()
         Try
             'プレイリスト名の更新(AutoComplete)
-            Me.UpDate_プレイリスト名_T_AutoComplete(tran)
+            If Not Me.UpDate_プレイリスト名_T_AutoComplete(tran) Then
+                tran.Rollback()
+                Return False
+            End If
             tran.Commit()
         Catch ex As Exception
             SystemCommon.CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
             tran.Rollback()
+            Return False
         End Try
         Return True
     End Function
