@@ -150,7 +150,8 @@ Partial Public Class F0006プレイリスト
 
 
         '行選択
-        If Not bln行選択せず行番号のみ取得 AndAlso Not IsNothing(dgvPlayList.CurrentCell) Then dgvPlayList.CurrentCell = dgvPlayList.Rows(intRowIndex).Cells(dgvPlayList.CurrentCell.ColumnIndex)
+        ' 0 is also returned when no row plays, so the cell moves only when a row is marked "P1".
+        If Not bln行選択せず行番号のみ取得 AndAlso Not IsNothing(dgvPlayList.CurrentCell) AndAlso searchresults.Any(Function(w) w.ファイル状態区分 = "P1") Then dgvPlayList.CurrentCell = dgvPlayList.Rows(intRowIndex).Cells(dgvPlayList.CurrentCell.ColumnIndex)
 
         Return intRowIndex
     End Function
@@ -190,7 +191,7 @@ Partial Public Class F0006プレイリスト
                         Call SetData_DgvSettingPlayList()
                         Dim MousePoint As New Point(dgvPlayList.MousePointScreen.X, dgvPlayList.MousePointScreen.Y + SystemInformation.HorizontalScrollBarHeight)
                         DgvSettingPlayList.Show(MousePoint)
-                    Case dgvPlayList.Columns(dgvPlayList.CurrentCell.ColumnIndex).Name = "再生数"
+                    Case Not IsNothing(dgvPlayList.CurrentCell) AndAlso dgvPlayList.Columns(dgvPlayList.CurrentCell.ColumnIndex).Name = "再生数"
                         ' Opens the menu above the pointer by its own height plus the scrollbar
                         ' height.
                         Dim MousePoint As New Point(dgvPlayList.MousePointScreen.X, dgvPlayList.MousePointScreen.Y - FormContextMenuStrip再生数設定.Height - SystemInformation.HorizontalScrollBarHeight)
