@@ -180,7 +180,7 @@ Partial Public Class F0007アートワーク
         ' column tooltip reads bln機能解除フラグ_アートワーク保存機能.
         SetGrid_アートワークリスト()
 
-        SetData_ToolTip()
+        SetData_ToolTip(Me.MainForm.tsmiヘルプ_ツールチップ表示.Checked)
 
 
         ' Each separator is hidden together with its menu item so that no stray separator is left
@@ -294,6 +294,11 @@ Partial Public Class F0007アートワーク
 
         If blnVisible Then
             Dim i As Integer = 0
+            For Each tip As UC_ToolTip In Me.UC_ToolTip1
+                tip.Active = False
+                tip.RemoveAll()
+                tip.Dispose()
+            Next
             Me.UC_ToolTip1.Clear()
             Me.UC_ToolTip1 = New List(Of UC_ToolTip)
             Me.UC_ToolTip1.Add(New UC_ToolTip())
