@@ -255,8 +255,8 @@ Partial Public Class F0007アートワーク
 
         Try
 
-            ' With an empty list nothing is deleted, so the table keeps its old rows.
-            If lstArtWorkAll.Count > 0 Then
+            ' An empty list still deletes the old rows, so the table is left empty.
+            If lstArtWorkAll IsNot Nothing Then
                 Dim lstT_アートワーク As New List(Of MD_T_アートワーク)
                 ' Rows whose アートID is -1 are left out of the saved table, so they never reach the
                 ' database.
@@ -265,7 +265,10 @@ Partial Public Class F0007アートワーク
                 ' The whole table is deleted and bulk-inserted again inside one transaction, so a
                 ' failed insert rolls back to the previous contents.
                 Me.T_アートワーク.Delete(trn)
-                Me.T_アートワーク.Insert_BulkCopy(lstT_アートワーク, trn)
+                ' The bulk copy refuses an empty list, so nothing is inserted when no row is left.
+                If lstT_アートワーク.Count > 0 Then
+                    Me.T_アートワーク.Insert_BulkCopy(lstT_アートワーク, trn)
+                End If
 
             End If
 
