@@ -44,7 +44,9 @@ Partial Public Class F0007アートワーク
 
                 ' Sorts the selected row indexes and keeps only the first N, where N is the
                 ' display limit. For example, rows 9, 2, 5 with a limit of 2 give 2, 5.
-                lstSelectedRows = lstSelectedRows.OrderBy(Function(o) o).ToList().Select(Function(item, index) New With {.Item = item, .Index = index}).ToList.Where(Function(w) w.Index < txtアートワーク表示上限数.Text).ToList.Select(Function(s) s.Item).ToList()
+                Dim dbl表示上限数 As Double
+                If Not Double.TryParse(txtアートワーク表示上限数.Text, dbl表示上限数) Then dbl表示上限数 = Double.MaxValue
+                lstSelectedRows = lstSelectedRows.OrderBy(Function(o) o).ToList().Select(Function(item, index) New With {.Item = item, .Index = index}).ToList.Where(Function(w) w.Index < dbl表示上限数).ToList.Select(Function(s) s.Item).ToList()
 
                 ' Skips the rebuild when the list hash and the kept row indexes both equal those
                 ' of the previous call.
