@@ -62,9 +62,16 @@ Partial Public Class F0007アートワーク
         ' Truncate and bulk insert share one transaction, so the table is only replaced once
         ' Commit runs after both succeed.
         Dim tran = DA_SQLServer.BeginTransaction()
-        T_FileTagArtWorks.Truncate(tran)
-        T_FileTagArtWorks.Insert_BulkCopy(lstFileTagArtWorksAdd, tran)
-        tran.Commit()
+        Try
+            T_FileTagArtWorks.Truncate(tran)
+            T_FileTagArtWorks.Insert_BulkCopy(lstFileTagArtWorksAdd, tran)
+            tran.Commit()
+        Catch
+            tran.Rollback()
+            Throw
+        Finally
+            tran.Dispose()
+        End Try
 
         ' Replaced only after Commit, so on a failure the old list remains.
         Me.lstFileTagArtWorksAll = lstFileTagArtWorksAdd
