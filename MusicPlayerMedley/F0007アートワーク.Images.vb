@@ -63,6 +63,9 @@ Partial Public Class F0007アートワーク
                              lstArtWorkSel(iRowIndex).アートワーク.RawFormat.Equals(ImageFormat.Bmp)  'BMP
                             imgFormat = ImageFormat.Bmp
                             strExtension = ".bmp"
+                        Case Else
+                            imgFormat = ImageFormat.Png
+                            strExtension = ".png"
                     End Select
 
                     ' Index 0 gets the plain song name and later pictures get a suffix. For
@@ -204,7 +207,7 @@ Partial Public Class F0007アートワーク
         ofd.FileName = ""
 
         ' 初期表示するディレクトリ
-        ofd.InitialDirectory = Environment.SpecialFolder.MyComputer
+        ofd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyComputer)
 
         ' [ファイルの種類]に表示されるフィルタ
         ofd.Filter = "画像ファイル(*.jpg;*.jpeg;*.png;)|*.jpg;*.jpeg;*.png;"
@@ -379,6 +382,7 @@ Partial Public Class F0007アートワーク
                     If strアートワークファイルパス = "" = False Then  '<<取得編集>>
                         'アートワーク メタ情報　TagLib.Picture
                         Dim strFs As IO.FileStream = File.OpenRead(strアートワークファイルパス)
+                        strFs.Dispose()
 
                         '要素生成
                         pic = New TagLib.Picture(strアートワークファイルパス)
