@@ -68,7 +68,12 @@ Partial Public Class F0008アートメドレー設定
             Dim dt_ミュージックリスト As DataTable = SystemCommon.CM_Utility.Convert_IListToDataTable(lstMusicList, False)
 
             ' The matching runs on DataTable copies of both lists.
-            lstMedleySel = T_アートメドレー.Find_アートメドレー選曲リスト(dt_アートメドレー全曲リスト, dt_ミュージックリスト, Nothing)
+            ' The row being edited, kept above, stands in for its stored copy.
+            Dim 編集行 As ET_アートメドレー設定 = lstMedleySel.FirstOrDefault
+            For Each medley In T_アートメドレー.Find_アートメドレー選曲リスト(dt_アートメドレー全曲リスト, dt_ミュージックリスト, Nothing)
+                If Not IsNothing(編集行) AndAlso medley.フォルダファイル名 = 編集行.フォルダファイル名 AndAlso medley.メドレー番号 = 編集行.メドレー番号 Then Continue For
+                lstMedleySel.Add(medley)
+            Next
             Merge_アートメドレー全曲リスト()
 
             Try
@@ -102,22 +107,26 @@ Partial Public Class F0008アートメドレー設定
                 bitmapアートワーク = Nothing
                 ' The row must be an MD_T_アートメドレー. A failed cast, or an index past the file's
                 ' pictures, ends in the Catch below.
-                Dim streamArtWork As New MemoryStream(fileTagLib.Tag.Pictures(CType(lstMedleySelEdit(iRow), MD_T_アートメドレー).アートINDEX).Data.Data)
-                bitmapアートワーク = Bitmap.FromStream(streamArtWork)
-                Dim g As Graphics = Graphics.FromImage(bitmapアートワーク)
+                Using streamArtWork As New MemoryStream(fileTagLib.Tag.Pictures(CType(lstMedleySelEdit(iRow), MD_T_アートメドレー).アートINDEX).Data.Data)
+                    bitmapアートワーク = Bitmap.FromStream(streamArtWork)
+                    Try
+                        intDgvCellHeight = Me.dgvArtMedley.RowTemplate.Height
+                        ' Scale to the row height. For example, a row height of 40 and art of 500x400 give
+                        ' 40 / 400 = 0.1, so the width is 500 * 0.1 = 50.
+                        dblDgvCellWidth_縮小率 = intDgvCellHeight / bitmapアートワーク.Height
+                        intDgvCellWidth = CInt(bitmapアートワーク.Width * dblDgvCellWidth_縮小率)
 
-                intDgvCellHeight = Me.dgvArtMedley.RowTemplate.Height
-                ' Scale to the row height. For example, a row height of 40 and art of 500x400 give
-                ' 40 / 400 = 0.1, so the width is 500 * 0.1 = 50.
-                dblDgvCellWidth_縮小率 = intDgvCellHeight / bitmapアートワーク.Height
-                intDgvCellWidth = CInt(bitmapアートワーク.Width * dblDgvCellWidth_縮小率)
-
-                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                g.DrawImage(bitmapアートワーク, 0, 0, intDgvCellWidth, intDgvCellHeight)
-                ' The row keeps this clone. The bitmap disposed on the next line is never stored.
-                lstMedleySelEdit(iRow).アートワーク = bitmapアートワーク.Clone
-                bitmapアートワーク.Dispose()
-                g.Dispose()
+                        Dim bitmapサムネイル As New Bitmap(intDgvCellWidth, intDgvCellHeight)
+                        Using g As Graphics = Graphics.FromImage(bitmapサムネイル)
+                            g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                            g.DrawImage(bitmapアートワーク, 0, 0, intDgvCellWidth, intDgvCellHeight)
+                        End Using
+                        ' The row keeps this thumbnail. The full-size bitmap disposed below is never stored.
+                        lstMedleySelEdit(iRow).アートワーク = bitmapサムネイル
+                    Finally
+                        bitmapアートワーク.Dispose()
+                    End Try
+                End Using
 
             End Using
         Catch ex As Exception
