@@ -10,18 +10,21 @@ Imports System.Data.SqlClient
 Partial Public Class F0008アートメドレー設定
     Inherits UserControl.UC_Form
 
-    Public Async Sub Merge_アートメドレー全曲リスト()
+    Public Async Sub Merge_アートメドレー全曲リスト(Optional intRetry As Integer = 0)
         Dim doneFlg As Boolean = False
+        Dim counted As Boolean = False
+        Dim retryFlg As Boolean = False
         Dim temp_Sel As SortableBindingList(Of ET_アートメドレー設定) = Nothing
         Dim temp_Result As SortableBindingList(Of ET_アートメドレー設定) = Nothing
 
         Try
             ' At most four calls get past this check while earlier merges are pending; the count
-            ' drops only after a merge completes inside the lock.
+            ' drops when a merge completes inside the lock or the call ends without one.
             If threadCount_Merge_アートメドレー全曲リスト > 3 Then
                 Exit Sub
             End If
-            threadCount_Merge_アートメドレー全曲リスト += 1
+            System.Threading.Interlocked.Increment(threadCount_Merge_アートメドレー全曲リスト)
+            counted = True
 
             ' The selection is deep-copied and both lists are turned into tables here, on the
             ' calling thread, so the background merge reads a snapshot instead of the lists the
@@ -37,14 +40,14 @@ Partial Public Class F0008アートメドレー設定
                                        ' Merges run one at a time; later calls wait here.
                                        SyncLock syncLockObj_Merge_アートメドレー全曲リスト
                                            temp_Result = T_アートメドレー.Find_アートメドレー全曲リスト_Merge(dt_AB_アートメドレー設定_Merge_temp_Result, dt_AB_アートメドレー設定_Merge_sel_Result, Nothing)
-                                           threadCount_Merge_アートメドレー全曲リスト -= 1
+                                           System.Threading.Interlocked.Decrement(threadCount_Merge_アートメドレー全曲リスト)
                                            doneFlg = True
                                        End SyncLock
 
                                    Catch ex As Exception
                                        WriteFormat("[ ERROR ]", "＠＠＠＠＠＠＠Merge_アートメドレー全曲リスト＠＠＠＠＠＠＠" & vbCrLf & "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
 
-                                       Merge_アートメドレー全曲リスト()
+                                       retryFlg = True
 
                                    End Try
                                End If
@@ -65,8 +68,18 @@ Partial Public Class F0008アートメドレー設定
             System.GC.Collect()
 
         Catch ex As Exception
-            Merge_アートメドレー全曲リスト()
+            WriteFormat("[ ERROR ]", "＠＠＠＠＠＠＠Merge_アートメドレー全曲リスト＠＠＠＠＠＠＠" & vbCrLf & "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
+            retryFlg = True
+        Finally
+            If counted AndAlso Not doneFlg Then
+                System.Threading.Interlocked.Decrement(threadCount_Merge_アートメドレー全曲リスト)
+            End If
         End Try
+
+        ' A failed merge is tried again at most three times in a row.
+        If retryFlg AndAlso intRetry < 3 Then
+            Merge_アートメドレー全曲リスト(intRetry + 1)
+        End If
     End Sub
 
 #Region "時間振り直し"
