@@ -278,6 +278,8 @@ Partial Public Class F0008アートメドレー設定
                         Me.dgvArtMedley.Columns(i).CellTemplate.ToolTipText = strToolTip1.ToString
                     Else
                         Me.dgvArtMedley.Columns(i).ToolTipText = ""
+                        Me.dgvArtMedley.Columns(i).CellTemplate.Style.Font = Nothing
+                        Me.dgvArtMedley.Columns(i).CellTemplate.ToolTipText = ""
                     End If
                 Case "メドレー開始時間設定"
                     If blnVisible = True Then
@@ -289,6 +291,8 @@ Partial Public Class F0008アートメドレー設定
                         Me.dgvArtMedley.Columns(i).CellTemplate.ToolTipText = strToolTip1.ToString
                     Else
                         Me.dgvArtMedley.Columns(i).ToolTipText = ""
+                        Me.dgvArtMedley.Columns(i).CellTemplate.Style.Font = Nothing
+                        Me.dgvArtMedley.Columns(i).CellTemplate.ToolTipText = ""
                     End If
             End Select
         Next
