@@ -115,7 +115,9 @@ Public Class F9000情報
         End If
 
         'ReadMeを開く
-        System.Diagnostics.Process.Start(filepath)
+        If File.Exists(filepath) Then
+            System.Diagnostics.Process.Start(filepath)
+        End If
     End Sub
 
     ''' <summary>
