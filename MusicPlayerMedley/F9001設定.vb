@@ -191,10 +191,11 @@ Public Class F9001設定
                       If System.IO.Directory.Exists(Me.txt歌詞データフォルダ.Text) = False Then
                           MsgBox(sb.ToString, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, My.Application.Info.Title + " - エラー")
                           blnErrFlg = False
+                      Else
+                          ' The in-memory option takes the typed path only when the folder check
+                          ' passes.
+                          md.値 = Me.txt歌詞データフォルダ.Text
                       End If
-                      ' The in-memory option takes the typed path even when the folder check
-                      ' fails; only the steps after the blnErrFlg test are skipped.
-                      md.値 = Me.txt歌詞データフォルダ.Text
 
               End Select
           End Sub)
@@ -242,7 +243,9 @@ Public Class F9001設定
                         End If
                 End Select
             End Sub)
-        UpDate_T_ミュージックフォルダ()
+        If UpDate_T_ミュージックフォルダ() = False Then
+            Exit Sub
+        End If
         '' アートワーク
         Me.MainForm.frmDockアートワーク.SetData_機能解除フラグ_アートワーク保存機能()
         '' 歌詞ビュー         
