@@ -203,7 +203,7 @@ Public Class UC_FormContextMenuStripContents
         chk再生開始遅延設定_FadeIn_On = New UC_CheckBox
 
         'プロパティの設定
-        chk再生開始遅延設定_FadeIn_On.Name = "chk再生開始遅延設定_FadeIn_Off"
+        chk再生開始遅延設定_FadeIn_On.Name = "chk再生開始遅延設定_FadeIn_On"
         chk再生開始遅延設定_FadeIn_On.Text = "FadeIn が ☑ (チェックON）のみ対象"
         chk再生開始遅延設定_FadeIn_On.AutoSize = True
         chk再生開始遅延設定_FadeIn_On.Checked = True
@@ -459,11 +459,11 @@ Public Class UC_FormContextMenuStripContents
         txt数値設定.Width = 100
         txt数値設定.DecimalPlaces = 0
         txt数値設定.Increment = 1
-        ' Minimum is set before Maximum. Value 0 at the next line must fall inside the
-        ' resulting range, or the assignment throws.
+        ' Minimum is set before Maximum. Value starts at 0, or at the nearest limit when 0
+        ' falls outside the resulting range.
         txt数値設定.Minimum = txt数値設定_Minimum
         txt数値設定.Maximum = txt数値設定_Maximum
-        txt数値設定.Value = 0
+        txt数値設定.Value = Math.Min(Math.Max(0D, txt数値設定.Minimum), txt数値設定.Maximum)
         txt数値設定.Location = New Point(Me.FormContextMenuStrip.ItemPadding.Left + 1, Me.FormContextMenuStrip.ItemPadding.Top)
         txt数値設定.Font = fnt
 
@@ -530,19 +530,17 @@ Public Class UC_FormContextMenuStripContents
 
         '数量設定値の設定
         lbl数値設定.Text = "◆設定 [ " & strPopUpタイトル & " ]"
-        ' Value is assigned while the old range still applies, so int現在値 must fit that range.
-        ' Narrowing Minimum or Maximum afterwards pulls an out-of-range Value to the nearest
-        ' limit.
-        txt数値設定.Value = int現在値
+        ' Value is assigned after the new range is applied. A value outside that range is
+        ' pulled to the nearest limit.
         txt数値設定.Minimum = txt数値設定_Minimum
         txt数値設定.Maximum = txt数値設定_Maximum
+        txt数値設定.Value = Math.Min(Math.Max(CDec(int現在値), txt数値設定.Minimum), txt数値設定.Maximum)
 
         'フォント(未設定の場合はプロパティウィンドウのフォント設定に従う)
         If Not IsNothing(fnt) Then
-            lblファイルタグ設定.Font = fnt
-            txtcmbファイルタグ設定.Font = fnt
-            btnファイルタグ設定_設定.Font = fnt
-            btnファイルタグ設定_キャンセル.Font = fnt
+            lbl数値設定.Font = fnt
+            txt数値設定.Font = fnt
+            btn数値設定.Font = fnt
         End If
 
         'フォーカス設定
@@ -1334,6 +1332,12 @@ Public Class UC_FormContextMenuStripContents
            (imgアートワーク.RawFormat.Equals(Imaging.ImageFormat.Gif) OrElse _
             imgアートワーク.RawFormat.Equals(Imaging.ImageFormat.Tiff)) Then
 
+            If Not IsNothing(ArtWork_GifAnimetion) AndAlso _
+               Not IsNothing(ArtWork_GifAnimetion.ImgGifBitmap) AndAlso _
+               Not ArtWork_GifAnimetion.ImgGifBitmap Is imgアートワーク Then
+                ArtWork_GifAnimetion.ImgGifBitmap.Dispose()
+                ArtWork_GifAnimetion.ImgGifBitmap = Nothing
+            End If
             ArtWork_GifAnimetion = Nothing
             ArtWork_GifAnimetion = New UC_Image_GifAnimation(picアートワーク, imgアートワーク, strアートパス)
             ArtWork_GifAnimetion.RepeatEnd_LoopCntMax = 1
