@@ -290,11 +290,11 @@ Public Class UC_AutoComplete
 
         If dgvAutoComplete.Rows.Count > 0 Then
 
-            ' The height fits the rows only while they all fit within 最大表示行数. For example, 5 rows
+            ' The height fits the rows, up to 最大表示行数 of them. For example, 5 rows
             ' of 21 give 105 plus two border heights, plus the header height when shown. With more
-            ' rows the height stays as it was and the width grows by the scroll bar instead.
-            If 最大表示行数 >= lstAutoComplete.Count Then
-                Me.Height = dgvAutoComplete.RowTemplate.Height * lstAutoComplete.Count + SystemInformation.BorderSize.Height * 2
+            ' rows the height fits 最大表示行数 rows and the width grows by the scroll bar.
+            If 最大表示行数 > 0 Then
+                Me.Height = dgvAutoComplete.RowTemplate.Height * Math.Min(最大表示行数, lstAutoComplete.Count) + SystemInformation.BorderSize.Height * 2
 
                 If VisibleColumnsHeader Then
                     Me.Height = Me.Height + dgvAutoComplete.ColumnHeadersHeight
@@ -395,14 +395,12 @@ Public Class UC_AutoComplete
                 If lstAutoComplete.Count = 0 Then
                     intNextリストID = 1
                 Else
-                    ' When the list is not empty, it must already hold a row for this control ID,
-                    ' because Max over an empty sequence throws InvalidOperationException. IDs
-                    ' count per control ID: the next one is the highest リストID for that ID plus 1,
-                    ' so 1, 2 and 5 give 6.
-                    intNextリストID = lstAutoComplete.Where(Function(w) w.コントロールID = _strコントロールID).Max(Function(m) m.リストID) + 1
+                    ' IDs count per control ID: the next one is the highest リストID for that ID
+                    ' plus 1, so 1, 2 and 5 give 6. The first row for a control ID gets 1.
+                    intNextリストID = lstAutoComplete.Where(Function(w) w.コントロールID = _strコントロールID).Select(Function(m) m.リストID).DefaultIfEmpty(0).Max() + 1
                 End If
-                ' The duplicate test matches 内容 alone, whatever the control ID.
-                If lstAutoComplete.Where(Function(w) w.内容 = _str内容).Count = 0 Then
+                ' The duplicate test matches 内容 within the same control ID.
+                If lstAutoComplete.Where(Function(w) w.コントロールID = _strコントロールID AndAlso w.内容 = _str内容).Count = 0 Then
 
                     Dim Row As New ET_AutoComplete
                     Row.リストID = intNextリストID
