@@ -31,7 +31,7 @@ Public Class UC_Button
         Handles Me.MouseMoveBefore
         ' Cursor.Position is read when this handler runs, not when the mouse message was posted.
         MousePointScreen = Cursor.Position
-        MousePointClient = Me.PointToClient(New Point(e.X, e.Y))
+        MousePointClient = New Point(e.X, e.Y)
         ' Queued window messages are handled before this returns, so other events, including
         ' further MouseMove, can run inside this call.
         Application.DoEvents()
