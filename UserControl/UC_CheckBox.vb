@@ -90,7 +90,7 @@ Public Class UC_CheckBox
         ' MousePosition is the cursor in screen coordinates at the moment this runs, not where the
         ' event was raised.
         Me.MousePointScreen = MousePosition
-        Me.MousePointClient = Me.PointToClient(New Point(e.X, e.Y))
+        Me.MousePointClient = New Point(e.X, e.Y)
 
         ' DoEvents runs queued window messages, including later mouse moves, before returning.
         ' These handlers can therefore re-enter and overwrite the stored points.
