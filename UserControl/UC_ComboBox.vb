@@ -38,7 +38,8 @@ Public Class UC_ComboBox
         Try
             ' Drawing happens after the paint message, straight onto the client area. Any
             ' exception is ignored, so a failed border never breaks the painting already done.
-            ControlPaint.DrawBorder(Me.CreateGraphics(), _
+            Using g As Graphics = Me.CreateGraphics()
+            ControlPaint.DrawBorder(g, _
                                     Me.ClientRectangle, _
                                     BorderColor, BorderWidth, _
                                     BorderStyle, _
@@ -48,6 +49,7 @@ Public Class UC_ComboBox
                                     BorderStyle, _
                                     BorderColor, BorderWidth, _
                                     BorderStyle)
+            End Using
         Catch
 
         End Try
