@@ -62,7 +62,7 @@ Public Class UC_DataGridViewTimeUpDownCell
 
         ' Shared rows report -1, and Nothing, DBNull or empty values leave the editor at its own
         ' value. DateTime.Parse uses the current culture, and a rejected value is rethrown.
-        If Me.RowIndex >= 0 AndAlso Not ReferenceEquals(Me.Value, DBNull.Value) AndAlso Not IsNothing(Me.Value) AndAlso Me.Value <> String.Empty Then
+        If Me.RowIndex >= 0 AndAlso Not ReferenceEquals(Me.Value, DBNull.Value) AndAlso Not IsNothing(Me.Value) AndAlso Me.Value.ToString <> String.Empty Then
             Try
                 ctl.Value = DateTime.Parse(Me.Value.ToString)
             Catch ex As Exception
