@@ -40,7 +40,9 @@ Public Class UC_DataGridViewButtonCell
     Public Overrides Function Clone() As Object
         Dim c As UC_DataGridViewButtonCell = CType(MyBase.Clone, UC_DataGridViewButtonCell)
 
-        ' Only Enabled is copied here; assigning it also gives the copy's TabStop the same value.
+        ' Editable and CanuseAnyTime are copied as fields; assigning Enabled also gives the copy's TabStop the same value.
+        c.blnEditable = blnEditable
+        c.blnCanuseAnyTime = blnCanuseAnyTime
         c.Enabled = Enabled
         Return c
     End Function
@@ -72,8 +74,8 @@ Public Class UC_DataGridViewButtonCell
             ButtonRenderer.DrawButton(graphics, buttonArea, Windows.Forms.VisualStyles.PushButtonState.Disabled)
             ' Text is drawn only when the formatted value is a String; any other value leaves the
             ' button blank.
-            If TypeOf Me.FormattedValue Is String Then
-                TextRenderer.DrawText(graphics, CStr(Me.FormattedValue), _
+            If TypeOf formattedValue Is String Then
+                TextRenderer.DrawText(graphics, CStr(formattedValue), _
                     Me.DataGridView.Font, buttonArea, SystemColors.GrayText)
             End If
         Else
