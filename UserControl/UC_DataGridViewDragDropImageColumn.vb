@@ -50,8 +50,8 @@ Public Class UC_DataGridViewDragDropImageColumn : Inherits DataGridViewImageColu
 
         Set
             ' Keeps a Clone copy, so later changes to the caller's image do not reach the column.
-            ' Nothing throws here.
-            MyBase.Image = Value.Clone
+            ' Nothing clears the image.
+            MyBase.Image = If(Value Is Nothing, Nothing, Value.Clone)
 
         End Set
     End Property
