@@ -125,8 +125,8 @@ Public Class UC_DataGridViewNumericUpDownColumn
         End Get
         Set(ByVal value As DataGridViewCell)
             If (Not value Is Nothing) AndAlso _
-                 Not value.GetType().IsAssignableFrom( _
-                 GetType(UC_DataGridViewNumericUpDownCell)) Then
+                 Not GetType(UC_DataGridViewNumericUpDownCell).IsAssignableFrom( _
+                 value.GetType()) Then
                 Throw New InvalidCastException("[UC_DataGridViewNumericUpDownCell]を設定する必要があります。")
             End If
             MyBase.CellTemplate = value
