@@ -117,7 +117,7 @@ Public Class UC_DataGridViewTimeUpDownEditingControl
     End Function
 
     Public Function GetEditingControlFormattedValue(ByVal context As DataGridViewDataErrorContexts) As Object
-        Return Value.ToShortTimeString
+        Return Value.ToString("HH:mm:ss")
     End Function
 
     Public Sub PrepareEditingControlForEdit(ByVal selectAll As Boolean)
@@ -234,8 +234,22 @@ Public Class UC_DataGridViewTimeUpDownEditingControl
     End Sub
 
     Private Property IDataGridViewEditingControl_EditingControlFormattedValue As Object Implements IDataGridViewEditingControl.EditingControlFormattedValue
+        Get
+            Return Me.GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Formatting)
+        End Get
+        Set(ByVal value As Object)
+            Me.EditingControlFormattedValue = value
+        End Set
+    End Property
     Private Property IDataGridViewEditingControl_EditingControlRowIndex As Integer Implements IDataGridViewEditingControl.EditingControlRowIndex
     Private Property IDataGridViewEditingControl_EditingControlValueChanged As Boolean Implements IDataGridViewEditingControl.EditingControlValueChanged
+        Get
+            Return Me.EditingControlValueChanged
+        End Get
+        Set(ByVal value As Boolean)
+            Me.EditingControlValueChanged = value
+        End Set
+    End Property
     Private ReadOnly Property IDataGridViewEditingControl_EditingPanelCursor As Cursor Implements IDataGridViewEditingControl.EditingPanelCursor
     Private ReadOnly Property IDataGridViewEditingControl_RepositionEditingControlOnValueChange As Boolean Implements IDataGridViewEditingControl.RepositionEditingControlOnValueChange
 
