@@ -83,7 +83,7 @@ Public Class UC_Form
 
     Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
         Select Case keyData
-            Case Keys.Control Or Keys.Back Or Keys.Enter
+            Case Keys.Back, Keys.Control Or Keys.Enter
                 'バックスペースでの画面遷移を無効
                 keyData = Keys.None
                 ' Returning True consumes the key before the base dialog-key handling sees it.
