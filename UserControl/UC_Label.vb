@@ -178,9 +178,9 @@ Partial Public Class UC_Label
 
         For i As Integer = 0 To Me._GradientCount
             If (i And &H1) = 0 Then
-                sColors(i) = Me._GradientBackColor1
+                sColors(i) = Me.GradientBackColor1
             Else
-                sColors(i) = Me._GradientBackColor2
+                sColors(i) = Me.GradientBackColor2
             End If
 
             sPositions(i) = CType(i / Me._GradientCount, Single)
@@ -192,8 +192,9 @@ Partial Public Class UC_Label
         mBrush.InterpolationColors = mCB
 
         Canvas.FillRectangle(mBrush, mRect)
+        mBrush.Dispose()
 
-        Using mPen As Pen = New Pen(Me._GradientFrameColor, 2.0F)
+        Using mPen As Pen = New Pen(Me.GradientFrameColor, 2.0F)
             mPen.DashStyle = DashStyle.Solid
             Canvas.DrawRectangle(mPen, mRect)
         End Using
