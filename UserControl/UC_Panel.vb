@@ -29,7 +29,9 @@ Public Class UC_Panel
         'bottom
         g.DrawLine(mypen, 0, borderHeigth, borderWidth, borderHeigth)
 
-
+        mypen.Dispose()
+        g.Dispose()
+        MyBase.OnPaint(e)
     End Sub
 
     Protected Overrides Sub OnSizeChanged(ByVal e As System.EventArgs)
