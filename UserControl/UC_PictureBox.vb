@@ -39,6 +39,9 @@ Public Class UC_PictureBox
     Private _BackgroundImageMouseMove As Image = Nothing
     Private _BackgroundImageMouseDown As Image = Nothing
     Private _BackgroundImageMouseLeave As Image = Nothing
+
+    Private _ImageMouseMoveShown As Image = Nothing
+    Private _BackgroundImageMouseMoveShown As Image = Nothing
 #Region "画像変更イベント"
     '=========================================================================================
     ' 処理概要　：　PROPERTY
@@ -110,14 +113,18 @@ Public Class UC_PictureBox
     ' 処理概要　：　画像上にマウス移動
     '=========================================================================================
     Private Sub UC_PictureBox_MouseMove(sender As Object, e As MouseEventArgs) Handles MyBase.MouseMove
-        If Not IsNothing(ImageMouseMove) Then
-            ' MouseMove fires on every movement, so a fresh clone is assigned each time the
-            ' pointer moves over the control.
-            Me.Image = CType(ImageMouseMove.Clone(), Image)
+        If Not IsNothing(ImageMouseMove) AndAlso (IsNothing(_ImageMouseMoveShown) OrElse Me.Image IsNot _ImageMouseMoveShown) Then
+            ' MouseMove fires on every movement, so a clone is made only when the hover image is
+            ' not already on display, and the clone shown before is released.
+            If Not IsNothing(_ImageMouseMoveShown) Then _ImageMouseMoveShown.Dispose()
+            _ImageMouseMoveShown = CType(ImageMouseMove.Clone(), Image)
+            Me.Image = _ImageMouseMoveShown
         End If
 
-        If Not IsNothing(BackgroundImageMouseMove) Then
-            Me.BackgroundImage = CType(BackgroundImageMouseMove.Clone(), Image)
+        If Not IsNothing(BackgroundImageMouseMove) AndAlso (IsNothing(_BackgroundImageMouseMoveShown) OrElse Me.BackgroundImage IsNot _BackgroundImageMouseMoveShown) Then
+            If Not IsNothing(_BackgroundImageMouseMoveShown) Then _BackgroundImageMouseMoveShown.Dispose()
+            _BackgroundImageMouseMoveShown = CType(BackgroundImageMouseMove.Clone(), Image)
+            Me.BackgroundImage = _BackgroundImageMouseMoveShown
         End If
     End Sub
     '=========================================================================================
@@ -281,9 +288,9 @@ Public Class UC_PictureBox
             ' Even stops take color 1 and odd stops take color 2, so each band runs from one color
             ' to the other and back.
             If (i And 1) = 0 Then
-                cc(i) = _GradientBackColor1
+                cc(i) = GradientBackColor1
             Else
-                cc(i) = _GradientBackColor2
+                cc(i) = GradientBackColor2
             End If
             ' Stops are spread evenly from 0 to 1. With a count of 3 the positions are 0, 0.333,
             ' 0.667 and 1, with colors 1, 2, 1, 2.
@@ -295,9 +302,10 @@ Public Class UC_PictureBox
 
         'グラデーションで塗りつぶす
         g.FillRectangle(gb, r)
+        gb.Dispose()
 
         '枠の描画
-        Using p As New Pen(_GradientFrameColor, 2)
+        Using p As New Pen(GradientFrameColor, 2)
             p.DashStyle = DashStyle.Solid
             ' The pen is centred on the outline and r is the full client size, so roughly half of
             ' the 2-pixel frame lands outside the control.
@@ -373,11 +381,17 @@ Public Class UC_PictureBox
         End If
         If Not IsNothing(lstFramesBitmapBuffered) Then
             ' 全てのフレームのBitMapを削除
+            For Each bmp As Bitmap In lstFramesBitmapBuffered
+                bmp.Dispose()
+            Next
             lstFramesBitmapBuffered.Clear()
             lstFramesBitmapBuffered = Nothing
         End If
         If Not IsNothing(lstFrameImageCache) Then
             ' メモリ解放
+            For Each img As Image In lstFrameImageCache.Values
+                img.Dispose()
+            Next
             lstFrameImageCache.Clear()
             lstFrameImageCache = Nothing
         End If
@@ -426,13 +440,13 @@ Public Class UC_PictureBox
     Private previousFrameImage As Bitmap
     ''' <summary>
     ''' Returns the frame delay in milliseconds. With DelayNum 10 and DelayDen 100 that is 100 ms.
-    ''' With DelayDen 0, 24 is used as the denominator, so 10 gives 417 ms.
+    ''' With DelayDen 0, 100 is used as the denominator, so 10 gives 100 ms.
     ''' </summary>
     Private Function GetFrameDelay(frame As LibAPNG.Frame) As Integer
         fctlChunk = frame.fcTLChunk
         If Not IsNothing(fctlChunk) Then
             delayNumerator = fctlChunk.DelayNum
-            delayDenominator = If(fctlChunk.DelayDen = 0, FrameDelayDefaultValue, fctlChunk.DelayDen)
+            delayDenominator = If(fctlChunk.DelayDen = 0, 100, fctlChunk.DelayDen)
             Return CInt((delayNumerator * 1000) / delayDenominator)
         Else
             ' Without an fcTL chunk this reuses delayNumerator from the previous call, because it
@@ -498,9 +512,8 @@ Public Class UC_PictureBox
             ' Disposeの処理
             Select Case frame.fcTLChunk.DisposeOp
                 Case LibAPNG.DisposeOps.Background
-                    ' Clears the whole canvas before drawing. previousFrameImage is left as it
-                    ' was, so the next frame starts from the older snapshot.
-                    g.Clear(Color.Transparent)
+                    ' The frame's region is cleared after drawing, in the snapshot the next
+                    ' frame starts from.
                 Case LibAPNG.DisposeOps.Previous
                     If previousFrameImage IsNot Nothing Then previousFrameImage.Dispose()
                     ' Snapshot taken before this frame is drawn, so the next frame starts from the
@@ -527,6 +540,14 @@ Public Class UC_PictureBox
                 If Not IsNothing(previousFrameImage) Then previousFrameImage.Dispose()
                 ' Snapshot taken after drawing, so the next frame builds on this one.
                 previousFrameImage = New Bitmap(CType(canvas, Image))
+            End If
+            If frame.fcTLChunk.DisposeOp = LibAPNG.DisposeOps.Background Then
+                If Not IsNothing(previousFrameImage) Then previousFrameImage.Dispose()
+                previousFrameImage = New Bitmap(CType(canvas, Image))
+                Using pg As Graphics = Graphics.FromImage(previousFrameImage)
+                    pg.SetClip(New Rectangle(CInt(frame.fcTLChunk.XOffset), CInt(frame.fcTLChunk.YOffset), frameBitmap.Width, frameBitmap.Height))
+                    pg.Clear(Color.Transparent)
+                End Using
             End If
         End Using
 
@@ -586,16 +607,16 @@ Public Class UC_PictureBox
     End Function
 
     Public Sub SaveAPNGFromImage(apngByte As Byte(), outputPath As String)
+        Dim frames As New List(Of Bitmap)()
         Try
             ' APNGのバイナリデータからAPNGオブジェクトを作成
-            clsApng = New LibAPNG.APNG(apngByte)
+            Dim saveApng As New LibAPNG.APNG(apngByte)
 
             ' ループ回数を取得
-            Dim loopCount As Integer = CInt(clsApng.acTLChunk.NumPlays)
+            Dim loopCount As Integer = CInt(saveApng.acTLChunk.NumPlays)
             ' APNGのフレームの遅延リストを取得
-            Dim frames As New List(Of Bitmap)()
             Dim delays As New List(Of Tuple(Of UInt16, UInt16))()
-            For Each frame As LibAPNG.Frame In clsApng.Frames
+            For Each frame As LibAPNG.Frame In saveApng.Frames
                 frames.Add(GetFrameBitmap(frame))
                 ' Delays are kept as the raw numerator and denominator pairs, so the written
                 ' timing matches the source.
@@ -614,12 +635,13 @@ Public Class UC_PictureBox
                 IO.File.WriteAllBytes(outputPath, outputStream.ToArray())
             End Using
 
-            For Each frameBitmap As Bitmap In frames
-                frameBitmap.Dispose()
-            Next
         Catch ex As Exception
             ' エラーが発生した場合、例外を再スローする
             Throw ex
+        Finally
+            For Each frameBitmap As Bitmap In frames
+                frameBitmap.Dispose()
+            Next
         End Try
     End Sub
 
@@ -643,16 +665,13 @@ Public Class UC_PictureBox
 
                 For i As Integer = 0 To frames.Count - 1
                     Dim bmp As Bitmap = frames(i)
-                    Using frameStream As New IO.MemoryStream()
-                        bmp.Save(frameStream, Imaging.ImageFormat.Png)
-                        Dim frameData As Byte() = frameStream.ToArray()
-                        Dim delayNum As UInt16 = delays(i).Item1
-                        Dim delayDen As UInt16 = delays(i).Item2
-                        WriteChunk(writer, "fcTL", GetFCTLChunkData(i, imageWidth, imageHeight, delayNum, delayDen))
-                        ' Frame 0 goes out as IDAT so a plain PNG reader shows it; later frames go
-                        ' out as fdAT with a sequence number prefix.
-                        WriteChunk(writer, If(i = 0, "IDAT", "fdAT"), GetFrameData(frameData, CUInt(If(i = 0, 0, i))))
-                    End Using
+                    Dim frameData As Byte() = GetRawScanlines(bmp)
+                    Dim delayNum As UInt16 = delays(i).Item1
+                    Dim delayDen As UInt16 = delays(i).Item2
+                    WriteChunk(writer, "fcTL", GetFCTLChunkData(If(i = 0, 0, 2 * i - 1), imageWidth, imageHeight, delayNum, delayDen))
+                    ' Frame 0 goes out as IDAT so a plain PNG reader shows it; later frames go
+                    ' out as fdAT with a sequence number prefix.
+                    WriteChunk(writer, If(i = 0, "IDAT", "fdAT"), GetFrameData(frameData, CUInt(2 * i)))
                 Next
 
                 WriteChunk(writer, "IEND", New Byte() {})
@@ -727,7 +746,7 @@ Public Class UC_PictureBox
                     If sequenceNumber > 0 Then
                         writer.Write(Enumerable.Reverse(BitConverter.GetBytes(sequenceNumber)).ToArray())
                     End If
-                    writer.Write(compressedData, 8, compressedData.Length - 8)
+                    writer.Write(compressedData)
                     Return ms.ToArray()
                 End Using
             End Using
@@ -735,11 +754,49 @@ Public Class UC_PictureBox
 
         Private Function CompressFrameData(data As Byte()) As Byte()
             Using ms As New IO.MemoryStream()
-                Using deflate As New IO.Compression.DeflateStream(ms, IO.Compression.CompressionLevel.Optimal)
+                ms.WriteByte(CByte(&H78))
+                ms.WriteByte(CByte(&H9C))
+                Using deflate As New IO.Compression.DeflateStream(ms, IO.Compression.CompressionLevel.Optimal, True)
                     deflate.Write(data, 0, data.Length)
                 End Using
+                Dim adler As Byte() = Enumerable.Reverse(BitConverter.GetBytes(CalculateAdler32(data))).ToArray()
+                ms.Write(adler, 0, adler.Length)
                 Return ms.ToArray()
             End Using
+        End Function
+
+        Private Function CalculateAdler32(data As Byte()) As UInteger
+            Dim a As UInteger = 1UI
+            Dim b As UInteger = 0UI
+            For Each d As Byte In data
+                a = (a + d) Mod 65521UI
+                b = (b + a) Mod 65521UI
+            Next
+            Return (b << 16) Or a
+        End Function
+
+        Private Function GetRawScanlines(bmp As Bitmap) As Byte()
+            Dim rect As New Rectangle(0, 0, bmp.Width, bmp.Height)
+            Dim bd As Imaging.BitmapData = bmp.LockBits(rect, Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
+            Try
+                Dim rowBytes As Integer = bmp.Width * 4
+                Dim src(rowBytes - 1) As Byte
+                Dim result((rowBytes + 1) * bmp.Height - 1) As Byte
+                For y As Integer = 0 To bmp.Height - 1
+                    Runtime.InteropServices.Marshal.Copy(IntPtr.Add(bd.Scan0, y * bd.Stride), src, 0, rowBytes)
+                    Dim o As Integer = y * (rowBytes + 1)
+                    result(o) = 0
+                    For x As Integer = 0 To bmp.Width - 1
+                        result(o + 1 + x * 4) = src(x * 4 + 2)
+                        result(o + 2 + x * 4) = src(x * 4 + 1)
+                        result(o + 3 + x * 4) = src(x * 4)
+                        result(o + 4 + x * 4) = src(x * 4 + 3)
+                    Next
+                Next
+                Return result
+            Finally
+                bmp.UnlockBits(bd)
+            End Try
         End Function
 
         Private Function CalculateCRC(chunkType As Byte(), chunkData As Byte()) As UInteger
