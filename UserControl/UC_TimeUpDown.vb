@@ -218,7 +218,7 @@ Public Class UC_TimeUpDown
                 Dim elapsed As TimeSpan = currentTime - _inputBufferLastInputAt
                 If elapsed.TotalMilliseconds > InputBufferTimeoutMilliseconds Then ResetInputState()
             End If
-            Dim ch As String = e.KeyChar.ToString()
+            Dim ch As String = CInt(Char.GetNumericValue(e.KeyChar)).ToString()
             If _inputBuffer.Length = 0 Then
                 _inputBuffer = ch
                 _inputBufferLastInputAt = currentTime
