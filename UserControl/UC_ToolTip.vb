@@ -27,8 +27,8 @@ Public Class UC_ToolTip
 
     Public Timer As System.Windows.Threading.DispatcherTimer = Nothing
     ''' <summary>
-    ''' Runs from a Draw until a focus change or AutoPopDelay. Its elapsed time gates both the tick
-    ''' handler and the focus handler.
+    ''' Runs from a Draw until a focus change, the mouse leaving the control or AutoPopDelay. Its
+    ''' elapsed time gates both the tick handler and the focus handler.
     ''' </summary>
     Public StopWatch As New System.Diagnostics.Stopwatch
 
@@ -41,6 +41,16 @@ Public Class UC_ToolTip
             If Not IsNothing(表示先コントロール) Then
                 ' Handlers go on both the control and its parent, so entering, leaving, clicking
                 ' or pressing on either one hides the tooltip.
+                RemoveHandler 表示先コントロール.Enter, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.Click, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.Leave, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.MouseDown, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.Parent.Enter, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.Parent.Click, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.Parent.Leave, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.Parent.MouseDown, AddressOf 表示先コントロール_FocusChanged
+                RemoveHandler 表示先コントロール.Leave, AddressOf 表示先コントロール_Leave
+                RemoveHandler 表示先コントロール.MouseLeave, AddressOf 表示先コントロール_Leave
                 AddHandler 表示先コントロール.Enter, AddressOf 表示先コントロール_FocusChanged
                 AddHandler 表示先コントロール.Click, AddressOf 表示先コントロール_FocusChanged
                 AddHandler 表示先コントロール.Leave, AddressOf 表示先コントロール_FocusChanged
@@ -102,10 +112,12 @@ Public Class UC_ToolTip
         End If
     End Sub
     ''' <summary>
-    ''' Only clears the flag. Hiding is done by the focus handler.
+    ''' Clears the flag and resets the stopwatch. Hiding is done by the focus handler.
     ''' </summary>
     Private Sub 表示先コントロール_Leave(sender As Object, e As EventArgs)
         TooleTipDisplayed = False
+        StopWatch.Stop()
+        StopWatch.Reset()
     End Sub
 
     ''' <summary>
@@ -250,6 +262,8 @@ Public Class UC_ToolTip
         End Get
         Set(ByVal Value As Color)
             _タイトル_FontColor = Value
+            _タイトル_FontBrush.Dispose()
+            _タイトル_FontBrush = New SolidBrush(Value)
         End Set
     End Property
     ''' <summary>
@@ -361,6 +375,8 @@ Public Class UC_ToolTip
         End Get
         Set(ByVal Value As Color)
             _内容01_FontColor = Value
+            _内容01_FontBrush.Dispose()
+            _内容01_FontBrush = New SolidBrush(Value)
         End Set
     End Property
     ''' <summary>
@@ -465,6 +481,8 @@ Public Class UC_ToolTip
         End Get
         Set(ByVal Value As Color)
             _内容02_FontColor = Value
+            _内容02_FontBrush.Dispose()
+            _内容02_FontBrush = New SolidBrush(Value)
         End Set
     End Property
     ''' <summary>
@@ -569,6 +587,8 @@ Public Class UC_ToolTip
         End Get
         Set(ByVal Value As Color)
             _内容03_FontColor = Value
+            _内容03_FontBrush.Dispose()
+            _内容03_FontBrush = New SolidBrush(Value)
         End Set
     End Property
     ''' <summary>
@@ -861,6 +881,7 @@ Public Class UC_ToolTip
             rect = SetData_ImageAlign(e, タイトル_ImageAlign, _タイトル_Image, _タイトル_ImageLocation, タイトル_ImageSize, _タイトル_Width, _タイトル_Height, _タイトル_CharSize, stringFormat, All_Height)
 
             e.Graphics.DrawString(_タイトル_Value, _タイトル_Font, _タイトル_FontBrush, rect, stringFormat)
+            stringFormat.Dispose()
 
             All_Height += rect.Height
 
@@ -873,6 +894,7 @@ Public Class UC_ToolTip
             rect = SetData_ImageAlign(e, 内容01_ImageAlign, _内容01_Image, _内容01_ImageLocation, 内容01_ImageSize, _内容01_Width, _内容01_Height, _内容01_CharSize, stringFormat, All_Height)
 
             e.Graphics.DrawString(内容01_Value, 内容01_Font, 内容01_FontBrush, rect, stringFormat)
+            stringFormat.Dispose()
             All_Height += rect.Height
 
         End If
@@ -884,6 +906,7 @@ Public Class UC_ToolTip
             rect = SetData_ImageAlign(e, 内容02_ImageAlign, _内容02_Image, _内容02_ImageLocation, 内容02_ImageSize, _内容02_Width, _内容02_Height, _内容02_CharSize, stringFormat, All_Height)
 
             e.Graphics.DrawString(内容02_Value, 内容02_Font, 内容02_FontBrush, rect, stringFormat)
+            stringFormat.Dispose()
             All_Height += rect.Height
 
         End If
@@ -895,6 +918,7 @@ Public Class UC_ToolTip
             rect = SetData_ImageAlign(e, 内容03_ImageAlign, _内容03_Image, _内容03_ImageLocation, 内容03_ImageSize, _内容03_Width, _内容03_Height, _内容03_CharSize, stringFormat, All_Height)
 
             e.Graphics.DrawString(内容03_Value, 内容03_Font, 内容03_FontBrush, rect, stringFormat)
+            stringFormat.Dispose()
             All_Height += rect.Height
 
         End If
