@@ -26,7 +26,9 @@ Public Class UC_VideoSurface
         End Get
         Set(value As MediaPlayer)
             If ReferenceEquals(_Player, value) = False Then
+                If Not IsNothing(_Player) Then RemoveHandler _Player.MediaOpened, AddressOf Player_MediaOpened
                 _Player = value
+                If Not IsNothing(_Player) Then AddHandler _Player.MediaOpened, AddressOf Player_MediaOpened
                 Me.InvalidateVisual()
             End If
         End Set
@@ -36,6 +38,10 @@ Public Class UC_VideoSurface
 
     Public Sub ClearPlayer()
         Me.Player = Nothing
+    End Sub
+
+    Private Sub Player_MediaOpened(sender As Object, e As EventArgs)
+        Me.InvalidateVisual()
     End Sub
 
     Protected Overrides Sub OnMouseDown(e As MouseButtonEventArgs)
