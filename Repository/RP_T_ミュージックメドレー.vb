@@ -591,7 +591,8 @@ Public Class RP_T_ミュージックメドレー
                                                       , Sql.ToString() _
                                                       , trans)
 
-            Return aryCnt
+            ' TRUNCATE reports no row count (-1), so a success is returned as 0.
+            Return Math.Max(aryCnt, 0)
         Catch ex As Exception
             ' -1 marks a failure, as in Delete_T_ミュージックメドレー.
             MsgBox("[" & Err.Number & "]" & ex.Message & vbCrLf & ex.StackTrace)
