@@ -118,9 +118,9 @@ Partial Public Class F0003ミュージックリスト
             ' The same first-match rule as above decides which list is replaced by the edited grid
             ' data.
             Select Case True
-                Case CDbl(str再生場所フラグ) = lstMusicListAll.GetHashCode OrElse dgvMusicList.RowCount = lstMusicListAll.Count
+                Case str再生場所フラグ = lstMusicListAll.GetHashCode.ToString OrElse dgvMusicList.RowCount = lstMusicListAll.Count
                     lstMusicListAll = CM_Utility.DeepCopy_Entity(CType(スーパーソート対象, IList(Of ET_ミュージックリスト)))
-                Case CDbl(str再生場所フラグ) = lstMusicListSel.GetHashCode OrElse dgvMusicList.RowCount = lstMusicListSel.Count
+                Case str再生場所フラグ = lstMusicListSel.GetHashCode.ToString OrElse dgvMusicList.RowCount = lstMusicListSel.Count
                     lstMusicListSel = CM_Utility.DeepCopy_Entity(CType(スーパーソート対象, IList(Of ET_ミュージックリスト)))
                 Case Else
                     Try
@@ -181,7 +181,7 @@ Partial Public Class F0003ミュージックリスト
 
                         ' The popup is chosen by the current cell's column header, not by where
                         ' the mouse points.
-                        Select Case dgvMusicList.Columns(dgvMusicList.CurrentCell.ColumnIndex).HeaderText
+                        Select Case If(IsNothing(dgvMusicList.CurrentCell), "", dgvMusicList.Columns(dgvMusicList.CurrentCell.ColumnIndex).HeaderText)
                             Case "ジャンル",
                                    "アルバム",
                                    "アルバムアーティスト",
