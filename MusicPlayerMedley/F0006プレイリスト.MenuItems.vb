@@ -64,10 +64,10 @@ Partial Public Class F0006プレイリスト
 
         If intSelectRowsCount > 0 Then
             Dim lstPlayListSel_Selected = CM_Utility.DeepCopy_Entity(ListItem.
-                                            Where(Function(ii) lstPlayListSel_Copy.Contains(ii.フォルダファイル名)).
+                                            Where(Function(ii) lstPlayListSel_Copy.Contains(ii.フォルダファイル名) AndAlso ii.並び順 <> int移動先行番号).
                                             ToList)
             Dim lstPlayListSel_NoSelected = CM_Utility.DeepCopy_Entity(ListItem.
-                                            Where(Function(ii) Not lstPlayListSel_Copy.Contains(ii.フォルダファイル名)).
+                                            Where(Function(ii) Not lstPlayListSel_Copy.Contains(ii.フォルダファイル名) OrElse ii.並び順 = int移動先行番号).
                                             ToList)
             '選択項目を移動（定義）
             For ii As Integer = 0 To lstPlayListSel_NoSelected.Count - 1
