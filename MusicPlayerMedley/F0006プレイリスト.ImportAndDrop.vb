@@ -477,11 +477,11 @@ Partial Public Class F0006プレイリスト
         '再生/一時停止ボタン押下時の状態に応じた行指示イベント処理
         Dim intPType As Integer = SetData_再生中の曲を選択(True)
 
-        ' 0 means no song is playing, so nothing is selected; a positive value selects the
-        ' following position.
+        ' 0 means no song is playing or the first row is, so row 0 is checked to tell the two
+        ' apart; otherwise the following position is selected.
         Select Case True
-            Case intPType = 0
-            Case intPType > 0 : 選択行移動(intPType + 1, True)
+            Case intPType = 0 AndAlso (dgvPlayList.RowCount = 0 OrElse dgvPlayList.DataSource(0).ファイル状態区分 <> "P1")
+            Case intPType >= 0 : 選択行移動(intPType + 1, True)
         End Select
     End Sub
     Private Sub tsmi再生_Click(sender As Object, e As EventArgs) Handles tsmi再生.Click
