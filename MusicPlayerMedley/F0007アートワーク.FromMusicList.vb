@@ -121,7 +121,12 @@ Partial Public Class F0007アートワーク
                 Dim dt_AllArtwork = CM_Utility.Convert_IListToDataTable(lstArtWorkAll, False)
                 Dim dt_lstMusicList = CM_Utility.Convert_IListToDataTable(lstMusicList, False)
                 Dim dt_FileTag = CM_Utility.Convert_IListToDataTable(lstFileTagArtWorks, False)
-                lstArtWorks_選曲リスト = T_アートワーク.Find_アートワーク選曲リスト(dt_lstMusicList, dt_FileTag, dt_AllArtwork, Nothing)
+                ' The row being edited, kept above, stands in for its stored copy.
+                Dim 編集行 As ET_アートワーク = lstArtWorks_選曲リスト.FirstOrDefault
+                For Each artWork In T_アートワーク.Find_アートワーク選曲リスト(dt_lstMusicList, dt_FileTag, dt_AllArtwork, Nothing)
+                    If Not IsNothing(編集行) AndAlso artWork.フォルダファイル名 = 編集行.フォルダファイル名 AndAlso artWork.アートID = 編集行.アートID Then Continue For
+                    lstArtWorks_選曲リスト.Add(artWork)
+                Next
 
                 ' Enumerable.OrderBy is stable, so the second sort is the primary key. Entries are
                 ' ordered by file name, and ties keep the アートINDEX order.
