@@ -41,12 +41,12 @@ Partial Public Class F0004ミュージックプレイヤー : Inherits UserContr
     ''' <summary>再生処理</summary>
     Public Function Play_フェードアウト_残インスタンス(ByVal PIdxInsCnt As Integer) As Boolean
         Dim _音声フェード率1 As Double
-        ' The fade length is the section length times the current player's fade rate. Above 3000
+        ' The fade length is the section length times that player's own fade rate. Above 3000
         ' ms it sets the step; otherwise a fixed 5000 is used. Example: a 60000 ms section, rate
         ' 0.1, slider 80 and a 100 ms timer give 6000 / 0.1 = 60000 ms, which is 60 s. The step is
         ' then 0.8 / 60 ≈ 0.0133 volume per tick.
-        If CInt((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIndex).音声フェード率) > 3000 Then
-            _音声フェード率1 = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(CInt((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIndex).音声フェード率) / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
+        If CInt((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIdxInsCnt).音声フェード率) > 3000 Then
+            _音声フェード率1 = (gtbボリュームコントロール.Value / 100) / New TimeSpan(0, 0, 0, 0, CInt(CInt((Player(PIdxInsCnt).メドレー終了時間.TotalMilliseconds - Player(PIdxInsCnt).メドレー開始時間.TotalMilliseconds) * Player(PIdxInsCnt).音声フェード率) / (タイマー間隔ミリ秒 / 1000))).TotalSeconds
         Else
             ' Example for the fixed length: a 100 ms timer gives 5000 / 0.1 = 50000 ms, which is
             ' 50 s, so slider 80 gives a step of 0.016. A timer interval of 0 makes the quotient
