@@ -102,9 +102,9 @@ Partial Public Class F0005ミュージックメドレー設定
 
     Public Sub SetData_DgvSettingMusicMedley_DataGridView_並替え時編集()
 
-        ' An empty list has nothing to number. A sort on 列順元値 leaves the numbering as it is.
-        If DgvSettingMusicMedley.DataGridView.RowCount = 0 _
-           OrElse DgvSettingMusicMedley.DataGridView.MousePointHitTestColumnsName = "列順元値" Then
+        ' An empty list has nothing to number. After a sort on 列順元値 the numbering follows the
+        ' original order again.
+        If DgvSettingMusicMedley.DataGridView.RowCount = 0 Then
             Exit Sub
         End If
 
@@ -169,6 +169,9 @@ Partial Public Class F0005ミュージックメドレー設定
             End Select
 
         Next col
+        For Each rs As ET_グリッド設定_表示非表示ソート順 In lstGrid.OrderBy(Function(o) o.列順実値).ToList
+            dgvMusicMedley.Columns(rs.列ID).DisplayIndex = rs.列順実値
+        Next rs
 
         dgvMusicMedley.Refresh()
 
