@@ -55,9 +55,6 @@ Partial Public Class F0006プレイリスト
     End Sub
     Public Sub SetData_DgvSettingPlayList_DataGridView_並替え時編集()
         If DgvSettingPlayList.DataGridView.RowCount = 0 Then Exit Sub
-        ' Sorting by 列順元値 only views the original order, so the row positions are not taken as a
-        ' new order.
-        If DgvSettingPlayList.DataGridView.MousePointHitTestColumnsName = "列順元値" Then Exit Sub
         If IsNothing(DgvSettingPlayList.DataGridView.CurrentCell) Then
             DgvSettingPlayList.DataGridView.CurrentCell = DgvSettingPlayList.DataGridView.Rows(0).Cells(0)
         End If
@@ -93,6 +90,9 @@ Partial Public Class F0006プレイリスト
                                                                                                                                                                             dgvCol.DisplayIndex = x.列順実値
                                                                                                                                                                         End Sub)
             End Select
+        Next
+        For Each x As Repository.ET_グリッド設定_表示非表示ソート順 In lstデータグリッド列.OrderBy(Function(o) o.列順実値).ToList
+            dgvPlayList.Columns(x.列ID).DisplayIndex = x.列順実値
         Next
         dgvPlayList.Refresh()
     End Sub
