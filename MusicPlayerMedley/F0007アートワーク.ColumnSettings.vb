@@ -298,8 +298,8 @@ Partial Public Class F0007アートワーク
     End Sub
 
     ''' <summary>
-    ''' Renumbers 列順 after a sort or drop. It does nothing when the grid is empty or the sort was on
-    ''' 列順元値.
+    ''' Renumbers 列順 after a sort or drop. It does nothing when the grid is empty. After a sort on
+    ''' 列順元値 the numbering follows the original order again.
     ''' </summary>
     Public Sub SetData_DgvSettingMusicMedley_DataGridView_並替え時編集()
 
@@ -312,10 +312,6 @@ Partial Public Class F0007アートワーク
             Exit Sub
         End If
 
-        If Me.DgvSettingMusicMedley.DataGridView.MousePointHitTestColumnsName = "列順元値" Then
-            '列順元値へのヘッダークリックの場合は、内部カウントを変更しない（初期に戻すため)
-            Exit Sub
-        End If
 
         '行許可時にCurrentCellに初期セル行を設定しないと、 設定した row.Index に 飛ばれない。
         If IsNothing(Me.DgvSettingMusicMedley.DataGridView.CurrentCell) Then
