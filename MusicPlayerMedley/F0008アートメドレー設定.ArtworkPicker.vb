@@ -94,10 +94,6 @@ Partial Public Class F0008アートメドレー設定
         ' An empty list has nothing to renumber. Rows(0) below would also fail.
         If DgvSettingMusicMedley.DataGridView.RowCount = 0 Then Exit Sub
 
-        ' While the pointer is on the 列順元値 column, the list is not renumbered.
-        If DgvSettingMusicMedley.DataGridView.MousePointHitTestColumnsName = "列順元値" Then
-            Exit Sub
-        End If
 
         If IsNothing(DgvSettingMusicMedley.DataGridView.CurrentCell) = True Then
             ' With no current cell, the first cell is made current.
