@@ -27,9 +27,9 @@ Public Class ET_グリッド設定_表示非表示ソート順
     Public Function 表示非表示() As Boolean
         Return 表示
     End Function
-    ''' <summary>左から順（＝列順）</summary>
+    ''' <summary>左から順（＝列順実値。DisplayIndex と同じく0から）</summary>
     Public Function 左から順() As Integer
-        Return 列順
+        Return 列順実値
     End Function
 
     ''' <summary>
