@@ -348,6 +348,7 @@ Partial Class F0005ミュージックメドレー設定
                         Me.dgvMusicMedley.Columns(intI).CellTemplate.ToolTipText = strToolTip1.ToString()
                     Else
                         Me.dgvMusicMedley.Columns(intI).ToolTipText = ""
+                        Me.dgvMusicMedley.Columns(intI).CellTemplate.ToolTipText = ""
                     End If
                 Case "メドレー終了時間設定"
                     If blnVisible = True Then
@@ -359,6 +360,7 @@ Partial Class F0005ミュージックメドレー設定
                         Me.dgvMusicMedley.Columns(intI).CellTemplate.ToolTipText = strToolTip1.ToString()
                     Else
                         Me.dgvMusicMedley.Columns(intI).ToolTipText = ""
+                        Me.dgvMusicMedley.Columns(intI).CellTemplate.ToolTipText = ""
                     End If
                 Case "フェードインフラグ"
                     If blnVisible = True Then
