@@ -587,10 +587,11 @@ Public Class UC_FormContextMenuStripContents
     ''' <param name="e"></param>
     Public Sub txt数値設定_TextChanged_数値設定(sender As Object, e As EventArgs)
 
-        ' A cleared box is reset to 0, so Value always holds a number.
+        ' A cleared box is reset to 0, or to the nearest limit when 0 is outside the range, so
+        ' Value always holds a number.
         Select Case txt数値設定.Text
             Case ""
-                txt数値設定.Value = 0
+                txt数値設定.Value = Math.Min(Math.Max(0D, txt数値設定.Minimum), txt数値設定.Maximum)
         End Select
 
     End Sub
