@@ -435,7 +435,9 @@ Public Class UC_Image_GifAnimation
         ' Image must be Nothing, because PicBox_Paint disposes the animation bitmap whenever
         ' PicBox.Image is set.
         Me.PicBox.Image = Nothing
-        Me.PicBox.CreateGraphics().DrawImage(Me.ImgGifBitmap, 0, 0)
+        Using g As Graphics = Me.PicBox.CreateGraphics()
+            g.DrawImage(Me.ImgGifBitmap, 0, 0)
+        End Using
         ' Frame 0 is already drawn, so the counter starts at 1.
         Me.FrameCount = 1
         ' A 1 ms first interval makes the first tick come almost at once. Later ticks use
