@@ -20,7 +20,7 @@ Public Class UC_DataGridViewTimeUpDownColumn
         End Get
         Set(value As DataGridViewCell)
             ' 値がUC_DataGridViewTimeUpDownCellかどうかをチェック
-            If Not value Is Nothing AndAlso Not value.[GetType]().IsAssignableFrom(GetType(UC_DataGridViewTimeUpDownCell)) Then
+            If Not value Is Nothing AndAlso Not GetType(UC_DataGridViewTimeUpDownCell).IsAssignableFrom(value.[GetType]()) Then
                 ' A Nothing template is accepted. Any other value that fails the type check raises
                 ' InvalidCastException before the base template changes.
                 Throw New InvalidCastException("[UC_DataGridViewTimeUpDownCell]を設定する必要があります。")
