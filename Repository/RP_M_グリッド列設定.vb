@@ -140,7 +140,8 @@ Public Class RP_M_グリッド列設定
         sqlSTR.AppendLine("TRUNCATE TABLE M_グリッド列設定")
 
         Try
-            effectedRecords = Execute(DA_SQLServer.connection, sqlSTR.ToString, trans)
+            ' TRUNCATE reports no row count (-1), so a success is returned as 0.
+            effectedRecords = Math.Max(Execute(DA_SQLServer.connection, sqlSTR.ToString, trans), 0)
 
         Catch ex As Exception
             MsgBox("[" & Err.Number & "]" & ex.Message & vbCrLf & ex.StackTrace)

@@ -82,7 +82,8 @@ Public Class RP_T_AutoComplete
         sql.AppendLine("TRUNCATE TABLE T_AutoComplete")
 
         Try
-            Truncate_T_AutoComplete = DA_SQLServer.Execute(DA_SQLServer.connection, sql.ToString(), trans)
+            ' TRUNCATE reports no row count (-1), so a success is returned as 0.
+            Truncate_T_AutoComplete = Math.Max(DA_SQLServer.Execute(DA_SQLServer.connection, sql.ToString(), trans), 0)
         Catch ex As Exception
             MsgBox("[" & Err().Number & "]" & ex.Message & vbCrLf & ex.StackTrace)
             ' -1 marks a failure already shown to the user.

@@ -539,7 +539,8 @@ Public Class RP_T_アートワーク
         sql.AppendLine("TRUNCATE TABLE T_アートワーク")
 
         Try
-            Return DA_SQLServer.Execute(DA_SQLServer.connection, sql.ToString, trans)
+            ' TRUNCATE reports no row count (-1), so a success is returned as 0.
+            Return Math.Max(DA_SQLServer.Execute(DA_SQLServer.connection, sql.ToString, trans), 0)
         Catch ex As Exception
             MsgBox("[" & Err.Number & "]" & ex.Message & vbCrLf & ex.StackTrace)
             Return -1

@@ -405,7 +405,8 @@ Public Class RP_T_プレイリスト
         Try
             Dim i As Integer = DA_SQLServer.Execute(DA_SQLServer.connection, sql.ToString, trans)
 
-            Return i
+            ' TRUNCATE reports no row count (-1), so a success is returned as 0.
+            Return Math.Max(i, 0)
         Catch ex As Exception
             MsgBox(String.Format("[{0}]{1}" & vbCrLf & "{2}", Err.Number, ex.Message, ex.StackTrace))
             Return -1

@@ -335,7 +335,8 @@ Public Class RP_T_ミュージック
 
         Try
 
-            Return DA_SQLServer.Execute(DA_SQLServer.connection, Sql.ToString, trans)
+            ' TRUNCATE reports no row count (-1), so a success is returned as 0.
+            Return Math.Max(DA_SQLServer.Execute(DA_SQLServer.connection, Sql.ToString, trans), 0)
 
         Catch ex As Exception
             MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)

@@ -485,7 +485,8 @@ Public Class RP_T_アートメドレー
         Try
 
             Dim result As Integer = DA_SQLServer.Execute(DA_SQLServer.connection, _sql.ToString(), trans)
-            Return result
+            ' TRUNCATE reports no row count (-1), so a success is returned as 0.
+            Return Math.Max(result, 0)
 
         Catch ex As Exception
             MsgBox("[" & Err.Number & "]" & ex.Message & System.Environment.NewLine & ex.StackTrace)
