@@ -94,6 +94,23 @@ Public Class MusicListHandlersTests
         Assert.StartsWith(" 設定対象：", label.Text)
     End Sub
 
+    ' On a grid that matches neither cached list, a typed play count still reaches the row, and ファイル名をタイトルへ
+    ' 設定 ends without an error of its own (each missing file answers with its own box).
+    <Fact>
+    Sub GridMatchingNeitherList_PlayCountAndTitleStillRun()
+        Bind()
+        List.lstMusicListSel = New SortableBindingList(Of ET_ミュージックリスト)
+        Dim shown = New SortableBindingList(Of ET_ミュージックリスト)({"x.mp3", "y.mp3", "z.mp3"}.Select(Function(n, i) New ET_ミュージックリスト With {.ファイル名 = n, .フォルダパス = Dir.TrimEnd("/"c), .並び順 = i + 1}).ToList)
+        Grid.DataSource = shown
+        Grid.CurrentCell = Grid.Rows(0).Cells("タイトル") : Grid.ClearSelection() : Grid.Rows(0).Selected = True
+        Dim pop = List.FormContextMenuStripContents再生数設定, box = pop.txt数値設定
+        pop.SetControls_数値設定("再生数", 0, Grid.Font)
+        box.Text = "2"
+        Answer(DialogResult.OK, Sub() List.ControlsKeyDown_再生数設定(box, box, New KeyEventArgs(Keys.Enter)))
+        Assert.Equal(2, shown(0).再生数)
+        Answer(DialogResult.OK, Sub() Raise(List.tsmiファイル名をタイトルへ設定, "OnClick", EventArgs.Empty))
+    End Sub
+
     ' プレイリストへ追加 adds the selection to the playlist named in the playlist pane, saves it and counts it in the
     ' status bar; an unregistered name adds nothing.
     <Fact>

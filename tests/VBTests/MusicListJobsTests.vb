@@ -41,6 +41,21 @@ Public Class MusicListJobsTests
         idx.ForEach(Sub(i) Grid.Rows(i).Selected = True)
     End Sub
 
+    ' Adds a second row for the file (the next duplicate number) at the end of the list; returns its row index.
+    Function AddCopy(name As String) As Integer
+        Dim copy = ET_ミュージックリスト.DeepCopy_ListData({Mine.Single(Function(m) m.ファイル名 = name)})(0)
+        copy.ファイル重複枝番 += 1 : copy.並び順 = Grid.RowCount + 1
+        CType(Grid.DataSource, SortableBindingList(Of ET_ミュージックリスト)).Add(copy)
+        Return Grid.RowCount - 1
+    End Function
+
+    ' Takes the rows AddCopy added out of the grid's and the pane's lists again.
+    Sub DropCopies()
+        For Each l As IList(Of ET_ミュージックリスト) In {Grid.DataSource, List.lstMusicListAll, List.lstMusicListSel}
+            l?.Where(Function(m) m.フォルダパス = Dir AndAlso m.ファイル重複枝番 > 0).ToList.ForEach(Sub(m) l.Remove(m))
+        Next
+    End Sub
+
     ' A mouse press on a file's title cell, with Ctrl held as X reports it to Mono's keyboard state.
     Sub Press(name As String, ctrl As Boolean)
         Dim kb = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
@@ -131,6 +146,24 @@ Public Class MusicListJobsTests
         Assert.Equal(CDec(Grid.RowCount), box.Value)
         Assert.Equal(first, Rows(Grid.RowCount - 2).フォルダファイル名)
         Assert.Equal(Enumerable.Range(1, Grid.RowCount), Rows.Select(Function(m) m.並び順))
+        Grid.CurrentCell = Nothing
+        Assert.False(List.選択行移動(1))
+    End Sub
+
+    ' A row moved before another row of the same file keeps both rows in the list.
+    <Fact>
+    Sub MoveRow_BeforeTheSameFileKeepsBoth()
+        Load()
+        Dim before = Grid.RowCount + 1, copy = AddCopy("b.mp3")
+        Try
+            Grid.CurrentCell = Grid.Rows(copy).Cells("タイトル")
+            Grid.ClearSelection() : Grid.Rows(copy).Selected = True
+            Assert.True(List.選択行移動(Mine.First(Function(m) m.ファイル名 = "b.mp3").並び順))
+            Assert.Equal(before, Grid.RowCount)
+            Assert.Equal(2, Mine.Where(Function(m) m.ファイル名 = "b.mp3").Count)
+        Finally
+            DropCopies()
+        End Try
     End Sub
 
     ' The random view orders the list by ランダム値 with " [ランダム]" in the title; switching it off returns to
@@ -225,6 +258,25 @@ Public Class MusicListJobsTests
         End Try
     End Sub
 
+    ' A file listed twice is exported and counted once for each of its rows.
+    <Fact>
+    Sub LyricsExport_FileListedTwice()
+        Load()
+        Dim opt = Main.lstオプション.Single(Function(o) o.キー = "txt歌詞データフォルダ")
+        Dim keep = opt.値
+        Try
+            opt.値 = Path.Combine(Dir, "lyrics2")
+            Dim before = LogText().Length, copy = AddCopy("a.mp3")
+            SelectFiles("a.mp3")
+            Grid.Rows(copy).Selected = True
+            Answer(DialogResult.OK, Sub() Raise(List.tsmi歌詞データファイル出力, "OnClick", EventArgs.Empty))
+            Assert.Contains("出力OK：a.mp3" & Environment.NewLine & "出力OK：a.mp3", LogText().Substring(before))
+        Finally
+            opt.値 = keep
+            DropCopies()
+        End Try
+    End Sub
+
     ' The play-count pop-up adds the typed number to the selected rows; "-1" counts one play.
     <Fact>
     Sub PlayCount_AddsTheTypedNumber()
@@ -263,6 +315,27 @@ Public Class MusicListJobsTests
             Grid.ClearSelection() : Grid.Rows(ni).Selected = True
             Raise(List.tsmi次に再生, "OnClick", EventArgs.Empty)
             Assert.Equal(nxt, Rows(Rows.FindIndex(Function(m) m.フォルダファイル名 = playing) + 1).フォルダファイル名)
+        Finally
+            menu.Checked = True
+        End Try
+    End Sub
+
+    ' With the first row playing, 次に再生 puts the selection right after it too.
+    <Fact>
+    Sub PlayNext_AfterThePlayingFirstRow()
+        Load()
+        Dim menu = List.tsmiランダムリスト表示
+        Try
+            menu.Checked = False
+            SelectFiles("a.mp3")
+            List.選択行移動(1)
+            Grid.CurrentCell = Grid.Rows(0).Cells("タイトル")
+            Raise(List.tsmi再生, "OnClick", EventArgs.Empty)
+            Wait(3000, Function() Rows(0).ファイル状態区分 = "P1")
+            Assert.Equal("P1", Rows(0).ファイル状態区分)
+            SelectFiles("e.mp3")
+            Raise(List.tsmi次に再生, "OnClick", EventArgs.Empty)
+            Assert.Equal("e.mp3", Rows(1).ファイル名)
         Finally
             menu.Checked = True
         End Try
