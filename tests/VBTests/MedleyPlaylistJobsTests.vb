@@ -109,6 +109,55 @@ Public Class MedleyPlaylistJobsTests
         Assert.Equal({"00:00:00-00:03:20"}, Medley.lstMusicMedleyAll.Where(Function(m) m.ファイル名 = "seg.mp3").Select(AddressOf Span))
     End Sub
 
+    ' 追加 on one of two rows of the same file numbers that row's segments only; the other copy keeps its own.
+    <Fact>
+    Sub SegmentAdded_TheOtherCopyKeepsItsNumber()
+        WaitMerge()
+        Dim lst = New SortableBindingList(Of ET_ミュージックリスト)({1, 2}.Select(Function(b) New ET_ミュージックリスト With {.ファイル名 = "dup.mp3", .フォルダパス = Dir, .ファイル重複枝番 = b, .長さ = "00:03:20", .並び順 = b, .並び順標準 = b}).ToList)
+        List.lstMusicListAll = lst
+        List.dgvMusicList.DataSource = lst
+        List.dgvMusicList.SelectAll()
+        List.SetData_ミュージックメドレー設定リスト()
+        WaitMerge()
+        Click("メドレー追加", 0)
+        WaitMerge()
+        Assert.Equal({"1:1", "1:2", "2:1"}, Segs.Select(Function(m) m.ファイル重複枝番 & ":" & m.メドレー番号).OrderBy(Function(s) s))
+    End Sub
+
+    ' The row being edited stays in the pane when the music list's selection moves to another song.
+    <Fact>
+    Sub EditedRow_StaysWhenTheSelectionMoves()
+        Songs("e1.mp3", "e2.mp3")
+        Dim c = MGrid.Columns("メドレー開始時間").Index
+        MGrid.CurrentCell = MGrid.Rows(0).Cells(c)
+        Raise(MGrid, "OnCellBeginEdit", New DataGridViewCellCancelEventArgs(c, 0))
+        List.dgvMusicList.ClearSelection()
+        List.dgvMusicList.Rows(1).Selected = True
+        List.SetData_ミュージックメドレー設定リスト()
+        Assert.Equal({"e1.mp3", "e2.mp3"}, Segs.Select(Function(m) m.ファイル名).OrderBy(Function(s) s))
+        Raise(MGrid, "OnCellEndEdit", New DataGridViewCellEventArgs(c, 0))
+        WaitMerge()
+    End Sub
+
+    ' The delay pop-up with neither FadeIn box checked sets the delay on every selected row.
+    <Fact>
+    Sub Delay_WithNeitherFadeInBoxReachesEveryRow()
+        Songs("dl.mp3")
+        MGrid.SelectAll()
+        Dim pop = Medley.FormContextMenuStripContents再生開始遅延
+        Try
+            pop.chk再生開始遅延設定_FadeIn_Off.Checked = False
+            pop.chk再生開始遅延設定_FadeIn_On.Checked = False
+            pop.cmd再生開始遅延設定.SelectedIndex = 1
+            Raise(pop.btn再生開始遅延設定, "OnClick", EventArgs.Empty)
+            WaitMerge()
+            Assert.Equal(CStr(pop.cmd再生開始遅延設定.SelectedValue), Segs(0).再生開始遅延)
+        Finally
+            pop.chk再生開始遅延設定_FadeIn_Off.Checked = True
+            pop.chk再生開始遅延設定_FadeIn_On.Checked = True
+        End Try
+    End Sub
+
     ' Each check puts back the value from before the edit; unreadable text also shows an error box.
     <Theory>
     <InlineData("メドレー開始時間", "00:03:20", 0)>
@@ -246,6 +295,17 @@ Public Class MedleyPlaylistJobsTests
         Assert.Empty(Query(Of MD_T_プレイリスト)("SELECT * FROM T_プレイリスト").Where(Function(m) m.ファイル名 = "r.mp3"))
         Assert.DoesNotContain(name & "x", Query(Of UserControl.MD_T_AutoComplete)("SELECT * FROM T_AutoComplete").Select(Function(a) a.内容))
         Assert.NotEqual(name & "x", PName.Text)
+    End Sub
+
+    ' A right click on the body of an empty playlist opens its menu.
+    <Fact>
+    Sub Playlist_RightClickOnAnEmptyList()
+        PName.Text = ""
+        Dim g = PL.dgvPlayList, p = New Point(g.Width \ 2, g.Height - 5)
+        Raise(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
+        Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0))
+        Assert.True(PL.ContextMenuStrip1.Visible)
+        PL.ContextMenuStrip1.Close()
     End Sub
 
     ' After a stop: the stopped player holds no file, so typing the name of the list it plays hands the list over

@@ -112,6 +112,20 @@ Public Class PlayerJobsTests
         End Try
     End Sub
 
+    ' Shuffle on an active list with no rows shuffles nothing and throws nothing.
+    <Fact>
+    Sub Shuffle_OnAnEmptyActiveList()
+        Active(0, "y1.mp3")
+        Try
+            Grid.DataSource = New SortableBindingList(Of ET_ミュージックリスト)
+            P.SetData_ランダム値(True)
+            Assert.Empty(P.再生リスト)
+        Finally
+            Active(0, "y1.mp3")
+            P.SetData_ランダム値(False)
+        End Try
+    End Sub
+
     <Fact>
     Sub PauseThenStop_HoldThenCloseThePlayer()
         Active(0, "s1.mp3")
