@@ -299,6 +299,40 @@ Public Class ArtworkJobsTests
         Art.SetData_アートワークリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
         Dim first = CType(MusicGrid.DataSource, IList(Of ET_ミュージックリスト)).First(Function(m) m.フォルダパス = Dir AndAlso {"a.mp3", "b.mp3"}.Contains(m.ファイル名)).ファイル名
         Assert.Equal({first}, Art.lstArtWorkSel.Select(Function(r) r.ファイル名).Distinct)
+        ' A blank limit, as while it is being typed, limits nothing.
+        Art.txtアートワーク表示上限数.Text = ""
+        Art.SetData_アートワークリスト_From_MusicList(MusicGrid.DataSource, MusicGrid.SelectedRows)
+        Assert.Equal(2, Art.lstArtWorkSel.Select(Function(r) r.ファイル名).Distinct.Count)
+    End Sub
+
+    ' A save after every entry is gone leaves T_アートワーク empty.
+    <Fact>
+    Sub Save_WithNoEntriesLeftEmptiesTheTable()
+        Load()
+        Dim keep = Art.lstArtWorkAll
+        Try
+            Art.lstArtWorkAll = New SystemCommon.SortableBindingList(Of ET_アートワーク)({New ET_アートワーク With {.ファイル名 = "z.mp3", .フォルダパス = Dir, .アートID = 1, .アート番号 = 1, .アートタイプ = "3"}}.ToList)
+            Assert.True(Art.UpDate_メドレー設定(False))
+            Assert.NotEmpty(Query(Of MD_T_アートワーク)("SELECT * FROM T_アートワーク"))
+            Art.lstArtWorkAll = New SystemCommon.SortableBindingList(Of ET_アートワーク)
+            Assert.True(Art.UpDate_メドレー設定(False))
+            Assert.Empty(Query(Of MD_T_アートワーク)("SELECT * FROM T_アートワーク"))
+        Finally
+            Art.lstArtWorkAll = keep
+            Art.UpDate_メドレー設定(False)
+        End Try
+    End Sub
+
+    ' An art medley merge that fails (no full list) gives its count back, so later merges still run.
+    <Fact>
+    Sub ArtMedleyMerge_CountGivenBackAfterAFailure()
+        Load()
+        Dim keep = Medley.lstArtMedleyAll
+        Medley.lstArtMedleyAll = Nothing
+        Medley.Merge_アートメドレー全曲リスト()
+        Medley.lstArtMedleyAll = keep
+        Settle()
+        Assert.Equal(0, CInt(GetType(F0008アートメドレー設定).GetField("threadCount_Merge_アートメドレー全曲リスト", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)))
     End Sub
 
     ' Among several selected rows: a click on another selected row's 使用可否 flips that row. The grid raises Click

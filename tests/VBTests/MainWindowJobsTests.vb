@@ -114,7 +114,7 @@ Public Class MainWindowJobsTests
     Sub Settings_RefuseMissingFolder_SavePickedOne()
         Dim opt = Main.lstオプション.Single(Function(o) o.キー = "txt歌詞データフォルダ"), before = opt.値
         Dim Stored = Function() Query(Of MD_M_オプション)("SELECT * FROM M_オプション WHERE キー = 'txt歌詞データフォルダ'").Single.値
-        Dim shownOpen = False
+        Dim shownOpen = False, keptOld = False
         Try
             Drive(Of F9001設定)(Sub() Raise(Main.tsmi設定, "OnClick", EventArgs.Empty),
                 {DialogResult.Yes, DialogResult.OK, DialogResult.Yes}, Dir,
@@ -122,10 +122,12 @@ Public Class MainWindowJobsTests
                     f.txt歌詞データフォルダ.Text = Path.Combine(Dir, "missing")
                     Raise(f.btn保存, "OnClick", EventArgs.Empty)
                     shownOpen = f.Visible AndAlso f.DialogResult = DialogResult.None
+                    keptOld = opt.値 = before
                 End Sub,
                 Sub(f) Raise(f.btn参照_歌詞データフォルダ, "OnClick", EventArgs.Empty),
                 Sub(f) Raise(f.btn保存, "OnClick", EventArgs.Empty))
             Assert.True(shownOpen)
+            Assert.True(keptOld)
             Assert.Equal(Dir, Stored())
         Finally
             opt.値 = before
