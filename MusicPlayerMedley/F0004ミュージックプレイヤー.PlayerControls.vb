@@ -35,7 +35,7 @@ Partial Public Class F0004ミュージックプレイヤー
            Not IsNothing(Player.Item(PIndex).Source) Then
 
             Try
-                ' 利用中のメドレー対象曲情報が再生中の曲と同じ場合は更新しない
+                ' 利用中のメドレー対象曲情報が再生中の曲と違う場合は更新しない
                 If Not IsNothing(ミュージックメドレー対象曲情報) AndAlso ミュージックメドレー対象曲情報.Count > 0 Then
                     ' The refresh goes ahead only when the first cached entry matches the selected
                     ' row on list ID, file name and duplicate suffix. A failed comparison is
