@@ -207,6 +207,23 @@ Public Class MusicListJobsTests
         Assert.False(saved.Single(Function(s) s.項目名 = "コメント").表示)
     End Sub
 
+    ' After a column moved in the pop-up, a sort on 列順元値 (its header under the mouse) numbers the columns in
+    ' their order from before again.
+    <Fact>
+    Sub ColumnLayout_SortOnTheOriginalOrderPutsItBack()
+        Load()
+        List.SetData_DgvSettingMusicList()
+        Dim g = List.DgvSettingMusicList.DataGridView, rows = CType(g.DataSource, SortableBindingList(Of ET_グリッド設定_表示非表示ソート順))
+        Dim ids = rows.Select(Function(r) r.列ID).ToList, album = rows.Single(Function(r) r.列ID = "アルバム")
+        rows.Remove(album) : rows.Insert(0, album)
+        List.SetData_DgvSettingMusicList_DataGridView_並替え時編集()
+        Assert.Equal(0, album.列順実値)
+        g.MousePointHitTestColumnsName = "列順元値"
+        g.Sort(g.Columns("列順元値"), ComponentModel.ListSortDirection.Ascending)
+        Assert.Equal(ids.IndexOf("アルバム"), album.列順実値)
+        Raise(List.DgvSettingMusicList.PanelCtrlRowTop1.Controls("btnDgvSettingMusicList_CtrlRowTop1_キャンセル"), "OnClick", EventArgs.Empty)
+    End Sub
+
     ' A 列幅 cell opens on its own value above the fresh editor's maximum (100), and a step in the editor reaches
     ' the row.
     <Fact>
