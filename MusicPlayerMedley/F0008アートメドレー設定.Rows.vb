@@ -77,7 +77,8 @@ Partial Public Class F0008アートメドレー設定
 
         If (From m In lst選択曲全行
            Select m).ToList.Count > 0 Then
-            ' The new entry is numbered one after the selected entry.
+            ' The new entry is numbered one after the selected entry; the renumbering below
+            ' overwrites it.
             item.メドレー番号 = lstArtMedleySel(intSelIndex).メドレー番号 + 1
         Else
             item.メドレー番号 = lstArtMedleySel.Max(Function(s) s.メドレー番号) + 1
@@ -90,8 +91,11 @@ Partial Public Class F0008アートメドレー設定
         Dim ls = (From x In lstArtMedleySel.Select(Function(s, i) New With {.Item = s, .Index = i}).ToList
                     Where x.Item.フォルダファイル名 = lstArtMedleySel(intSelIndex).フォルダファイル名).ToList
 
+        ' The file's entries are renumbered 1, 2, 3… in row order, so the new entry and those
+        ' below it never share a number.
         ls.OrderBy(Function(o) o.Index).ToList.ForEach(Sub(o)
                                                            intメドレー番号 += 1
+                                                           o.Item.メドレー番号 = intメドレー番号
                                                        End Sub)
 
     End Sub
@@ -218,7 +222,8 @@ Partial Public Class F0008アートメドレー設定
 
     Private Sub btnアートメドレー一括処理_Click(sender As Object, e As EventArgs) Handles btnアートメドレー一括処理.Click
 
-        ' Only this exact menu text runs the renumbering; any other choice does nothing.
+        ' Only this exact menu text runs the renumbering and the start times; any other choice
+        ' does nothing.
         Select Case cmbアートメドレー一括処理.Text
             Case "各メドレー開始時間に曲全長時間を均等分割して設定"
                 Dim lstフォルダファイル名 As New List(Of String)
@@ -244,8 +249,20 @@ Partial Public Class F0008アートメドレー設定
                                                                                                                                                                 o.メドレー番号 = intメドレー番号 + 1
                                                                                                                                                                 intメドレー番号 += 1
                                                                                                                                                             End Sub)
+                ' Each track's length is divided evenly over its entries in number order: the
+                ' k-th of n entries starts at length * (k - 1) / n, so 3 entries of a 3 s track
+                ' start at 0, 1 and 2 s.
+                For Each strフォルダファイル名 In lstフォルダファイル名
+                    Dim lst曲 = lst0.Where(Function(w) w.フォルダファイル名 = strフォルダファイル名).OrderBy(Function(o) o.メドレー番号).ToList
+                    For k As Integer = 0 To lst曲.Count - 1
+                        Dim t = TimeSpan.FromTicks(TimeSpan.Parse(lst曲(k).曲全長時間).Ticks * k \ lst曲.Count)
+                        lst曲(k).メドレー開始時間 = t.ToString("hh':'mm':'ss")
+                        lst曲(k).メドレー開始時間ミリ秒 = t.ToString("fff")
+                    Next
+                Next
 
-                ' Refresh shows the new numbers, which were changed in place without rebinding.
+                ' Refresh shows the new numbers and times, which were changed in place without
+                ' rebinding.
                 dgvArtMedley.Refresh()
 
                 Merge_アートメドレー全曲リスト()

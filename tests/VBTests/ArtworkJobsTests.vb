@@ -351,12 +351,15 @@ Public Class ArtworkJobsTests
         Assert.Equal(was.Select(Function(u, i) u Xor i = j), Used())
     End Sub
 
-    ' "処理方法を選択" changes nothing; the split choice numbers メドレー番号 1, 2, … across the selected songs.
+    ' "処理方法を選択" changes nothing; the split choice numbers メドレー番号 1, 2, … across the selected songs
+    ' and splits each song's length over its rows' start times.
     <Fact>
     Sub BulkProcessing_RenumbersMedleyNumbers()
         Load()
         SelectSong("a.mp3", "b.mp3")
         Dim grid = Medley.dgvArtMedley
+        grid.CurrentCell = grid.Rows(MedleyRow("a.mp3")).Cells("ファイル名")
+        Medley.AddRow_アートメドレー追加()
         Dim combo = Medley.cmbアートメドレー一括処理
         Medley.lstArtMedleySel.ToList.ForEach(Sub(r) r.メドレー番号 = 7)
         grid.SelectAll()
@@ -367,6 +370,8 @@ Public Class ArtworkJobsTests
         Raise(Medley.btnアートメドレー一括処理, "OnClick", EventArgs.Empty)
         Settle()
         Assert.Equal(Enumerable.Range(1, Medley.lstArtMedleySel.Count), Medley.lstArtMedleySel.OrderBy(Function(r) r.メドレー番号).Select(Function(r) r.メドレー番号))
+        ' a.mp3 (1 s) has two rows: they start at 0 and 0.5 s.
+        Assert.Equal({"00:00:00.000", "00:00:00.500"}, Medley.lstArtMedleySel.Where(Function(r) r.ファイル名 = "a.mp3").OrderBy(Function(r) r.メドレー番号).Select(Function(r) r.メドレー開始時間 & "." & r.メドレー開始時間ミリ秒))
     End Sub
 
     ' The art-medley pane shown, and the index of the song's first row in it.
@@ -480,6 +485,12 @@ Public Class ArtworkJobsTests
         Settle()
         Assert.Equal(1, mine(Medley.lstArtMedleySel))
         Assert.Equal(1, mine(Medley.lstArtMedleyAll))
+        ' Two rows added under the first one are numbered in row order, each number once.
+        For n = 1 To 2
+            grid.CurrentCell = grid.Rows(j).Cells("ファイル名")
+            Medley.AddRow_アートメドレー追加()
+        Next
+        Assert.Equal({1, 2, 3}, Medley.lstArtMedleySel.Where(Function(r) r.フォルダパス = Dir AndAlso r.ファイル名 = "e.mp3").Select(Function(r) r.メドレー番号))
     End Sub
 
     ' The menu toggles the panel rows; すべて選択 selects every row; a right-click on the header opens the
