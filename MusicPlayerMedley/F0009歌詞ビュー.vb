@@ -278,7 +278,8 @@ Public Class F0009歌詞ビュー
         If bln機能解除フラグ_歌詞保存機能 = True Then
             Try
                 ' The tag is read again from the list's file path, not the playing track, so only
-                ' Lyrics changes on disk. A failure is only logged and no message is shown.
+                ' Lyrics changes on disk. A failure is logged and shown, so the edits are not taken
+                ' as saved.
                 Me.FileTag = TagLib.File.Create(フォルダファイル名_ミュージックリスト)
                 Me.FileTag.Tag.Lyrics = Me.txt歌詞.Text
                 ' This closes the stream that Create opened; Save opens the file again for
@@ -288,6 +289,7 @@ Public Class F0009歌詞ビュー
                 Me.FileTag.Dispose()
             Catch ex As Exception
                 CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
+                MsgBox("[" & Err.Number & "]" & ex.Message & vbNewLine & ex.StackTrace)
             End Try
         End If
     End Sub

@@ -42,6 +42,9 @@ Public Class LyricsJobsTests
             Using f = TagLib.File.Create(file)
                 Assert.Equal("new words", f.Tag.Lyrics)
             End Using
+            ' A save that fails (the file is gone) says so in a message box.
+            IO.File.Delete(file)
+            Assert.Equal(1, Answer(DialogResult.OK, Sub() Raise(V.btn保存, "OnClick", EventArgs.Empty)))
         Finally
             V.chk再生中曲の歌詞表示.Checked = True
             SaveOption(False)
