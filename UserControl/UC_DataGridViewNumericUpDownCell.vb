@@ -130,9 +130,9 @@ Public Class UC_DataGridViewNumericUpDownCell
         Dim numericUpDownEditingControl As UC_DataGridViewNumericUpDownEditingControl = Nothing
         Dim numericUpDownColumn As UC_DataGridViewNumericUpDownColumn = Nothing
 
-        ' This is read before the Try. Nothing converts to 0, while DBNull or non-numeric text
-        ' throws here and is not caught.
-        Dim savedValue As Decimal = System.Convert.ToDecimal(Me.Value)
+        ' Nothing converts to 0. DBNull or non-numeric text throws inside the Try, so the edit
+        ' starts with the control's value and the column limits are still applied.
+        Dim savedValue As Decimal
 
         Try
             '-- コントロールチェック --
@@ -145,6 +145,7 @@ Public Class UC_DataGridViewNumericUpDownCell
                 UC_DataGridViewNumericUpDownEditingControl)
             ' Mono tells a new editor its grid only after this method, and OnValueChanged writes through it.
             numericUpDownEditingControl.EditingControlDataGridView = Me.DataGridView
+            savedValue = System.Convert.ToDecimal(Me.Value)
 
             '1-4
             numericUpDownEditingControl.Value = System.Convert.ToDecimal(Me.Value)

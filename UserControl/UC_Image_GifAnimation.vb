@@ -259,18 +259,20 @@ Public Class UC_Image_GifAnimation
             For idx As Integer = 0 To FrameDelays.Length - 1
                 _totalTime = _totalTime + (FrameDelays(idx) * 2)
                 If _totalTime >= value.TotalMilliseconds Then
-                    FrameCount = idx
+                    ' FrameCount is one-based (the frame on screen is FrameCount - 1).
+                    FrameCount = idx + 1
                     Exit For
                 End If
 
                 If idx = FrameDelays.Length - 1 Then
                     ' If the target is past one full pass, the setter runs again with the
-                    ' overflow. For example, a 130 ms pass and a 200 ms target re-enter with
-                    ' 70 ms.
+                    ' overflow and has then chosen the frame and position itself. For example,
+                    ' a 130 ms pass and a 200 ms target re-enter with 70 ms.
                     If _totalTime - value.TotalMilliseconds < 0 Then
                         Me.Position = New TimeSpan(0, 0, 0, 0, CInt(value.TotalMilliseconds - _totalTime))
+                        Exit Property
                     End If
-                    FrameCount = FrameDelays.Length - 1
+                    FrameCount = FrameDelays.Length
                 End If
             Next
 
@@ -413,10 +415,16 @@ Public Class UC_Image_GifAnimation
         ReDim FrameDelays(Me.FrameCountMax - 1)
 
         '新しいFrameに含まれる'プロパティ'を取得
-        PItemDelay = Me.ImgGifBitmap.GetPropertyItem(Me.FrameDelay)
-        PItemLenDelay = PItemDelay.Len
-        PItemLoopCnt = Me.ImgGifBitmap.GetPropertyItem(Me.LoopCountTag)
-        PItemLenLoop = PItemLoopCnt.Len
+        ' A one-frame GIF has no frame delays and a play-once GIF no loop count; GetPropertyItem
+        ' throws for a missing item, so each is read only when present.
+        If Me.ImgGifBitmap.PropertyIdList.Contains(Me.FrameDelay) Then
+            PItemDelay = Me.ImgGifBitmap.GetPropertyItem(Me.FrameDelay)
+            PItemLenDelay = PItemDelay.Len
+        End If
+        If Me.ImgGifBitmap.PropertyIdList.Contains(Me.LoopCountTag) Then
+            PItemLoopCnt = Me.ImgGifBitmap.GetPropertyItem(Me.LoopCountTag)
+            PItemLenLoop = PItemLoopCnt.Len
+        End If
 
         'Frameごとの再生間隔を取得
         'Timer.TicK間隔が1msecでは同じ最小値が設定される為、データを格納してframrate変換後に間隔を調整する。
@@ -545,9 +553,10 @@ Public Class UC_Image_GifAnimation
                         pImgPntHeight = CInt((Me.PicBox.Width * Me.ImgGifBitmap.Height) / Me.ImgGifBitmap.Width)
                     End If
 
+                    ' e.Graphics is the box's own client area, so the image is centred from 0,0.
                     e.Graphics.DrawImage(Me.ImgGifBitmap,
-                                     CInt(Me.PicBox.Location.X + ((Me.PicBox.Width - pImgPntWidth) / 2)),
-                                     CInt(Me.PicBox.Location.Y + ((Me.PicBox.Height - pImgPntHeight) / 2)),
+                                     CInt((Me.PicBox.Width - pImgPntWidth) / 2),
+                                     CInt((Me.PicBox.Height - pImgPntHeight) / 2),
                                      pImgPntWidth, pImgPntHeight)
                 End If
 

@@ -325,4 +325,44 @@ Public Class UserControlTests
         End Using
         Assert.False(New UC_PictureBox().IsAPNG(New Byte() {&H89, &H50, &H4E, &H47, 0, 0, 0, 0, 0}))
     End Sub
+
+    ' A play-once GIF (no loop count; red, then blue) is prepared and drawn in its own box, wherever the box stands.
+    ' Position picks the frame that the time reaches: frames take 2 x 16 and 2 x 17 ms, so 10 ms and 70 ms (4 ms into
+    ' a second pass) are in the first, 40 ms in the second.
+    <Fact>
+    Public Sub GifAnimation_PlayOnceGif_PositionAndPaint()
+        Dim once = Convert.FromBase64String("R0lGODlhAgACAPAAAP8AAAAAACH5BAAAAAAALAAAAAACAAIAAAIChFEAIfkEAAAAAAAsAAAAAAIAAgCAAAD/AAAAAgKEUQA7")
+        Using frm As New Form With {.Width = 300, .Height = 300}, pic As New PictureBox With {.Location = New Point(50, 50), .Size = New Size(100, 100)}
+            frm.Controls.Add(pic) : frm.Show()
+            Dim anim As New UC_Image_GifAnimation(pic, Image.FromStream(New MemoryStream(once)))
+            anim.Paint準備_GifAnimation()
+            anim.Timer.Stop()
+            Assert.Equal(2, anim.FrameCountMax)
+            For Each t In {10, 70}
+                anim.Position = TimeSpan.FromMilliseconds(t)
+                Assert.Equal(1, anim.FrameCount)
+            Next
+            anim.Position = TimeSpan.FromMilliseconds(40)
+            Assert.Equal(2, anim.FrameCount)
+            Using bmp As New Bitmap(100, 100)
+                pic.DrawToBitmap(bmp, New Rectangle(0, 0, 100, 100))
+                Dim c = bmp.GetPixel(20, 20)
+                Assert.True(c.B > 200 AndAlso c.R < 100, c.ToString)
+            End Using
+        End Using
+    End Sub
+
+    ' A numeric cell holding text that is no number still starts its edit, under the column's limits.
+    <Fact>
+    Public Sub NumericCell_EditStartsOnText()
+        Using frm As New Form, g As New DataGridView With {.AllowUserToAddRows = False}
+            g.Columns.Add(New UC_DataGridViewNumericUpDownColumn With {.Name = "n", .Minimum = 3, .Maximum = 1000})
+            g.Rows.Add("x")
+            frm.Controls.Add(g) : frm.Show()
+            g.CurrentCell = g.Rows(0).Cells(0)
+            Assert.True(g.BeginEdit(True))
+            Assert.Equal(3D, CType(g.EditingControl, NumericUpDown).Minimum)
+            g.CancelEdit()
+        End Using
+    End Sub
 End Class
