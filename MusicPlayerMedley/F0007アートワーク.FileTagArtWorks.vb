@@ -12,6 +12,21 @@ Partial Public Class F0007アートワーク
 
         MainForm.frmDockミュージックリスト.SetData_DirectoryInfo()
 
+        ' A file's records are read from its tags, one per picture (アートINDEX = its position), as
+        ' the artwork list reads them; a file that can't be read gives none.
+        Dim fromFile = Function(f As ET_DirectoryInfo) As List(Of MD_T_FileTagArtWorks)
+                           Dim lst As New List(Of MD_T_FileTagArtWorks)
+                           Try
+                               Using ft As TagLib.File = TagLib.File.Create(f.フォルダファイル名)
+                                   For j As Integer = 0 To ft.Tag.Pictures.Length - 1
+                                       lst.Add(New MD_T_FileTagArtWorks With {.ファイル名 = f.ファイル名, .フォルダパス = f.フォルダパス, .アートINDEX = j, .アートタイプ = CStr(CInt(ft.Tag.Pictures(j).Type)), .更新日時 = f.更新日時})
+                                   Next
+                               End Using
+                           Catch ex As Exception
+                           End Try
+                           Return lst
+                       End Function
+
         'フォルダが更新されたファイル
         Dim lstFileTagArtWorksAdd1 = (
         From T1 In MainForm.frmDockミュージックリスト.lstDirInfo
@@ -20,7 +35,7 @@ Partial Public Class F0007アートワーク
          Select T1
          ).ToList()
         Dim lstFileTagArtWorksAdd = New List(Of MD_T_FileTagArtWorks)
-        lstFileTagArtWorksAdd1.ForEach(Sub(e) lstFileTagArtWorksAdd.Add(New MD_T_FileTagArtWorks))
+        lstFileTagArtWorksAdd1.ForEach(Sub(e) lstFileTagArtWorksAdd.AddRange(fromFile(e)))
 
         'フォルダが更新されていないファイル
         Dim lstFileTagArtWorksAdd2 = (
@@ -55,7 +70,7 @@ Partial Public Class F0007アートワーク
          Select T1, T3Result
           ).ToList()
         Dim lstFileTagArtWorksAdd6 = New List(Of MD_T_FileTagArtWorks)
-        lstFileTagArtWorksAdd5.ForEach(Sub(e) lstFileTagArtWorksAdd6.Add(New MD_T_FileTagArtWorks))
+        lstFileTagArtWorksAdd5.ForEach(Sub(e) lstFileTagArtWorksAdd6.AddRange(fromFile(e.T1)))
 
         lstFileTagArtWorksAdd.AddRange(lstFileTagArtWorksAdd6)
 
