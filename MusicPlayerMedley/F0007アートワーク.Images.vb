@@ -521,15 +521,17 @@ Partial Public Class F0007アートワーク
                         file_taglib.Dispose()
 
                     Catch ex As Exception
-                        ' Error number 57 is only logged. Every other error is logged and also
-                        ' shown in a message box.
+                        ' The error is logged and shown, and the lists, the medley settings and the
+                        ' database are left as they were, since the file was not saved.
                         If Err.Number = 57 Then
                             CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
+                            MsgBox(ex.ToString)
                         Else
                             CM_Log.WriteFormat("[ ERROR ]", "ファイル保存処理：アートワーク")
                             CM_Log.WriteFormat("[ ERROR ]", "[" & Err.Number & "]" & ex.Message & ex.StackTrace)
                             MsgBox(ex.ToString)
                         End If
+                        Exit Sub
                     End Try
 
                     Dim lstImage As Image = .lstArtWorkSel(iRow設定先).アートワーク
