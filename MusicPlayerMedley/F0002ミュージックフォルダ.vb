@@ -415,7 +415,8 @@ Public Class F0002ミュージックフォルダ
             SystemCommon.CM_Utility.DeepCopy_EntityToEntity(Of Repository.ET_ミュージックフォルダ, Repository.MD_T_ミュージックフォルダ)(Me.dgvMusicFolder.DataSource, results_MusicList)
 
             'ミュージックフォルダ一覧　削除
-            Me.T_ミュージックフォルダ.Delete_T_ミュージックフォルダ(Transaction)
+            ' A failed delete (-1) goes to the catch below, before the insert.
+            If Me.T_ミュージックフォルダ.Delete_T_ミュージックフォルダ(Transaction) = -1 Then Throw New Exception("T_ミュージックフォルダの削除に失敗しました。")
             '一覧件数　挿入
             Me.T_ミュージックフォルダ.Insert_BulkCopy_T_ミュージックフォルダ(results_MusicList, Transaction)
 
@@ -621,7 +622,8 @@ Public Class F0002ミュージックフォルダ
                 ' one transaction, so the old list survives a failure.
                 Try
                     'ミュージックフォルダ一覧　削除
-                    Me.T_ミュージックフォルダ.Delete_T_ミュージックフォルダ(Transaction)
+                    ' A failed delete (-1) goes to the catch below, before the insert.
+                    If Me.T_ミュージックフォルダ.Delete_T_ミュージックフォルダ(Transaction) = -1 Then Throw New Exception("T_ミュージックフォルダの削除に失敗しました。")
                     '一覧件数　挿入
                     Me.T_ミュージックフォルダ.Insert_BulkCopy_T_ミュージックフォルダ(list_ET_ミュージックフォルダ, Transaction)
                     'コミット

@@ -172,7 +172,8 @@ Partial Public Class F0003ミュージックリスト
                 Dim objTran As IDbTransaction = DA_SQLServer.BeginTransaction
                 Try
                     '★既存データを削除
-                    T_ミュージック.Delete_T_ミュージック(objTran)
+                    ' A failed delete (-1) goes to the catch below, before the insert.
+                    If T_ミュージック.Delete_T_ミュージック(objTran) = -1 Then Throw New Exception("T_ミュージックの削除に失敗しました。")
                     '★データのBulk
                     T_ミュージック.Insert_BulkCopy_T_ミュージック(mstMusicList, objTran)
 
@@ -222,7 +223,8 @@ Partial Public Class F0003ミュージックリスト
                         '　T_ミュージックフォルダのBulk
                         '――――――――――――――――――――――――
                         '★既存データを削除
-                        T_ミュージックフォルダ.Delete_T_ミュージックフォルダ(objTran)
+                        ' A failed delete (-1) goes to the catch below, before the insert.
+                        If T_ミュージックフォルダ.Delete_T_ミュージックフォルダ(objTran) = -1 Then Throw New Exception("T_ミュージックフォルダの削除に失敗しました。")
 
                         '★データのBulk
                         T_ミュージックフォルダ.Insert_BulkCopy_T_ミュージックフォルダ(lstミュージックフォルダ, objTran)

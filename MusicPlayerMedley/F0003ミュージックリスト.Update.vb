@@ -234,7 +234,8 @@ Partial Public Class F0003ミュージックリスト
             DeepCopy_EntityToEntity(Of ET_ミュージックリスト, MD_T_ミュージック)(lstMusicListAll, T_ミュージック)
 
             ' Deleting everything and then reinserting keeps the table equal to the current list.
-            Call Me.T_ミュージック.Delete_T_ミュージック(iTrnDB)
+            ' A failed delete (-1) goes to the catch below, before the insert.
+            If Me.T_ミュージック.Delete_T_ミュージック(iTrnDB) = -1 Then Throw New Exception("T_ミュージックの削除に失敗しました。")
             ' With an empty list the insert is skipped, so the table is left empty.
             If T_ミュージック.Count > 0 Then
                 Call Me.T_ミュージック.Insert_BulkCopy_T_ミュージック(T_ミュージック, iTrnDB)
@@ -258,8 +259,8 @@ Partial Public Class F0003ミュージックリスト
             Dim ht_M_グリッド列設定 = New Dictionary(Of String, String)()
             ht_M_グリッド列設定.Add("グリッド名", Me.dgvMusicList.Name)
             ' The loop variable of the same name is out of scope here, so M_グリッド列設定 is the class's
-            ' repository field.
-            Call M_グリッド列設定.Delete_M_グリッド列設定(ht_M_グリッド列設定, iTrnDB)
+            ' repository field. A failed delete (-1) goes to the catch below, before the insert.
+            If M_グリッド列設定.Delete_M_グリッド列設定(ht_M_グリッド列設定, iTrnDB) = -1 Then Throw New Exception("M_グリッド列設定の削除に失敗しました。")
             Call M_グリッド列設定.Insert_BulkCopy_M_グリッド列設定(lstM_グリッド列設定, iTrnDB)
 
             iTrnDB.Commit()

@@ -277,7 +277,8 @@ Partial Public Class F0005ミュージックメドレー設定
                     End Select
 
                     '3.2 既存データがあれば削除
-                    T_ミュージックメドレー.Delete_T_ミュージックメドレー(trnTrunsaction)
+                    ' A failed delete (-1) goes to the catch below, before the insert.
+                    If T_ミュージックメドレー.Delete_T_ミュージックメドレー(trnTrunsaction) = -1 Then Throw New Exception("T_ミュージックメドレーの削除に失敗しました。")
 
                     '3.3 インポートデータをINSERT。
                     T_ミュージックメドレー.Insert_BulkCopy_T_ミュージックメドレー(lstImportData, trnTrunsaction)

@@ -373,8 +373,9 @@ Partial Public Class F0005ミュージックメドレー設定
             CM_Utility.DeepCopy_EntityToEntity(lstMusicMedleyAll, lst楽曲情報_DB用)
 
             ' Every row is deleted and the full list is inserted again inside one transaction. A
-            ' failed insert rolls back to the old rows. An empty list leaves the table empty.
-            T_ミュージックメドレー.Delete_T_ミュージックメドレー(Tran)
+            ' failed insert rolls back to the old rows. An empty list leaves the table empty. A
+            ' failed delete (-1) goes to the catch below, before the insert.
+            If T_ミュージックメドレー.Delete_T_ミュージックメドレー(Tran) = -1 Then Throw New Exception("T_ミュージックメドレーの削除に失敗しました。")
             If lst楽曲情報_DB用.Count > 0 Then
                 T_ミュージックメドレー.Insert_BulkCopy_T_ミュージックメドレー(lst楽曲情報_DB用, Tran)
             End If

@@ -149,9 +149,10 @@ Partial Public Class F0006プレイリスト
                         'プレイリスト編集情報の全件削除
                         Dim dic_AutoComplete_Key As New Dictionary(Of String, String)
                         ' Only entries of this control ID are deleted; entries of other controls
-                        ' in the same table are kept.
+                        ' in the same table are kept. A failed delete (-1) goes to the catch
+                        ' below, before the insert.
                         dic_AutoComplete_Key("コントロールID") = "プレイリスト.txtプレイリスト名"
-                        T_AutoComplete.Delete_T_AutoComplete(dic_AutoComplete_Key, Tran)
+                        If T_AutoComplete.Delete_T_AutoComplete(dic_AutoComplete_Key, Tran) = -1 Then Throw New Exception("T_AutoCompleteの削除に失敗しました。")
 
                         'プレイリスト編集情報全件インサート
                         T_AutoComplete.Insert_BulkCopy_T_AutoComplete(B_AutoComplete, Tran)

@@ -317,7 +317,11 @@ Partial Public Class F0006プレイリスト
                 dict_主キー("リストID") = str更新リストID
                 lst_T_プレイリスト = lst_T_プレイリスト.Where(Function(s) s.リストID = str更新リストID).ToList
             End If
-            Me.T_プレイリスト.Delete_T_プレイリスト(dict_主キー, tran)
+            ' A failed delete (-1) rolls back and returns False, before the insert.
+            If Me.T_プレイリスト.Delete_T_プレイリスト(dict_主キー, tran) = -1 Then
+                tran.Rollback()
+                Return False
+            End If
             ' After a list is deleted it has no rows left in memory, so only the delete runs and
             ' the bulk copy is skipped.
             If lst_T_プレイリスト.Count > 0 Then Me.T_プレイリスト.Insert_BulkCopy_T_プレイリスト(lst_T_プレイリスト, tran)
@@ -340,7 +344,10 @@ Partial Public Class F0006プレイリスト
             Next
             Dim dict主キー As New Dictionary(Of String, String)
             dict主キー.Add("グリッド名", Me.dgvPlayList.Name)
-            M_グリッド列設定.Delete_M_グリッド列設定(dict主キー, tran)
+            If M_グリッド列設定.Delete_M_グリッド列設定(dict主キー, tran) = -1 Then
+                tran.Rollback()
+                Return False
+            End If
             M_グリッド列設定.Insert_BulkCopy_M_グリッド列設定(lstデータグリッド列, tran)
 
             tran.Commit()

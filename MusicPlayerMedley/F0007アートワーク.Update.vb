@@ -263,8 +263,9 @@ Partial Public Class F0007アートワーク
                 CM_Utility.DeepCopy_EntityToEntity(Me.lstArtWorkAll.Where(Function(w) w.アートID <> -1).ToList(), lstT_アートワーク)
 
                 ' The whole table is deleted and bulk-inserted again inside one transaction, so a
-                ' failed insert rolls back to the previous contents.
-                Me.T_アートワーク.Delete(trn)
+                ' failed insert rolls back to the previous contents. A failed delete (-1) goes to
+                ' the catch below, before the insert.
+                If Me.T_アートワーク.Delete(trn) = -1 Then Throw New Exception("T_アートワークの削除に失敗しました。")
                 ' The bulk copy refuses an empty list, so nothing is inserted when no row is left.
                 If lstT_アートワーク.Count > 0 Then
                     Me.T_アートワーク.Insert_BulkCopy(lstT_アートワーク, trn)

@@ -222,10 +222,11 @@ Partial Public Class F0008アートメドレー設定
             ' input data.
             If lstData.Count > 0 Then
                 ' The delete and bulk insert share one transaction, so if either fails both are
-                ' rolled back and the stored settings remain as they were.
+                ' rolled back and the stored settings remain as they were. A failed delete (-1)
+                ' throws before the insert.
                 Dim tran As System.Data.IDbTransaction = DA_SQLServer.BeginTransaction()
                 Try
-                    T_アートメドレー.Delete(tran)
+                    If T_アートメドレー.Delete(tran) = -1 Then Throw New Exception("T_アートメドレーの削除に失敗しました。")
                     T_アートメドレー.Insert_BulkCopy(lstData, tran)
 
                     tran.Commit()

@@ -422,7 +422,8 @@ Partial Public Class F0008アートメドレー設定
             SystemCommon.CM_Utility.DeepCopy_EntityToEntity(lstArtMedleyAll.Where(Function(w) w.アートINDEX <> -1).ToList, raArt設定)
 
             '条件・引数を渡さない場合(パラメータ:Nothing)、全件削除
-            T_アートメドレー.Delete(Trans)
+            ' A failed delete (-1) goes to the catch below, before the insert.
+            If T_アートメドレー.Delete(Trans) = -1 Then Throw New Exception("T_アートメドレーの削除に失敗しました。")
             ' Delete is called with no condition, so it clears every stored medley row first. When
             ' no rows are left to save, the table stays empty, because the bulk insert is skipped
             ' for an empty list.

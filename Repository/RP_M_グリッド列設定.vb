@@ -209,8 +209,9 @@ Public Class RP_M_グリッド列設定
 
             ' Only this grid's rows are deleted first, so the inserted rows do not duplicate
             ' existing keys and other grids keep their settings; pass a transaction to make
-            ' the delete and insert one unit.
-            Me.Delete_M_グリッド列設定(dic, trans)
+            ' the delete and insert one unit. A failed delete (-1) throws before the insert, so
+            ' the caller rolls back.
+            If Me.Delete_M_グリッド列設定(dic, trans) = -1 Then Throw New Exception("M_グリッド列設定の削除に失敗しました。")
             Me.Insert_BulkCopy_M_グリッド列設定(lstParam, trans)
 
             Return True
@@ -482,8 +483,9 @@ Public Class RP_M_グリッド列設定
                 Dim trans As IDbTransaction = DA_SQLServer.BeginTransaction()
                 Try
                     ' No condition is passed, so every row of every grid is deleted and the
-                    ' table is rebuilt from the imported list alone.
-                    Call Delete_M_グリッド列設定(, trans)
+                    ' table is rebuilt from the imported list alone. A failed delete (-1) goes to
+                    ' the catch below, before the insert.
+                    If Delete_M_グリッド列設定(, trans) = -1 Then Throw New Exception("M_グリッド列設定の削除に失敗しました。")
                     Call Insert_BulkCopy_M_グリッド列設定(lstM_グリッド列設定_Project, trans)
 
                     ' Insert_BulkCopy rethrows its errors, so a failed insert reaches the
