@@ -426,7 +426,9 @@ Public Class RP_M_グリッド列設定
 
             ' Merge mode: the caller's list is updated in place, so the caller sees imported
             ' 列順, 列幅 and 表示 on matching rows and new rows appended; registered rows absent
-            ' from the file are kept unchanged.
+            ' from the file are kept unchanged. Without a list, this mode reads the registered rows
+            ' here, so they are kept too.
+            If intインポートモード = ImportMode.Import_AddData_Keep_OldData AndAlso IsNothing(lstグリッド列設定登録済) Then lstグリッド列設定登録済 = Find().ToList
             If Not (IsNothing(lstグリッド列設定登録済)) Then
                 For i As Integer = 0 To lstM_グリッド列設定_Project.Count - 1
                     For j As Integer = 0 To lstグリッド列設定登録済.Count - 1

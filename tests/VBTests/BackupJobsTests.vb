@@ -170,6 +170,9 @@ Public Class BackupJobsTests
         Dim before = Rows("M_グリッド列設定")
         Assert.True(Run(Function(n) rp.Import_M_グリッド列設定(Dir, n, CM_Const.ImportMode.追加, rp.Find().ToList), Write("gc1.csv", H, T("bkGrid", "列A", "1", "80", "True")))("更新結果"))
         Assert.Equal(before.Count + 1, Rows("M_グリッド列設定").Count)
+        ' Add mode with no list given keeps the registered rows as well.
+        Assert.True(Run(Function(n) rp.Import_M_グリッド列設定(Dir, n), Write("gc0.csv", H, T("bkGrid", "列Z", "1", "80", "True")))("更新結果"))
+        Assert.Equal(before.Count + 2, Rows("M_グリッド列設定").Count)
         Dim imp = Function(n As String) rp.Import_M_グリッド列設定(Dir, n, CM_Const.ImportMode.入替)
         RoundTrip("M_グリッド列設定", Function(n) rp.Export_M_グリッド列設定(Dir, n), imp, Write("gc2.csv", H, T("bkGrid", "列B", "2", "60", "False")))
         Refused("M_グリッド列設定", imp, Write("gc3.csv", H, T("bkGrid", "列C", "1", "60", "True"), T("bkGrid", "列D", "2", "X", "True")))
