@@ -248,9 +248,8 @@ Public Class F0001ミュージックメイン
             dic結果(F0006プレイリスト.Title) = Me.frmDockプレイリスト.Import_AutoComplete_プレイリスト(CM_Const.PATH.CSVDATA.T_AutoComplete.フォルダ名, CM_Const.PATH.CSVDATA.T_AutoComplete.プレイリスト.ファイル名)
         End If
         dic結果(F0008アートメドレー設定.Title) = Me.frmDockアートメドレー設定.Import_アートメドレー設定(CM_Const.PATH.CSVDATA.T_アートメドレー設定.フォルダ名, CM_Const.PATH.CSVDATA.T_アートメドレー設定.ファイル名, intインポートモード)
-        ' 追加時は登録済みの列設定を渡す（入替時は Nothing で全件入替）
-        dic結果("グリッド列設定") = Me.M_グリッド列設定.Import_M_グリッド列設定(CM_Const.PATH.CSVDATA.M_グリッド列設定.フォルダ名, CM_Const.PATH.CSVDATA.M_グリッド列設定.ファイル名, intインポートモード,
-                                                                          If(intインポートモード = CM_Const.ImportMode.追加, Me.M_グリッド列設定.Find().ToList, Nothing))
+        ' 追加時は登録済みの列設定をリポジトリが読んで残す（入替時は全件入替）
+        dic結果("グリッド列設定") = Me.M_グリッド列設定.Import_M_グリッド列設定(CM_Const.PATH.CSVDATA.M_グリッド列設定.フォルダ名, CM_Const.PATH.CSVDATA.M_グリッド列設定.ファイル名, intインポートモード)
 
         'データベースから読み直す
         Me.frmDockミュージックリスト.SetData_ミュージックリスト_データベース()
